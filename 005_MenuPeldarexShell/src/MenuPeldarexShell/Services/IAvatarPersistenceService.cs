@@ -1,0 +1,6 @@
+namespace MenuPeldarexShell.Services;
+
+public interface IAvatarPersistenceService
+{
+    Task<bool> GuardarAsync(string login, byte[] bytes);
+}

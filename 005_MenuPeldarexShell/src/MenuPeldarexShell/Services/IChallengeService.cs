@@ -1,0 +1,6 @@
+namespace MenuPeldarexShell.Services;
+
+public interface IChallengeService
+{
+    Task<bool> PedirYValidarAsync(string motivo);
+}

@@ -1,0 +1,12 @@
+namespace MenuPeldarexShell.Services
+{
+    public interface ITamanoPreferido
+    {
+        /// <summary>
+        /// Values are WPF device-independent units.
+        /// </summary>
+        double AnchoPreferido { get; }
+
+        double AltoPreferido { get; }
+    }
+}

@@ -1,0 +1,13 @@
+namespace MenuPeldarexShell.Services;
+
+/// <summary>
+/// Tamaño ideal de una página de módulo dentro del shell.
+/// </summary>
+public interface ITamanoPreferido
+{
+    /// <summary>
+    /// A module page implements this; the shell reads both values to size its area.
+    /// </summary>
+    double AnchoPreferido { get; }
+    double AltoPreferido { get; }
+}

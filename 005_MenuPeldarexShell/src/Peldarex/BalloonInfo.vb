@@ -1,0 +1,20 @@
+Imports DevComponents.DotNetBar
+
+Namespace Peldarex
+Public Class BalloonInfo
+
+    Private Sub linkLabel1_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs)
+        System.Diagnostics.Process.Start("http://www.devcomponents.com")
+    End Sub
+
+    ''' <summary>
+    ''' Read once on Load, so assign msjballoon1 and msjballoon2 before the balloon is shown.
+    ''' </summary>
+    Private Sub AlertCustom_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Me.labelX1.Text = msjballoon1
+        Me.LabelX2.Text = msjballoon2
+
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,73 @@
+Namespace Peldarex
+Partial Class FrmMenuPrincipal
+    Inherits DevComponents.DotNetBar.Metro.MetroAppForm
+
+    Friend WithEvents LabelX19 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblProduccion As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblRecursosHumanos As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblInventario As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblVentas As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblFinanzas As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblContabilidad As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblSistemas As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblUserPerfiles As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblUsuarioPerfiles As DevComponents.DotNetBar.LabelX
+    Friend WithEvents cmbFinanzas As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents cmbInventario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents cmbVentas As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents cmbRemuneraciones As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents cmbProduccion As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents cmbContabilidad As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents lblEmpresaPerfil As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX11 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents btnParametrosUser As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents PageParametrosUsuarios As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents CmbCodSucUsuario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents lblSucursalUser As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CmbCobradorUsuario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents lblCobrador As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CmbUniNegUsuario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents lblUnegocioUser As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CmbCodAnaUsuario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents lblAnaVentas As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CmbCodbodUsuario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents lblBodega As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblEmpresaUserParametro As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblEmpresaParametros As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CmbCodvenUsuario As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents btnGuardarParametroUser As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents btnVolverPerfil As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents lblPermisos As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblVendedor As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblUsuarioParametro As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblUserParametro As DevComponents.DotNetBar.LabelX
+    Friend WithEvents imageAvatarConfiFalso As PictureBox
+    Friend WithEvents PageSliderFactores As DevComponents.DotNetBar.Controls.PageSlider
+    Friend WithEvents PageFactores As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents btnGuardarFactores As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents txtPeriodoFactor As DevComponents.Editors.IntegerInput
+    Friend WithEvents LabelX32 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents cmbPestañasFactores As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboItem1 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem2 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem3 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem4 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem5 As DevComponents.Editors.ComboItem
+    Friend WithEvents cmbMesFactor As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboItem6 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem7 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem8 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem9 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem10 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem11 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem12 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem13 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem14 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem15 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem16 As DevComponents.Editors.ComboItem
+    Friend WithEvents ComboItem17 As DevComponents.Editors.ComboItem
+    Friend WithEvents lblMesFactor As DevComponents.DotNetBar.LabelX
+    Friend WithEvents PageTramosImpuesto As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents LabelX10 As DevComponents.DotNetBar.LabelX
+End Class
+End Namespace

@@ -1,0 +1,70 @@
+Namespace Peldarex
+Partial Class FrmMenuPrincipal
+    Inherits DevComponents.DotNetBar.Metro.MetroAppForm
+
+    Friend WithEvents ButtonX9 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX26 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX27 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx1 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx2 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx3 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx4 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx5 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx6 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX28 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBoxX3 As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents ButtonX10 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonX11 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX29 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX30 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX31 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX33 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX34 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX35 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX36 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX37 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX38 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX39 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents PageSliderPage4 As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents ComboBoxEx7 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX40 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx8 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX41 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx9 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX42 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx10 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX43 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx11 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX44 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX45 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX46 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx12 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ButtonX12 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonX13 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX47 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX48 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX49 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX50 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtGiroEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents cmbRegEmpresaConfi As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX17 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX12 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX13 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents lblRutEmpresaMan As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtCorreoEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX18 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtCiudadEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX21 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtDireccionEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX22 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtRazonSocialEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX24 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents chkNuevaEmpresa As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents txtRutRepLegalEmpresaConfi As DevComponents.Editors.IntegerInput
+    Friend WithEvents txtDvRepLegalEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX54 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX55 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtRepLegalEmpresaConfi As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX53 As DevComponents.DotNetBar.LabelX
+End Class
+End Namespace

@@ -1,0 +1,72 @@
+Namespace Peldarex
+Partial Class FrmMenuPrincipal
+    Inherits DevComponents.DotNetBar.Metro.MetroAppForm
+
+    Friend WithEvents LabelX52 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtCodActEcoEmpresaConfi As DevComponents.Editors.IntegerInput
+    Friend WithEvents LabelX51 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtCodigoPostalEmpresaConfi As DevComponents.Editors.IntegerInput
+    Friend WithEvents btnServicios As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents btnAprobaciones As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents PageTicket As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents LabelX25 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TabControl2 As DevComponents.DotNetBar.TabControl
+    Friend WithEvents TabControlPanel4 As DevComponents.DotNetBar.TabControlPanel
+    Friend WithEvents PageSlider2 As DevComponents.DotNetBar.Controls.PageSlider
+    Friend WithEvents PageCreaTicket As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents txtComentarioCaso As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX61 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents cmbTipoCaso As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX59 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX56 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtDvCliente As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents cmbContactosCliente As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX57 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX58 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtNumTicket As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX60 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents txtNomCliente As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents btnReportarCaso As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents PageSliderPage2 As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents IntegerInput4 As DevComponents.Editors.IntegerInput
+    Friend WithEvents TextBoxX18 As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX66 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX67 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBoxX19 As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX68 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX69 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents IntegerInput5 As DevComponents.Editors.IntegerInput
+    Friend WithEvents LabelX70 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents IntegerInput6 As DevComponents.Editors.IntegerInput
+    Friend WithEvents ButtonX16 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonX17 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonX18 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents PageSliderPage5 As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents ButtonX19 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX71 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX72 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents ComboBoxEx14 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx15 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx16 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx17 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx18 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents ComboBoxEx19 As DevComponents.DotNetBar.Controls.ComboBoxEx
+    Friend WithEvents LabelX73 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents CheckBoxX4 As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents ButtonX20 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonX21 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents LabelX74 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX75 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX76 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX77 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX78 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX79 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX80 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX81 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX82 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents LabelX83 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents PageSliderPage6 As DevComponents.DotNetBar.Controls.PageSliderPage
+    Friend WithEvents ComboBoxEx20 As DevComponents.DotNetBar.Controls.ComboBoxEx
+End Class
+End Namespace
