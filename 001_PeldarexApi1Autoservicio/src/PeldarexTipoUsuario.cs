@@ -23,7 +23,7 @@ namespace Peldarex.Api1.Autoservicio
 
             try
             {
-                using (var httpClient = new HttpClient(new LoggingHandler(new WebRequestHandler())))
+                using (var httpClient = new HttpClient(new LoggingHandler(new HttpClientHandler())))
                 {
                     httpClient.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("bearer", token);
                     var response = httpClient.GetAsync(urlRequest).GetAwaiter().GetResult();

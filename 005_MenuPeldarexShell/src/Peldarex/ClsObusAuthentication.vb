@@ -220,10 +220,10 @@ Public Class ClsObusAuthentication
             tokenUsuario = Token
 
             'cliente
-            ClienteAutenticado = ObusTokenV2ClientDataProvider.Get(tokenObus)
+            ClienteAutenticado = ObusTokenV2ClientDataProvider.Get(Token)
 
             'usuario
-            UsuarioAutenticado = ObusTokenV2.User.ObusTokenV2UserDataProvider.Get(tokenObus)
+            UsuarioAutenticado = ObusTokenV2.User.ObusTokenV2UserDataProvider.Get(Token)
 
         Catch ex As Exception
             Console.WriteLine(ex.Message)

@@ -1,12 +1,12 @@
 namespace Peldarex.Api1;
 
-internal static class Settings1
+public static class Settings1
 {
     public static class Default
     {
         /// <summary>
-        /// A const is fixed at compile time; changing the URL needs a rebuild.
+        /// The program sets it from its settings (config.ini) at start; the value below is the default.
         /// </summary>
-        public const string BaseUrlApi1 = "https://api1.example";
+        public static string BaseUrlApi1 { get; set; } = "https://api1.example";
     }
 }

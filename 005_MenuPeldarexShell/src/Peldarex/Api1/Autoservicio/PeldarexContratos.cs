@@ -23,7 +23,7 @@ namespace Peldarex.Api1.Autoservicio
         /// </summary>
         public static List<ContratoEntidad> Listar(string token,out string errorMsj,int idUsuario)
         {
-            var paht = $"https://api1.erp-nube.example/peldarex/autoservicio/contrato/leer/{idUsuario}";
+            var paht = $"{Settings1.Default.BaseUrlApi1}/peldarex/autoservicio/contrato/leer/{idUsuario}";
 
             var lista = new List<ContratoEntidad>();
             // Empty means success. The out parameter has to be set before any path returns.
@@ -83,7 +83,7 @@ namespace Peldarex.Api1.Autoservicio
         /// </summary>
         public static List<ContratoEntidad> Listar2(string token, out string errorMsj, int idContrato)
         {
-            var paht = $"https://api1.erp-nube.example/peldarex/autoservicio/contrato/leer/v2/{idContrato}";
+            var paht = $"{Settings1.Default.BaseUrlApi1}/peldarex/autoservicio/contrato/leer/v2/{idContrato}";
 
             var lista = new List<ContratoEntidad>();
             errorMsj = "";

@@ -15,13 +15,13 @@ public static class PeldarexEmpresas
 {
     public static List<EmpresaEntidad> Listar(string token, out string errorMsj, int idUsuario)
     {
-        var paht = $"https://api1.erp-nube.example/peldarex/autoservicio/empresa/leer/{idUsuario}";
+        var paht = $"{Settings1.Default.BaseUrlApi1}/peldarex/autoservicio/empresa/leer/{idUsuario}";
         return Get(paht, token, out errorMsj);
     }
 
     public static List<EmpresaEntidad> Listar2(string token, out string errorMsj, int idEmpresa)
     {
-        var paht = $"https://api1.erp-nube.example/peldarex/autoservicio/empresa/leer/v2/{idEmpresa}";
+        var paht = $"{Settings1.Default.BaseUrlApi1}/peldarex/autoservicio/empresa/leer/v2/{idEmpresa}";
         return Get(paht, token, out errorMsj);
     }
 

@@ -12,7 +12,7 @@ namespace Peldarex.Api1.Autoservicio
     {
         public static List<InstanciaEntidad> Listar(string token, out string errorMsj, int idContrato)
         {
-            var paht = $"https://api1.erp-nube.example/peldarex/autoservicio/instancia/list1/{idContrato}";
+            var paht = $"{Settings1.Default.BaseUrlApi1}/peldarex/autoservicio/instancia/list1/{idContrato}";
 
             var lista = new List<InstanciaEntidad>();
             errorMsj = "";

@@ -1,6 +1,6 @@
 using System.Text;
 
-namespace MenuPeldarexShell.Services
+namespace DorriRexCSharp
 {
     /// <summary>
     /// Cifrado simétrico por suma/resta módulo 256 con una clave compartida con el backend OBUS,
