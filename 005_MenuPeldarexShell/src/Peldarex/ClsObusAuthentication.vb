@@ -149,7 +149,7 @@ Public Class ClsObusAuthentication
             If UsuarioSuper Then
                 EmpresaSeleccionada = New UsuarioEmpresa With {.IdContrato = idContrato, .IdEmpresa = idEmpresa, .NumLegal = numeroLegal, .RepLegal = True, .Modulos = New List(Of UsuarioModulo)}
             Else
-                EmpresaSeleccionada = New UsuarioEmpresa With {.IdContrato = idContrato, .IdEmpresa = idEmpresa, .NumLegal = numeroLegal, .RepLegal = True, .Modulos = New List(Of UsuarioModulo)}
+                EmpresaSeleccionada = UsuarioAutenticado.Usuario.UsuarioEmpresas.FirstOrDefault(Function(x) x.IdContrato = idContrato AndAlso x.IdEmpresa = idEmpresa)
             End If
             If IsNothing(EmpresaSeleccionada) = True Then Throw New Exception("Empresa no encontrada.")
         Catch ex As Exception

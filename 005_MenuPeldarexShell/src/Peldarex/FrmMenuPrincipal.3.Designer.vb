@@ -220,7 +220,7 @@ Partial Class FrmMenuPrincipal
         Me.MetroTileItemDashboardWeb.ImageTextAlignment = System.Drawing.ContentAlignment.MiddleCenter
         Me.MetroTileItemDashboardWeb.Name = "MetroTileItemDashboardWeb"
         Me.MetroTileItemDashboardWeb.SymbolColor = System.Drawing.Color.Empty
-        Me.MetroTileItemDashboardWeb.Text = "<font size=""+4""><br/>Producción</font>"
+        Me.MetroTileItemDashboardWeb.Text = "<font size=""+4""><br/>Dashboard Web</font>"
         Me.MetroTileItemDashboardWeb.TileColor = DevComponents.DotNetBar.Metro.eMetroTileColor.[Default]
         Me.MetroTileItemDashboardWeb.TileSize = New System.Drawing.Size(150, 90)
         Me.MetroTileItemDashboardWeb.TileStyle.BackColor = System.Drawing.Color.Transparent

@@ -414,6 +414,11 @@ Partial Public Class FrmMenuPrincipal
                             rutaAprobaciones = sbk.GetValue("TargetDir").ToString()
                             entradaCache.Aprobaciones = rutaAprobaciones
 
+                        Case "Dashboard"
+                            MetroTileItemDashboardWeb.Enabled = True
+                            rutaDashboard = sbk.GetValue("TargetDir").ToString()
+                            entradaCache.Dashboard = rutaDashboard
+
                     End Select
                 End If
             End If
@@ -458,6 +463,10 @@ Partial Public Class FrmMenuPrincipal
         If Not String.IsNullOrEmpty(cache.Aprobaciones) Then
             rutaAprobaciones = cache.Aprobaciones
             btnAprobaciones.Enabled = True
+        End If
+        If Not String.IsNullOrEmpty(cache.Dashboard) Then
+            rutaDashboard = cache.Dashboard
+            MetroTileItemDashboardWeb.Enabled = True
         End If
     End Sub
 

@@ -129,7 +129,8 @@ Partial Public Class FrmMenuPrincipal
         generaGrillaMisTicket()
     End Sub
 
-    Private Sub txtUsuarioNuevo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCargoUsuarioNuevo.KeyPress, txtDvUsuarioNuevo.KeyPress, txtUsuarioNuevo.KeyPress, txtNomUsuarioNuevo.KeyPress, txtApeUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevoRep.KeyPress, txtContraseñaUsuarioAdmin.KeyPress, txtRutUsuarioNuevo.KeyPress, txtEmailUsuarioNuevo.KeyPress
+    Private Sub txtUsuarioNuevo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCargoUsuarioNuevo.KeyPress, txtDvUsuarioNuevo.KeyPress, txtUsuarioNuevo.KeyPress, txtNomUsuarioNuevo.KeyPress, txtApeUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevoRep.KeyPress, txtContraseñaUsuarioAdmin.KeyPress, txtRutUsuarioNuevo.KeyPress, txtEmailUsuarioNuevo.KeyPress, _
+        ConexionCmbRutConex.KeyPress, ConexionCmbServidores.KeyPress, ConexionTxtUsuario.KeyPress, ConexionTxtPass.KeyPress, LoginTxtUser.KeyPress, contratoEmpresaCmbNumeroContrato.KeyPress
         ' Enter moves focus to the next control in tab order, like Tab.
         If e.KeyChar = Chr(Keys.Enter) Then
             GetNextControl(DirectCast(sender, Control), True).Focus()

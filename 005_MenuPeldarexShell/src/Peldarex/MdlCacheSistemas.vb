@@ -29,6 +29,7 @@ Module MdlCacheSistemas
         Public Property Remuneraciones As String
         Public Property Servicios As String
         Public Property Aprobaciones As String
+        Public Property Dashboard As String
     End Class
 
     ''' <summary>
