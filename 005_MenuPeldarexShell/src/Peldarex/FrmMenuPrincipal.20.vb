@@ -93,7 +93,7 @@ Partial Public Class FrmMenuPrincipal
         pass = ConexionTxtPass.Text.Trim
         rutconexion = ConexionCmbRutConex.Text.Trim
         passencryp = CifraSol.EncryptText(pass)
-        If ConexionOK(False) Then
+        If MdlVariables.ConexionOK(False) Then
             PageSlider1.SelectedPage = PageLogin
         Else
             MessageBoxEx.Show("No fue posible conectar con el servidor", "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
