@@ -10,6 +10,7 @@ Public Class Conexion
 
    Private conBD As SqlConnection
    Private disposedValue As Boolean
+   Private sentencia As String = ""
 
    ''' <summary>
    ''' A constructor failure is reported through msj instead of thrown, leaving conBD as Nothing.
@@ -211,6 +212,21 @@ Public Class Conexion
       End Try
       Return ok
    End Function
+   ''' <summary>
+   ''' Guarda la sentencia que ObtenerDataset ejecuta después.
+   ''' </summary>
+   Public Sub SetSentencia(ByVal sql As String)
+      sentencia = sql
+   End Sub
+
+   ''' <summary>
+   ''' Ejecuta la sentencia de SetSentencia con ConsultarSQL: nunca Nothing; ante un error, un
+   ''' DataSet sin tablas.
+   ''' </summary>
+   Public Function ObtenerDataset() As DataSet
+      Return ConsultarSQL(sentencia)
+   End Function
+
    Public Sub CerrarBD() Implements IPeldarexConexion.CerrarBD
       If conBD.State = ConnectionState.Open Then
          conBD.Close()

@@ -58,7 +58,7 @@ Public Class ClsCasos
 
     Private _codorigen As String
     Private _nomorigen As String
-    Private _bd As BD
+    Private _bd As DorriRex.Conexion
     ''' <summary>
     ''' Set by every successful read or save in this instance, whatever the entity, and cleared by a
     ''' read that finds no row. Eliminar and EliminaGestion only reach the database while it is
@@ -71,7 +71,7 @@ Public Class ClsCasos
     Public Sub New(ByVal strCon As String)
         ' Every query except Ds_Plantilla goes through this BD object. Readers must be closed and
         ' CerrarBD called after each use.
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
 
     End Sub
     Public Property numcaso() As String

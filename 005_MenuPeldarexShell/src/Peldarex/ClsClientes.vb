@@ -30,7 +30,7 @@ Public Class ClsClientes
     Dim _medpag As String
     Dim _idcomuna As String
     Dim _fantasia As String
-    Dim _bd As BD
+    Dim _bd As DorriRex.Conexion
     Dim _isondatabase As Boolean
     Dim _retenedor As String
 
@@ -44,7 +44,7 @@ Public Class ClsClientes
 
 
     Public Sub New(strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
         Me.pais = 0
     End Sub
 

@@ -22,10 +22,10 @@ Public Class ClsContactos
     Private _fecing As String
     Private _logmod As String
     Private _fecmod As String
-    Private _bd As BD
+    Private _bd As DorriRex.Conexion
     Private _isondatabase As Boolean
     Public Sub New(strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
     End Sub
     Public Property rutcte() As String
         Get

@@ -6,12 +6,12 @@ Namespace Peldarex
 ''' </summary>
 Public Class ClsContrato
 
-    Private _bd As BD
+    Private _bd As DorriRex.Conexion
     Private _isondatabase As Boolean
     Private _contrato As String
 
     Public Sub New(strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
     End Sub
 
     Public Property Contrato() As String

@@ -15,10 +15,10 @@ Namespace Peldarex
         Dim _version As String
         Dim _rutCliente As Integer
         Dim _idContrato As Integer
-        Dim _bd As BD
+        Dim _bd As DorriRex.Conexion
 
         Public Sub New(strCon As String)
-            _bd = New BD(strCon)
+            _bd = New DorriRex.Conexion(strCon)
         End Sub
 
         Public Property fechaincorp() As String

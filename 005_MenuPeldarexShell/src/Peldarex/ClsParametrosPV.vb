@@ -7,7 +7,7 @@ Public Class ClsParametrosPV
     Dim _fechaincorp, _ctaanticipo, _año, _fecha, _coment As String
     Dim _directorio1, _directorio2, _directorio3, _version As String
     Dim _tolerancia, _operadorticket, _responsableticket As String
-    Dim _bd As BD
+    Dim _bd As DorriRex.Conexion
     ''' <summary>
     ''' Set by Leer and Grabar. It decides whether Grabar issues an UPDATE or an INSERT, so calling
     ''' Grabar without a prior successful Leer adds a new row.
@@ -15,7 +15,7 @@ Public Class ClsParametrosPV
     Private _isondatabase As Boolean
 
     Public Sub New(strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
     End Sub
 
     Public Property conconta() As String

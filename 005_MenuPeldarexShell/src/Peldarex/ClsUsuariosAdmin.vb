@@ -10,7 +10,7 @@ Public Class ClsUsuariosAdmin
     ''' <summary>
     ''' Every instance builds its own BD from the connection string passed to the constructor.
     ''' </summary>
-    Private _bd As BD
+    Private _bd As DorriRex.Conexion
     ''' <summary>
     ''' Only LeerEmpresaUsuario sets this flag, and it keeps its last value when that method skips
     ''' the query.
@@ -92,7 +92,7 @@ Public Class ClsUsuariosAdmin
     ''' The connection string is handed straight to BD, and no query runs until a method is called.
     ''' </summary>
     Sub New(ByVal strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
     End Sub
 
     ' -------------------------------------------------------------------------

@@ -4,7 +4,7 @@ Namespace Peldarex
 Partial Public Class FrmMenuPrincipal
     Inherits MetroAppForm
 
-    Dim Ini As New CIniClass
+    Dim Ini As New DorriRex.ConfigIni(dirini)
     Private oConexion As New ClsConexion
 
     Dim logadmin As Boolean = False

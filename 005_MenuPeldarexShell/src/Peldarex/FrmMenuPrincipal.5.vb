@@ -29,7 +29,7 @@ Partial Public Class FrmMenuPrincipal
             elUsuario = New ClsUsuariosMenu(StrCon)
             elUsuario.rutcliente = rutconexion
             elUsuario.login = login_id
-            Dim baseDatos = New BD(StrCon)
+            Dim baseDatos = New DorriRex.Conexion(StrCon)
             '----------------------------------------------------------------
             'Colocamos el perfil anual y verificamos si posee o no acceso --
             '----------------------------------------------------------------

@@ -81,7 +81,7 @@ Module MdlVariables
     ''' server answered. Instructions are read from this process's Log row: estado 1 asks the
     ''' application to end, and estado 2 carries a message in msg.
     ''' </summary>
-    Public Function ConexionOK(ByVal Log_ins As Boolean) As Boolean
+    Public Function ConexionOK(ByVal Log_ins As Boolean, Optional ByVal catalogo As String = "Master") As Boolean
         Try
             Dim data As New DataTable
             Dim s2 As String
@@ -89,7 +89,7 @@ Module MdlVariables
             If Log_ins = True Then
                 Insertar_Log(False)
             End If
-            s2 = "Data Source=" + mi_Servidor + ";Initial Catalog=Master;Persist Security Info=False;User ID=" & user & ";Password=" & pass & ";Connect Timeout=5"
+            s2 = "Data Source=" + mi_Servidor + ";Initial Catalog=" & catalogo & ";Persist Security Info=False;User ID=" & user & ";Password=" & pass & ";Connect Timeout=5"
             Using cnn As New SqlConnection(s2)
                 cnn.Open()
                 server_version = cnn.ServerVersion

@@ -50,11 +50,11 @@ Public Class Registro
     Private _comuna As String = ""
     Private _nombre_fantasia As String = ""
 
-    Private _bd As BD
+    Private _bd As DorriRex.Conexion
     Private _isondatabase As Boolean
 
     Public Sub New(ByVal strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
     End Sub
     Property rutemp() As String
         Get

@@ -7,11 +7,11 @@ Public Class Usuarios
     Private _codunineg As String
     Private _codcobrador As String
 
-    Private _bd As BD
+    Private _bd As DorriRex.Conexion
     Private _isondatabase As Boolean
 
     Public Sub New(ByVal strCon As String)
-        _bd = New BD(strCon)
+        _bd = New DorriRex.Conexion(strCon)
     End Sub
 
     Property codsuc() As String
