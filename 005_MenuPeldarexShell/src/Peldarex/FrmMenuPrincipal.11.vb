@@ -75,6 +75,8 @@ Partial Public Class FrmMenuPrincipal
         user = Ini.LeeIni("CONEXION", "USER", "")
         pass = Desencriptar(Ini.LeeIni("CONEXION", "PASS", ""))
         rutconexion = Ini.LeeIni("CONEXION", "RUTCLIENTE", "")
+        ' TIPO es la modalidad de ingreso (enumModalidadIngreso): 0 tradicional, 1 Obus.
+        modalidadIngreso = Val(Ini.LeeIni("CONEXION", "TIPO", "0"))
         ' Los módulos reciben la clave de SQL cifrada con CifraSol.
         passencrypGuardada = DorriRexCSharp.CifraSol.EncryptText(pass)
 

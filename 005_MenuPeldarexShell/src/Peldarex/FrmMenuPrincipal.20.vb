@@ -110,7 +110,8 @@ Partial Public Class FrmMenuPrincipal
             Exit Sub
         End If
         Try
-            Ini.GrabaIni("CONEXION", "TIPO", "1")
+            ' TIPO guarda la modalidad de ingreso vigente.
+            Ini.GrabaIni("CONEXION", "TIPO", CInt(modalidadIngreso).ToString)
             Ini.GrabaIni("CONEXION", "SERVIDOR", ConexionCmbServidores.Text.Trim)
             Ini.GrabaIni("CONEXION", "VERSION", My.Application.Info.Version.ToString)
             Ini.GrabaIni("CONEXION", "USER", ConexionTxtUsuario.Text.Trim)
@@ -604,23 +605,6 @@ Partial Public Class FrmMenuPrincipal
 
 #Region "Modulos"
     ''' <summary>
-    ''' Mismo chequeo de salud de entradaSistema, contra el catalogo indicado.
-    ''' </summary>
-    Private Function ConexionOK(ByVal Log_ins As Boolean, ByVal catalogo As String) As Boolean
-        If Not MdlVariables.ConexionOK(Log_ins) Then Return False
-        If String.Equals(catalogo, "Master", StringComparison.OrdinalIgnoreCase) Then Return True
-        Try
-            Using cn As New SqlConnection(BuildConnString(catalogo, 5))
-                cn.Open()
-            End Using
-            Return True
-        Catch ex As Exception
-            Log(dirdellog, String.Format("ERROR – ‘{0}’", "SENSOR: Sin Conexión "), ex.Message, False, MessageBoxIcon.Information, "Cuadro de Mensaje", False)
-            Return False
-        End Try
-    End Function
-
-    ''' <summary>
     ''' Gemelo Obus de entradaSistema: revisa el contrato (contrato, bloqueo, empresa, usuario), que el
     ''' modulo este contratado y activo para el usuario, y el perfil del token; luego version, sesion
     ''' unica, instalador y lanzamiento con los mismos argumentos.
@@ -660,7 +644,7 @@ Partial Public Class FrmMenuPrincipal
             Exit Sub
         End If
 
-        Dim baseDatos = New BD(strCon)
+        Dim baseDatos = New DorriRex.Conexion(strCon)
         Select Case sistema
             Case "con"
                 verBD = baseDatos.obtenerValor("SELECT version FROM conParametros")
