@@ -1,4 +1,5 @@
 Imports Peldarex.Api1.Autoservicio
+Imports Peldarex.Api1.Autoservicio.Entidades
 
 Namespace Peldarex
 ''' <summary>
