@@ -57,6 +57,8 @@ Partial Public Class FrmMenuPrincipal
         baseDatos.CerrarBD()
 
         Dim str As String = nomSistema & ".exe"
+        ' Sesión única por usuario, como en entradaSistema.
+        If Not VerUsuario(sistema) Then Exit Sub
         If Not IO.File.Exists(ubicacion & str) Then
             Dim msgSist As String = MessageBoxEx.Show("Sistema NO Instalado" + vbCrLf +
                 $"¿Desea Instalar el Sistema {nomSistema}?",
