@@ -4,6 +4,7 @@ Imports DevComponents.DotNetBar
 Imports DorriRexCSharp
 Imports Newtonsoft.Json
 Imports Peldarex.Api1.Autoservicio
+Imports Peldarex.Api1.Autoservicio.Entidades
 
 Namespace Peldarex
 Partial Public Class FrmMenuPrincipal
@@ -322,9 +323,9 @@ Partial Public Class FrmMenuPrincipal
     ''' </summary>
     Private Sub CargarContratosObus()
         contratosFiltrados = New List(Of Object)
-        For Each c In Obus.Api1AutoServicio.Contratos
-            If Obus.UsuarioSuper OrElse Obus.UsuarioAutenticado.Usuario.UsuarioContratos.Any(Function(x) x.IdContrato = c.IdContrato AndAlso x.Activo) Then
-                contratosFiltrados.Add(New ItemContrato With {.Text = c.IdContrato & " - " & c.DescripcionContrato, .Value = c.IdContrato, .RutCliente = If(c.RutCliente, 0)})
+        For Each contratoApi As ContratoEntidad In Obus.Api1AutoServicio.Contratos
+            If Obus.UsuarioSuper OrElse Obus.UsuarioAutenticado.Usuario.UsuarioContratos.Any(Function(x) x.IdContrato = contratoApi.IdContrato AndAlso x.Activo) Then
+                contratosFiltrados.Add(New ItemContrato With {.Text = contratoApi.IdContrato & " - " & contratoApi.DescripcionContrato, .Value = contratoApi.IdContrato, .RutCliente = If(contratoApi.RutCliente, 0)})
             End If
         Next
         Pn_Buscar.Visible = contratosFiltrados.Count > 1
@@ -346,9 +347,9 @@ Partial Public Class FrmMenuPrincipal
     ''' </summary>
     Private Function EmpresasDelContrato(idContrato As Integer) As List(Of ItemEmpresa)
         Dim lista As New List(Of ItemEmpresa)
-        For Each emp In Obus.Api1AutoServicio.Empresas.Where(Function(x) x.IdContrato = idContrato)
-            If Obus.UsuarioSuper OrElse Obus.UsuarioAutenticado.Usuario.UsuarioEmpresas.Any(Function(x) x.IdContrato = idContrato AndAlso x.IdEmpresa = emp.IdEmpresa) Then
-                lista.Add(New ItemEmpresa With {.Text = emp.RazonSocial, .Value = emp.IdEmpresa, .NumLegal = emp.NumeroLegal})
+        For Each empresaApi As EmpresaEntidad In Obus.Api1AutoServicio.Empresas.Where(Function(x) x.IdContrato = idContrato)
+            If Obus.UsuarioSuper OrElse Obus.UsuarioAutenticado.Usuario.UsuarioEmpresas.Any(Function(x) x.IdContrato = idContrato AndAlso x.IdEmpresa = empresaApi.IdEmpresa) Then
+                lista.Add(New ItemEmpresa With {.Text = empresaApi.RazonSocial, .Value = empresaApi.IdEmpresa, .NumLegal = empresaApi.NumeroLegal})
             End If
         Next
         Return lista
