@@ -92,8 +92,8 @@ Friend Module EntornoMenu
 
     Private Function TextoDe(f As Form) As String
         Dim partes As New List(Of String) From {f.Text}
-        For Each campo In f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
-            If campo.FieldType Is GetType(String) Then partes.Add(CStr(campo.GetValue(f)))
+        For Each fi In f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If fi.FieldType Is GetType(String) Then partes.Add(CStr(fi.GetValue(f)))
         Next
         Return String.Join(" | ", partes)
     End Function
