@@ -337,7 +337,7 @@ Partial Public Class FrmMenuPrincipal
         contratoEmpresaCmbNumeroContrato.DataSource = Nothing
         contratoEmpresaCmbNumeroContrato.DisplayMember = "Text"
         contratoEmpresaCmbNumeroContrato.ValueMember = "Value"
-        contratoEmpresaCmbNumeroContrato.DataSource = lista
+        contratoEmpresaCmbNumeroContrato.DataSource = lista.Cast(Of ItemContrato).ToList
         txtContratoEmpresaBuscar.Text = ""
         txtContratoEmpresaBuscar.Tag = Nothing
     End Sub
