@@ -137,9 +137,6 @@ Partial Class FrmMenuPrincipal
         '
         Me.chkTicketAbiertos.BackColor = System.Drawing.Color.White
         Me.chkTicketAbiertos.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
-        Me.chkTicketAbiertos.Checked = True
-        Me.chkTicketAbiertos.CheckState = System.Windows.Forms.CheckState.Checked
-        Me.chkTicketAbiertos.CheckValue = "Y"
         Me.chkTicketAbiertos.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.chkTicketAbiertos.ForeColor = System.Drawing.Color.Black
         Me.chkTicketAbiertos.Location = New System.Drawing.Point(10, 42)
