@@ -1,0 +1,181 @@
+// Parte del stand-in WebApis: lecturas de AutoServicio en el stand-in de SQL Server (TDS, System.Data.SqlClient,
+// SQL con parámetros).
+using System.Data;
+using System.Data.SqlClient;
+
+namespace WebApis;
+
+public sealed record UsuarioAut(int IdUsuario, string Login, string Clave, string Tipo);
+
+public sealed class Datos
+{
+    // Siglas de los módulos por código (idModulo / codModulo), las mismas del shell (ModulosViewModel.CodigoModuloPorSigla).
+    private static readonly Dictionary<int, string> SiglaPorCodigo = new()
+    {
+        [1] = "ven", [2] = "inv", [3] = "fin", [4] = "pro", [5] = "rem", [6] = "con"
+    };
+
+    private readonly string _conexion;
+
+    public Datos(string servidor, string usuario, string clave)
+    {
+        _conexion = $"Data Source={servidor};Initial Catalog=AutoServicio;User ID={usuario};Password={clave};Encrypt=false;Connect Timeout=10";
+    }
+
+    /// <summary>
+    /// Filas de la consulta como diccionarios columna → valor (DBNull → null); las claves JSON son los nombres de columna.
+    /// </summary>
+    private List<Dictionary<string, object>> Consultar(string sql, params (string nombre, SqlDbType tipo, object valor)[] parametros)
+    {
+        var filas = new List<Dictionary<string, object>>();
+        using var cn = new SqlConnection(_conexion);
+        cn.Open();
+        using var cmd = new SqlCommand(sql, cn) { CommandTimeout = 20 };
+        foreach (var (nombre, tipo, valor) in parametros)
+            cmd.Parameters.Add(nombre, tipo).Value = valor ?? DBNull.Value;
+        using var rdr = cmd.ExecuteReader();
+        while (rdr.Read())
+        {
+            var fila = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+            for (int i = 0; i < rdr.FieldCount; i++)
+                fila[rdr.GetName(i)] = rdr.IsDBNull(i) ? null : rdr.GetValue(i);
+            filas.Add(fila);
+        }
+        return filas;
+    }
+
+    private static int Entero(object v) => v == null ? 0 : Convert.ToInt32(v);
+
+    /// <summary>
+    /// El usuario por su login, con su tipo (SUPER, ADM, EMP, COM) según UsuariosTipo. Null si no existe.
+    /// </summary>
+    public UsuarioAut UsuarioAutenticacion(string login)
+    {
+        var filas = Consultar(
+            "SELECT ua.idUsuario, ua.loginUsuario, ua.claveUsuario, t.contracturaTipoUsuario " +
+            "FROM AutoServicio.dbo.UsuariosAutenticacion ua " +
+            "LEFT JOIN AutoServicio.dbo.UsuariosTipo t ON t.idTipoUsuario = ua.idTipoUsuario " +
+            "WHERE ua.loginUsuario = @login",
+            ("@login", SqlDbType.VarChar, login));
+        if (filas.Count == 0) return null;
+        var f = filas[0];
+        return new UsuarioAut(Entero(f["idUsuario"]), f["loginUsuario"]?.ToString(), f["claveUsuario"]?.ToString() ?? "",
+                              f["contracturaTipoUsuario"]?.ToString()?.Trim() ?? "");
+    }
+
+    public int CambiarClave(string login, string clave)
+    {
+        using var cn = new SqlConnection(_conexion);
+        cn.Open();
+        using var cmd = new SqlCommand("UPDATE AutoServicio.dbo.UsuariosAutenticacion SET claveUsuario = @clave WHERE loginUsuario = @login", cn);
+        cmd.Parameters.Add("@clave", SqlDbType.VarChar).Value = clave;
+        cmd.Parameters.Add("@login", SqlDbType.VarChar).Value = login;
+        return cmd.ExecuteNonQuery();
+    }
+
+    /// <summary>
+    /// Claim "contratos": los contratos del usuario con su rol (sigla del tipo idRol) y si está activo en él.
+    /// </summary>
+    public List<object> ContratosDelToken(int idUsuario) =>
+        Consultar(
+            "SELECT uc.idContrato, uc.activoContrato, t.contracturaTipoUsuario " +
+            "FROM AutoServicio.dbo.UsuariosContratos uc " +
+            "LEFT JOIN AutoServicio.dbo.UsuariosTipo t ON t.idTipoUsuario = uc.idRol " +
+            "WHERE uc.idUsuario = @id",
+            ("@id", SqlDbType.Int, idUsuario))
+        .Select(f => (object)new Dictionary<string, object>
+        {
+            ["idContrato"] = Entero(f["idContrato"]),
+            ["activo"] = Entero(f["activoContrato"]) == 1,
+            ["rol"] = f["contracturaTipoUsuario"]?.ToString()?.Trim() ?? ""
+        }).ToList();
+
+    /// <summary>
+    /// Claim "empresas": por cada (contrato, empresa) de UsuariosEmpresas, los módulos activos del usuario con su perfil
+    /// "idModulo|sigla|idPerfil".
+    /// </summary>
+    public List<object> EmpresasDelToken(int idUsuario) =>
+        Consultar(
+            "SELECT idContrato, idEmpresa, numeroLegal, representanteLegal, idModulo, idPerfil, activoModulo " +
+            "FROM AutoServicio.dbo.UsuariosEmpresas WHERE idUsuario = @id",
+            ("@id", SqlDbType.Int, idUsuario))
+        .GroupBy(f => (Entero(f["idContrato"]), Entero(f["idEmpresa"])))
+        .Select(g => (object)new Dictionary<string, object>
+        {
+            ["idContrato"] = g.Key.Item1,
+            ["idEmpresa"] = g.Key.Item2,
+            ["numLegal"] = g.First()["numeroLegal"]?.ToString()?.Trim() ?? "",
+            ["repLegal"] = g.Any(f => Entero(f["representanteLegal"]) == 1),
+            ["modulos"] = g.Where(f => Entero(f["activoModulo"]) == 1).Select(f =>
+            {
+                var codigo = Entero(f["idModulo"]);
+                var sigla = SiglaPorCodigo.GetValueOrDefault(codigo, codigo.ToString());
+                return new Dictionary<string, object> { ["modulo"] = sigla, ["perfil"] = $"{codigo}|{sigla}|{Entero(f["idPerfil"])}" };
+            }).ToList()
+        }).ToList();
+
+    /// <summary>
+    /// contrato/leer/{idUsuario}: los contratos del usuario (columnas de Contratos más idUsuario e idRol).
+    /// </summary>
+    public List<Dictionary<string, object>> ContratosDeUsuario(int idUsuario)
+    {
+        var lista = new List<Dictionary<string, object>>();
+        foreach (var uc in Consultar("SELECT idContrato, idUsuario, idRol FROM AutoServicio.dbo.UsuariosContratos WHERE idUsuario = @id",
+                                     ("@id", SqlDbType.Int, idUsuario)))
+            foreach (var c in Contratos(Entero(uc["idContrato"])))
+            {
+                c["idUsuario"] = uc["idUsuario"];
+                c["idRol"] = uc["idRol"];
+                lista.Add(c);
+            }
+        return lista;
+    }
+
+    /// <summary>
+    /// contrato/leer/v2/{idContrato}: un contrato, o todos con 0.
+    /// </summary>
+    public List<Dictionary<string, object>> Contratos(int idContrato) =>
+        idContrato == 0
+            ? Consultar("SELECT * FROM AutoServicio.dbo.Contratos")
+            : Consultar("SELECT * FROM AutoServicio.dbo.Contratos WHERE idContrato = @id", ("@id", SqlDbType.Int, idContrato));
+
+    /// <summary>
+    /// empresa/leer/{idUsuario}: las empresas (ContratosEmpresas) a las que el usuario tiene acceso en UsuariosEmpresas.
+    /// </summary>
+    public List<Dictionary<string, object>> EmpresasDeUsuario(int idUsuario)
+    {
+        var lista = new List<Dictionary<string, object>>();
+        var pares = Consultar("SELECT idContrato, idEmpresa FROM AutoServicio.dbo.UsuariosEmpresas WHERE idUsuario = @id",
+                              ("@id", SqlDbType.Int, idUsuario))
+            .Select(f => (Entero(f["idContrato"]), Entero(f["idEmpresa"]))).Distinct();
+        foreach (var (idContrato, idEmpresa) in pares)
+            lista.AddRange(Consultar("SELECT * FROM AutoServicio.dbo.ContratosEmpresas WHERE idContrato = @c AND idEmpresa = @e",
+                                     ("@c", SqlDbType.Int, idContrato), ("@e", SqlDbType.Int, idEmpresa)));
+        return lista;
+    }
+
+    /// <summary>
+    /// empresa/leer/v2/{idEmpresa}: una empresa, o todas con 0.
+    /// </summary>
+    public List<Dictionary<string, object>> Empresas(int idEmpresa) =>
+        idEmpresa == 0
+            ? Consultar("SELECT * FROM AutoServicio.dbo.ContratosEmpresas")
+            : Consultar("SELECT * FROM AutoServicio.dbo.ContratosEmpresas WHERE idEmpresa = @id", ("@id", SqlDbType.Int, idEmpresa));
+
+    /// <summary>
+    /// instancia/list1/{idContrato}: {Contrato, Instancia = "DataSource&&&InitialCatalog&&&User&&&Password", Descripcion}.
+    /// Null si el contrato no tiene instancia.
+    /// </summary>
+    public Dictionary<string, object> Instancia(int idContrato)
+    {
+        var filas = Consultar("SELECT idContrato, instancia, descripcion FROM AutoServicio.dbo.ContratosInstancias WHERE idContrato = @id",
+                              ("@id", SqlDbType.Int, idContrato));
+        if (filas.Count == 0) return null;
+        return new Dictionary<string, object>
+        {
+            ["Contrato"] = filas[0]["idContrato"]?.ToString(),
+            ["Instancia"] = filas[0]["instancia"]?.ToString(),
+            ["Descripcion"] = filas[0]["descripcion"]?.ToString()
+        };
+    }
+}
