@@ -239,7 +239,7 @@ Public Class ClsObusAuthentication
 
             Using stringContent = New StringContent(userJson, System.Text.Encoding.UTF8, "application/json")
                 ' Reusar el cliente compartido.
-                Using Response = Await _httpClient.PostAsync("https://auth.example/oauth2/v2/client_credentials/get_token", stringContent).ConfigureAwait(False)
+                Using Response = Await _httpClient.PostAsync(UrlObus & "/oauth2/v2/client_credentials/get_token", stringContent).ConfigureAwait(False)
                     Return Await Response.Content.ReadAsStringAsync().ConfigureAwait(False)
                 End Using
             End Using
