@@ -279,6 +279,8 @@ Partial Public Class FrmMenuPrincipal
     ''' recordados entra directo, salvo que se este cambiando de empresa.
     ''' </summary>
     Private Sub IngresoObus()
+        ' Los clientes Api1 leen su URL base de Settings1; viene de [API1] URL de config.ini.
+        Global.Peldarex.Api1.Settings1.Default.BaseUrlApi1 = UrlApi1
         Dim tokenObus As String = Obus.ObtenerTokenAsync(LoginTxtUser.Text.Trim, LoginTxtPassword.Text).GetAwaiter().GetResult()
         If Not Obus.Login(tokenObus).GetAwaiter().GetResult() Then
             MessageBoxEx.Show("Usuario o Contraseña Incorrecta", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -692,7 +694,7 @@ Partial Public Class FrmMenuPrincipal
         Try
             Using cliente As New HttpClient()
                 cliente.Timeout = TimeSpan.FromSeconds(15)
-                Dim url As String = Global.Peldarex.Api1.Settings1.Default.BaseUrlApi1 & "/peldarex/autoservicio/usuariorecuperacion/" & ruta
+                Dim url As String = UrlApi1 & "/peldarex/autoservicio/usuariorecuperacion/" & ruta
                 Using contenido As New StringContent(JsonConvert.SerializeObject(datos), System.Text.Encoding.UTF8, "application/json")
                     Using respuesta = cliente.PostAsync(url, contenido).GetAwaiter().GetResult()
                         If respuesta.IsSuccessStatusCode Then Return True
