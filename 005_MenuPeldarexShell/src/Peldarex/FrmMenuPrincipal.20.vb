@@ -402,19 +402,19 @@ Partial Public Class FrmMenuPrincipal
             MessageBoxEx.Show("Usuario sin Empresa Asignadas, comunicar con Administrador", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
-        RemoveHandler contratoEmpresaCmbEmpresas.SelectionChangeCommitted, AddressOf contratoEmpresaCmbEmpresas_SelectionChangeCommitted
+        RemoveHandler contratoEmpresaCmbEmpresas.SelectedIndexChanged, AddressOf contratoEmpresaCmbEmpresas_SelectedIndexChanged
         contratoEmpresaCmbEmpresas.DataSource = Nothing
         contratoEmpresaCmbEmpresas.DisplayMember = "Text"
         contratoEmpresaCmbEmpresas.ValueMember = "Value"
         contratoEmpresaCmbEmpresas.DataSource = empresas
         contratoEmpresaCmbEmpresas.SelectedIndex = -1
-        AddHandler contratoEmpresaCmbEmpresas.SelectionChangeCommitted, AddressOf contratoEmpresaCmbEmpresas_SelectionChangeCommitted
+        AddHandler contratoEmpresaCmbEmpresas.SelectedIndexChanged, AddressOf contratoEmpresaCmbEmpresas_SelectedIndexChanged
         contratoEmpresaCmbEmpresas.Visible = True
         contratoEmpresaCmbEmpresas.Focus()
         contratoEmpresaCmbEmpresas.DroppedDown = True
     End Sub
 
-    Private Sub contratoEmpresaCmbEmpresas_SelectionChangeCommitted(sender As Object, e As EventArgs)
+    Private Sub contratoEmpresaCmbEmpresas_SelectedIndexChanged(sender As Object, e As EventArgs)
         Dim empresa As ItemEmpresa = TryCast(contratoEmpresaCmbEmpresas.SelectedItem, ItemEmpresa)
         If IsNothing(empresa) Then Exit Sub
         txtContratoEmpresaBuscar.Text = empresa.Text

@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports DevComponents.DotNetBar
 Imports DevComponents.DotNetBar.Controls
 Imports Peldarex
+Imports TestSupport
 
 ''' <summary>
 ''' La entrada al menú: página de conexión, ingreso tradicional y Obus, contrato y empresa, módulos.
@@ -66,6 +67,110 @@ Public Class IngresoTests
             Assert.Same(f.PageLogin, f.PageSlider1.SelectedPage)
         Finally
             f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Contrato propio en AutoServicio con una empresa, el módulo Ventas (1) contratado y activo para un
+    ''' usuario Obus (empleado), la instancia del contrato en el sustituto y la base PELDAREX_rut.
+    ''' </summary>
+    Private Shared Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer) As String
+        Dim login As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        idContrato = NuevoRut()
+        rutEmpresa = NuevoRut()
+        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, 7700, 1, @p1)", idContrato, If(bloqueado, 1, 0))
+        Dim idEmpresa As Integer = Valor("AutoServicio", "INSERT INTO ContratosEmpresas (idContrato, numeroLegal, dv, razonSocial, activo) VALUES (@p0, @p1, @p2, @p3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
+                                         idContrato, rutEmpresa.ToString, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, 1)", idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosInstancias (idContrato, instancia, descripcion) VALUES (@p0, @p1, 'prueba')", idContrato, Sql.Servidor & "&&&PELDAREX&&&sa&&&prueba")
+        Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'Clave-123', 3); SELECT CAST(SCOPE_IDENTITY() AS int)", login)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
+        Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
+        MdlVariables.StrConAdmin = Sql.CadenaConexion("AutoServicio")
+        MdlVariables.UrlObus = ServidorWebPrueba.Compartido.Url
+        MdlVariables.UrlApi1 = ServidorWebPrueba.Compartido.Url
+        Return login
+    End Function
+
+    ''' <summary>
+    ''' Ingreso Obus hasta la página de contrato y empresa; elige la empresa del contrato y pulsa Ingresar.
+    ''' </summary>
+    Private Shared Function IngresarObus(f As FrmMenuPrincipal, login As String) As List(Of String)
+        Dim textos = Ingresar(f, login, "Clave-123")
+        Assert.Empty(textos)
+        Assert.Same(f.PageSliderContratoEmpresa, f.PageSlider1.SelectedPage)
+        textos.AddRange(Mensajes(Sub() f.txtContratoEmpresaBuscar.Controls.OfType(Of Button).First().PerformClick()))
+        f.contratoEmpresaCmbEmpresas.DroppedDown = False
+        f.contratoEmpresaCmbEmpresas.SelectedIndex = 0
+        textos.AddRange(Mensajes(Sub() f.contratoEmpresaBtnIngresar.PerformClick()))
+        Return textos
+    End Function
+
+    <Fact>
+    Public Sub Obus_ContratoYEmpresa_AbreModulosYRegistraLaSesion()
+        PrepararConfig(1)
+        Dim idContrato, rutEmpresa As Integer
+        Dim login = CrearContratoObus(False, idContrato, rutEmpresa)
+        Dim f = NuevoMenu()
+        Try
+            Dim textos = IngresarObus(f, login)
+
+            Assert.Empty(textos)
+            Assert.Same(f.PageModulos, f.PageSlider1.SelectedPage)
+            Assert.Equal(1, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM ObusToken WHERE usuario = @p0 AND contrato = @p1", login, idContrato)))
+            Assert.Equal(idContrato.ToString, New DorriRex.ConfigIni(dirini).LeeIni("LOGIN", "ContratoRecordado", ""))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Obus_ContratoBloqueado_SeRechaza()
+        PrepararConfig(1)
+        Dim idContrato, rutEmpresa As Integer
+        Dim login = CrearContratoObus(True, idContrato, rutEmpresa)
+        Dim f = NuevoMenu()
+        Try
+            Dim textos = IngresarObus(f, login)
+
+            Assert.Contains(textos, Function(t) t.Contains("Contrato bloqueado"))
+            Assert.Same(f.PageSliderContratoEmpresa, f.PageSlider1.SelectedPage)
+            Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM ObusToken WHERE usuario = @p0", login)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Obus_MosaicoVentas_ElModuloRecibeLosArgumentos()
+        PrepararConfig(1)
+        Dim idContrato, rutEmpresa As Integer
+        Dim login = CrearContratoObus(False, idContrato, rutEmpresa)
+        ' El módulo instalado: el sustituto con el nombre de Ventas, en la caché de sistemas instalados.
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "modulos-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Modulo.exe"), IO.Path.Combine(carpeta, "Ventas y Distribucion.exe"))
+        Dim anotados As String = IO.Path.Combine(carpeta, "args.txt")
+        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", anotados)
+        MdlCacheSistemas.GuardarCache(New MdlCacheSistemas.CacheEntry With {.Ventas = carpeta & IO.Path.DirectorySeparatorChar})
+        Dim f = NuevoMenu()
+        Try
+            Assert.Empty(IngresarObus(f, login))
+
+            Dim textos = Mensajes(Sub() ClicItem(f.MetroTileItemVentas))
+
+            Assert.Empty(textos)
+            For i As Integer = 1 To 100
+                If IO.File.Exists(anotados) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Dim linea As String = IO.File.ReadAllText(anotados).Trim
+            Assert.Equal("Ventas y Distribucion.exe" & vbTab & "ven" & login & "&&&" & Sql.Servidor & "&&&sa&&&" & DorriRexCSharp.CifraSol.EncryptText("prueba"), linea)
+        Finally
+            f.Dispose()
+            MdlCacheSistemas.InvalidarCache()
+            Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", Nothing)
         End Try
     End Sub
 
