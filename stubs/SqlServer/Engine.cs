@@ -49,6 +49,7 @@ sealed partial class Engine
     readonly Dictionary<string, TSqlScript> cache = new();
     public readonly object Lock = new();
     int nextSpid = 51;
+    static readonly bool Debug = Environment.GetEnvironmentVariable("SQLSTANDIN_DEBUG") == "1";
     static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
 
     public Engine(string dataDir)
@@ -211,7 +212,7 @@ sealed partial class Engine
         var m = e.Message;
         int i = m.IndexOf("no such table: ", StringComparison.Ordinal);
         TsqlError r;
-        if (i >= 0) r = new TsqlError(208, $"Invalid object name '{m.Substring(i + 15).TrimEnd('.', '\'')}'.");
+        if (i >= 0) { var n = m.Substring(i + 15).TrimEnd('.', '\''); r = new TsqlError(208, $"Invalid object name '{n.Substring(n.IndexOf('.') + 1)}'."); }
         else if (m.Contains("no such column")) r = new TsqlError(207, "Invalid column name '" + m.Substring(m.LastIndexOf(':') + 1).Trim().TrimEnd('.', '\'') + "'.");
         else if (m.Contains("UNIQUE constraint failed")) r = new TsqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key. " + m, 14);
         else if (m.Contains("NOT NULL constraint failed")) r = new TsqlError(515, "Cannot insert the value NULL into column. " + m);
@@ -227,6 +228,7 @@ sealed partial class Engine
     {
         var c = Db.CreateCommand();
         c.CommandText = sql;
+        if (Debug) Console.WriteLine("SQL: " + sql);
         foreach (var v in t.Vars)
         {
             object val;

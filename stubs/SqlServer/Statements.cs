@@ -46,7 +46,10 @@ sealed partial class Engine
             names = spec.SelectElements.Cast<SelectScalarExpression>().Select(e =>
                 e.ColumnName?.Value ?? (e.Expression is ColumnReferenceExpression cr && cr.MultiPartIdentifier != null
                     ? cr.MultiPartIdentifier.Identifiers.Last().Value : "")).ToList();
-        var (cols, rows) = Read(r, names);
+        List<string> hints = null;
+        if (spec != null && spec.SelectElements.All(e => e is SelectScalarExpression))
+            hints = spec.SelectElements.Cast<SelectScalarExpression>().Select(e => TypeHint(e.Expression, sc)).ToList();
+        var (cols, rows) = Read(r, names, hints);
         Sink.Result(cols, rows);
         Done(sc, CmdSelect, rows.Count);
     }
@@ -240,12 +243,37 @@ sealed partial class Engine
     }
 
     // ---- results ---------------------------------------------------------------------------------------------------
-    static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names)
+    // Declared type of an expression whose SQLite result has none (GETDATE(), CONVERT, variables).
+    static string TypeHint(ScalarExpression e, Scope sc)
+    {
+        switch (e)
+        {
+            case ParenthesisExpression p: return TypeHint(p.Expression, sc);
+            case ConvertCall c: return Translator.TypeText(c.DataType);
+            case CastCall c: return Translator.TypeText(c.DataType);
+            case TryConvertCall c: return Translator.TypeText(c.DataType);
+            case VariableReference v: return sc.Types.TryGetValue(Translator.VarName(v.Name), out var t) ? t : null;
+            case ParameterlessCall p when p.ParameterlessCallType == ParameterlessCallType.CurrentTimestamp: return "datetime";
+            case FunctionCall f:
+                var n = f.FunctionName.Value.ToUpperInvariant();
+                if (n is "GETDATE" or "GETUTCDATE" or "SYSDATETIME" or "DATEADD" or "EOMONTH") return "datetime";
+                if (n is "COUNT" or "LEN" or "CHARINDEX" or "DATEDIFF" or "DATEPART" or "YEAR" or "MONTH" or "DAY") return "int";
+                if (n is "ISNULL" or "COALESCE" && f.Parameters.Count > 0) return TypeHint(f.Parameters[0], sc);
+                return null;
+        }
+        return null;
+    }
+
+    static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names, List<string> hints = null)
     {
         int n = r.FieldCount;
         var rows = new List<object[]>();
         var decl = new string[n];
-        for (int i = 0; i < n; i++) { try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { } }
+        for (int i = 0; i < n; i++)
+        {
+            try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { }
+            if (hints != null && hints.Count == n && hints[i] != null && (decl[i] == null || decl[i] is "INTEGER" or "TEXT" or "REAL" or "BLOB")) decl[i] = hints[i];
+        }
         while (r.Read())
         {
             var row = new object[n];

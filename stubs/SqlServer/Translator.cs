@@ -40,7 +40,7 @@ sealed class Translator
         NamedTableReference or ColumnReferenceExpression or FunctionCall or ConvertCall or CastCall or TryConvertCall
             or TryCastCall or TopRowFilter or GlobalVariableExpression or VariableReference or StringLiteral
             or BinaryLiteral or ParameterlessCall or LeftFunctionCall or RightFunctionCall or IIfCall
-            or SelectSetVariable or BooleanComparisonExpression => true,
+            or SelectSetVariable or BooleanComparisonExpression or ExistsPredicate => true,
         QuerySpecification q => q.TopRowFilter != null,
         BinaryExpression b => b.BinaryExpressionType == BinaryExpressionType.Add,
         SelectScalarExpression s => s.ColumnName != null,
@@ -79,6 +79,7 @@ sealed class Translator
         {
             case TSqlTokenType.WhiteSpace: case TSqlTokenType.SingleLineComment: case TSqlTokenType.MultilineComment:
             case TSqlTokenType.EndOfFile: case TSqlTokenType.Semicolon: return "";
+            case TSqlTokenType.Exists: return ""; // written by the ExistsPredicate handler
             case TSqlTokenType.QuotedIdentifier: return Br(Unquote(t.Text));
             case TSqlTokenType.Identifier: return Br(t.Text);
             case TSqlTokenType.UnicodeStringLiteral: return t.Text.Substring(1);
@@ -158,6 +159,7 @@ sealed class Translator
                 if (sv.AssignmentKind == AssignmentKind.AddEquals)
                     return "tsql_add(" + E(sv.Variable) + "," + E(sv.Expression) + ")";
                 return E(sv.Expression);
+            case ExistsPredicate ep: return "EXISTS (" + E(ep.Subquery.QueryExpression) + ")";
             case IIfCall i: return "iif(" + E(i.Predicate) + "," + E(i.ThenExpression) + "," + E(i.ElseExpression) + ")";
             case LeftFunctionCall l: return "substr(" + E(l.Parameters[0]) + ",1," + E(l.Parameters[1]) + ")";
             case RightFunctionCall r: return "tsql_right(" + E(r.Parameters[0]) + "," + E(r.Parameters[1]) + ")";
