@@ -242,12 +242,6 @@ AS
     ORDER BY c.numcaso DESC
 GO
 
--- Contactos de un cliente en uso en documentos (ventas, cotizaciones, inventario): aquí sin documentos
-CREATE PROCEDURE sp_solContacto_uso @rutcte int, @codsuc int, @codcon int
-AS
-    SELECT 0 AS TOTVEN, 0 AS TOTCOT, 0 AS TOTINV
-GO
-
 -- Datos de la empresa y del caso para la plantilla impresa de un caso
 CREATE PROCEDURE sp_postventaPlantilla_Empresa @rut int
 AS
