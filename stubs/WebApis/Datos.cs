@@ -16,9 +16,13 @@ public sealed class Datos
     };
 
     private readonly string _conexion;
+    private readonly string _servidor, _usuario, _clave;
 
     public Datos(string servidor, string usuario, string clave)
     {
+        _servidor = servidor;
+        _usuario = usuario;
+        _clave = clave;
         _conexion = $"Data Source={servidor};Initial Catalog=AutoServicio;User ID={usuario};Password={clave};Encrypt=false;Connect Timeout=10";
     }
 
@@ -46,15 +50,23 @@ public sealed class Datos
 
     private static int Entero(object v) => v == null ? 0 : Convert.ToInt32(v);
 
+    // La primera de las columnas nombradas que traiga la fila (los scripts del producto nombran algunas de dos maneras).
+    private static object Columna(Dictionary<string, object> fila, params string[] nombres)
+    {
+        foreach (var n in nombres)
+            if (fila.TryGetValue(n, out var v)) return v;
+        return null;
+    }
+
     /// <summary>
-    /// El usuario por su login, con su tipo (SUPER, ADM, EMP, COM) según UsuariosTipo. Null si no existe.
+    /// El usuario por su login, con la sigla de su tipo (SUPER, ADM, EMP, COM) según SistemaUsuarioTipo. Null si no existe.
     /// </summary>
     public UsuarioAut UsuarioAutenticacion(string login)
     {
         var filas = Consultar(
             "SELECT ua.idUsuario, ua.loginUsuario, ua.claveUsuario, t.contracturaTipoUsuario " +
             "FROM AutoServicio.dbo.UsuariosAutenticacion ua " +
-            "LEFT JOIN AutoServicio.dbo.UsuariosTipo t ON t.idTipoUsuario = ua.idTipoUsuario " +
+            "LEFT JOIN AutoServicio.dbo.SistemaUsuarioTipo t ON t.idTipoUsuario = ua.idTipoUsuario " +
             "WHERE ua.loginUsuario = @login",
             ("@login", SqlDbType.VarChar, login));
         if (filas.Count == 0) return null;
@@ -74,20 +86,17 @@ public sealed class Datos
     }
 
     /// <summary>
-    /// Claim "contratos": los contratos del usuario con su rol (sigla del tipo idRol) y si está activo en él.
+    /// Claim "contratos": los contratos del usuario, si está activo en cada uno y su rol: idRol 2 es administrador ("ADM"),
+    /// cualquier otro valor usuario ("EMP"), la misma regla del shell (UsuariosService).
     /// </summary>
     public List<object> ContratosDelToken(int idUsuario) =>
-        Consultar(
-            "SELECT uc.idContrato, uc.activoContrato, t.contracturaTipoUsuario " +
-            "FROM AutoServicio.dbo.UsuariosContratos uc " +
-            "LEFT JOIN AutoServicio.dbo.UsuariosTipo t ON t.idTipoUsuario = uc.idRol " +
-            "WHERE uc.idUsuario = @id",
-            ("@id", SqlDbType.Int, idUsuario))
+        Consultar("SELECT idContrato, activoContrato, idRol FROM AutoServicio.dbo.UsuariosContratos WHERE idUsuario = @id",
+                  ("@id", SqlDbType.Int, idUsuario))
         .Select(f => (object)new Dictionary<string, object>
         {
             ["idContrato"] = Entero(f["idContrato"]),
             ["activo"] = Entero(f["activoContrato"]) == 1,
-            ["rol"] = f["contracturaTipoUsuario"]?.ToString()?.Trim() ?? ""
+            ["rol"] = Entero(f["idRol"]) == 2 ? "ADM" : "EMP"
         }).ToList();
 
     /// <summary>
@@ -95,17 +104,14 @@ public sealed class Datos
     /// "idModulo|sigla|idPerfil".
     /// </summary>
     public List<object> EmpresasDelToken(int idUsuario) =>
-        Consultar(
-            "SELECT idContrato, idEmpresa, numeroLegal, representanteLegal, idModulo, idPerfil, activoModulo " +
-            "FROM AutoServicio.dbo.UsuariosEmpresas WHERE idUsuario = @id",
-            ("@id", SqlDbType.Int, idUsuario))
+        Consultar("SELECT * FROM AutoServicio.dbo.UsuariosEmpresas WHERE idUsuario = @id", ("@id", SqlDbType.Int, idUsuario))
         .GroupBy(f => (Entero(f["idContrato"]), Entero(f["idEmpresa"])))
         .Select(g => (object)new Dictionary<string, object>
         {
             ["idContrato"] = g.Key.Item1,
             ["idEmpresa"] = g.Key.Item2,
-            ["numLegal"] = g.First()["numeroLegal"]?.ToString()?.Trim() ?? "",
-            ["repLegal"] = g.Any(f => Entero(f["representanteLegal"]) == 1),
+            ["numLegal"] = Columna(g.First(), "numeroLegalEmpresa", "numeroLegal")?.ToString()?.Trim() ?? "",
+            ["repLegal"] = g.Any(f => Entero(Columna(f, "representanteLegalEmpresa", "representanteLegal")) == 1),
             ["modulos"] = g.Where(f => Entero(f["activoModulo"]) == 1).Select(f =>
             {
                 var codigo = Entero(f["idModulo"]);
@@ -164,18 +170,21 @@ public sealed class Datos
 
     /// <summary>
     /// instancia/list1/{idContrato}: {Contrato, Instancia = "DataSource&&&InitialCatalog&&&User&&&Password", Descripcion}.
-    /// Null si el contrato no tiene instancia.
+    /// La instancia de un contrato es el servidor que guarda sus datos: si el contrato está en AutoServicio y sus empresas
+    /// en PELDAREX de este mismo servidor SQL, la respuesta es este servidor, catálogo PELDAREX, con el usuario y la clave
+    /// de este stand-in. Null si no.
     /// </summary>
     public Dictionary<string, object> Instancia(int idContrato)
     {
-        var filas = Consultar("SELECT idContrato, instancia, descripcion FROM AutoServicio.dbo.ContratosInstancias WHERE idContrato = @id",
-                              ("@id", SqlDbType.Int, idContrato));
-        if (filas.Count == 0) return null;
+        var contratos = Contratos(idContrato);
+        if (idContrato == 0 || contratos.Count == 0) return null;
+        if (Consultar("SELECT TOP 1 rut FROM PELDAREX.dbo.Empresas WHERE id_contrato = @id", ("@id", SqlDbType.Int, idContrato)).Count == 0)
+            return null;
         return new Dictionary<string, object>
         {
-            ["Contrato"] = filas[0]["idContrato"]?.ToString(),
-            ["Instancia"] = filas[0]["instancia"]?.ToString(),
-            ["Descripcion"] = filas[0]["descripcion"]?.ToString()
+            ["Contrato"] = idContrato.ToString(),
+            ["Instancia"] = $"{_servidor}&&&PELDAREX&&&{_usuario}&&&{_clave}",
+            ["Descripcion"] = Columna(contratos[0], "rutCliente")?.ToString() ?? idContrato.ToString()
         };
     }
 }
