@@ -72,7 +72,7 @@ Public Class IngresoTests
 
     ''' <summary>
     ''' Contrato propio en AutoServicio con una empresa, el módulo Ventas (1) contratado y activo para un
-    ''' usuario Obus (empleado), la instancia del contrato en el sustituto y la base PELDAREX_rut.
+    ''' usuario Obus (empleado), la empresa en PELDAREX y su base PELDAREX_rut.
     ''' </summary>
     Private Shared Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer) As String
         Dim login As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
@@ -82,7 +82,8 @@ Public Class IngresoTests
         Dim idEmpresa As Integer = Valor("AutoServicio", "INSERT INTO ContratosEmpresas (idContrato, numeroLegal, dv, razonSocial, activo) VALUES (@p0, @p1, @p2, @p3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
                                          idContrato, rutEmpresa.ToString, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa)
         Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, 1)", idContrato)
-        Ejecutar("AutoServicio", "INSERT INTO ContratosInstancias (idContrato, instancia, descripcion) VALUES (@p0, @p1, 'prueba')", idContrato, Sql.Servidor & "&&&PELDAREX&&&sa&&&prueba")
+        ' La Api1 entrega como instancia del contrato el servidor cuyo PELDAREX guarda sus empresas.
+        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, 7700, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa, idContrato)
         Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'Clave-123', 3); SELECT CAST(SCOPE_IDENTITY() AS int)", login)
         Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
         Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
