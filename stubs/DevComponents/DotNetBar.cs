@@ -104,6 +104,13 @@ namespace DevComponents.DotNetBar
             }
         }
 
+        /// <summary>Pulsa el botón aunque su página no esté a la vista (Button.PerformClick lo ignora entonces);
+        /// el menú pulsa así el ingreso desde "Cambiar Empresa".</summary>
+        public new void PerformClick()
+        {
+            if (Enabled) OnClick(EventArgs.Empty);
+        }
+
         protected override void Dispose(bool disposing)
         {
             if (disposing && _ayuda != null) _ayuda.Dispose();

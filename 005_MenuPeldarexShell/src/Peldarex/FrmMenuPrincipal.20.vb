@@ -257,6 +257,10 @@ Partial Public Class FrmMenuPrincipal
             If empresaRecordada <> 0 Then
                 cmbEmpresas.SelectedValue = empresaRecordada
             End If
+            ' Sin la empresa recordada en la lista queda la primera.
+            If IsNothing(cmbEmpresas.SelectedItem) AndAlso cmbEmpresas.Items.Count > 0 Then
+                cmbEmpresas.SelectedIndex = 0
+            End If
             If Not IsNothing(cmbEmpresas.SelectedItem) Then
                 txtEmpresaUsuario.Text = cmbEmpresas.Text
                 nomEmpresaBuscar = cmbEmpresas.Text
