@@ -26,6 +26,7 @@ public Dictionary<string, string> dicDirectoriosFTP = new Dictionary<string, str
         {
             InitializeComponent();
 
+            InicializarDiccionarios();
             CargarDiccionarios_GUID_Ver(); // Estos son indispensabels
 
 
@@ -249,8 +250,7 @@ public Dictionary<string, string> dicDirectoriosFTP = new Dictionary<string, str
         {
             dicAplicacionesGuid.Clear();
             dicAplicacionesVer.Clear();
-            Type installer_type = Type.GetTypeFromProgID("WindowsInstaller.Installer");
-            WindowsInstaller.Installer installer = (WindowsInstaller.Installer)Activator.CreateInstance(installer_type);
+            WindowsInstaller.Installer installer = new WindowsInstaller.Installer();
 
             WindowsInstaller.StringList productCodeList = installer.Products;
 

@@ -63,7 +63,7 @@ namespace IxmeRex
             }
             catch(Exception)
             {
-                valor = "N /Inst.";
+                valor = "N/Inst.";
             }
             return valor;
         }
@@ -75,8 +75,7 @@ namespace IxmeRex
         /// <param name="mostrarMensajeValidacion"></param>
         public static void Desintalar(string GUID, bool mostrarMensajeValidacion = true)
         {
-            Type installer_type = Type.GetTypeFromProgID("WindowsInstaller.Installer");
-            WindowsInstaller.Installer installer = (WindowsInstaller.Installer)Activator.CreateInstance(installer_type);
+            WindowsInstaller.Installer installer = new WindowsInstaller.Installer();
 
             WindowsInstaller.StringList productCodeList = installer.Products;
             bool existeProducto = false;
@@ -114,7 +113,7 @@ namespace IxmeRex
         /// <param name="Diccionario"></param>
         /// <param name="resPorDefecto"></param>
         /// <returns></returns>
-        public static string LeerClaveDiccionario(string Key, ref Dictionary<string, string> Diccionario, string resPorDefecto)
+        public static string LeerClaveDiccionario(string Key, ref Dictionary<string, string> Diccionario, string resPorDefecto = "")
         {
             string res = resPorDefecto;
             try

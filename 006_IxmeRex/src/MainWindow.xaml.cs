@@ -7,7 +7,6 @@ using System.Windows.Controls;
 using System.Windows.Documents;
 using System.Windows.Input;
 using System.Windows.Media;
-using CifraSol;
 using System.Data;
 using System.Windows.Threading;
 using WindowsInstaller;
@@ -59,6 +58,7 @@ namespace IxmeRex
                 ActualizarModulo actualizar = new ActualizarModulo();
                 actualizar.ShowDialog();
                 this.Close();
+                return;
             }
             InitializeComponent();
 
@@ -410,8 +410,7 @@ namespace IxmeRex
         {
             dicAplicacionesGuid.Clear();
             dicAplicacionesVer.Clear();
-            Type classtype = Type.GetTypeFromProgID("WindowsInstaller.Installer");
-            var inst = Activator.CreateInstance(classtype) as Installer;
+            var inst = new Installer();
             var products = inst.Products;
 
             foreach (string product in products)
