@@ -99,7 +99,7 @@ namespace IxmeRex
 
         private void ContentBoton()
         {
-            if (this.LblInstaladoCon.Content == "N/Inst.")
+            if ((string)this.LblInstaladoCon.Content == "N/Inst.")
             {
                 this.BtnActContabilidad.Content = "Instalar";
             }
@@ -108,7 +108,7 @@ namespace IxmeRex
                 this.BtnActContabilidad.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoFin.Content == "N/Inst.")
+            if ((string)this.LblInstaladoFin.Content == "N/Inst.")
             {
                 this.BtnActFinanzas.Content = "Instalar";
             }
@@ -117,7 +117,7 @@ namespace IxmeRex
                 this.BtnActFinanzas.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoRem.Content == "N/Inst.")
+            if ((string)this.LblInstaladoRem.Content == "N/Inst.")
             {
                 this.BtnActRrhh.Content = "Instalar";
             }
@@ -126,7 +126,7 @@ namespace IxmeRex
                 this.BtnActRrhh.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoVen.Content == "N/Inst.")
+            if ((string)this.LblInstaladoVen.Content == "N/Inst.")
             {
                 this.BtnActVentas.Content = "Instalar";
             }
@@ -135,7 +135,7 @@ namespace IxmeRex
                 this.BtnActVentas.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoPro.Content == "N/Inst.")
+            if ((string)this.LblInstaladoPro.Content == "N/Inst.")
             {
                 this.BtnActPro.Content = "Instalar";
             }
@@ -143,7 +143,7 @@ namespace IxmeRex
             {
                 this.BtnActPro.Content = "Actualizar";
             }
-            if (this.LblInstaladoInv.Content == "N/Inst.")
+            if ((string)this.LblInstaladoInv.Content == "N/Inst.")
             {
                 this.BtnActInv.Content = "Instalar";
             }
@@ -152,7 +152,7 @@ namespace IxmeRex
                 this.BtnActInv.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoPostV.Content == "N/Inst.")
+            if ((string)this.LblInstaladoPostV.Content == "N/Inst.")
             {
                 this.BtnActPostV.Content = "Instalar";
             }
@@ -160,7 +160,7 @@ namespace IxmeRex
             {
                 this.BtnActPostV.Content = "Actualizar";
             }
-            if (this.LblInstaladoSer.Content == "N/Inst.")
+            if ((string)this.LblInstaladoSer.Content == "N/Inst.")
             {
                 this.BtnActSer.Content = "Instalar";
             }
@@ -168,7 +168,7 @@ namespace IxmeRex
             {
                 this.BtnActSer.Content = "Actualizar";
             }
-            if (this.LblInstaladoApb.Content == "N/Inst.")
+            if ((string)this.LblInstaladoApb.Content == "N/Inst.")
             {
                 this.BtnActApb.Content = "Instalar";
             }
@@ -851,7 +851,7 @@ namespace IxmeRex
 
         private void BtnActContabilidad_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActContabilidad.Content == "Actualizar")
+            if ((string)this.BtnActContabilidad.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("CON", ref dicAplicacionesGuid), true);
             }
@@ -877,7 +877,7 @@ namespace IxmeRex
 
         private void BtnActFinanzas_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActFinanzas.Content == "Actualizar")
+            if ((string)this.BtnActFinanzas.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("FIN", ref dicAplicacionesGuid), true);
             }
@@ -911,7 +911,7 @@ namespace IxmeRex
 
         private void BtnActRrhh_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActRrhh.Content == "Actualizar")
+            if ((string)this.BtnActRrhh.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("REM", ref dicAplicacionesGuid), true);
             }
@@ -936,7 +936,7 @@ namespace IxmeRex
 
         private void BtnActVentas_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActVentas.Content == "Actualizar")
+            if ((string)this.BtnActVentas.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("VEN", ref dicAplicacionesGuid), true);
             }
@@ -960,7 +960,7 @@ namespace IxmeRex
 
         private void BtnActInv_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActInv.Content == "Actualizar")
+            if ((string)this.BtnActInv.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("INV", ref dicAplicacionesGuid), true);
             }
@@ -983,7 +983,7 @@ namespace IxmeRex
 
         private void BtnActPro_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActPro.Content == "Actualizar")
+            if ((string)this.BtnActPro.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("PRO", ref dicAplicacionesGuid), true);
             }
@@ -1006,7 +1006,7 @@ namespace IxmeRex
 
         private void BtnActPostV_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActPostV.Content == "Actualizar")
+            if ((string)this.BtnActPostV.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("PVE", ref dicAplicacionesGuid), true);
             }
@@ -1029,7 +1029,7 @@ namespace IxmeRex
 
         private void BtnActSer_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActSer.Content == "Actualizar")
+            if ((string)this.BtnActSer.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("SER", ref dicAplicacionesGuid), true);
             }
@@ -1052,7 +1052,7 @@ namespace IxmeRex
 
         private void BtnActApb_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActApb.Content == "Actualizar")
+            if ((string)this.BtnActApb.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("APB", ref dicAplicacionesGuid), true);
             }
