@@ -762,6 +762,7 @@ namespace IxmeRex
 
                 
                     ClsInstalador miInstalador = new ClsInstalador(instalador);
+                    miInstalador.IniciarInstalacion();
                 
             }
         }
