@@ -21,7 +21,7 @@ public Dictionary<string, string> dicDirectorios = new Dictionary<string, string
 public Dictionary<string, string> dicDirectoriosFTP = new Dictionary<string, string>();        // MODULO, ACCESO FTP DE INSTALADOR
         #endregion Diccionarios Globales
 
-        string[] argumento = Microsoft.VisualBasic.Strings.Split(Microsoft.VisualBasic.Interaction.Command(), "&&&", -1, Microsoft.VisualBasic.CompareMethod.Binary);
+        string[] argumento = ClsMetodos.LeerArgumentos(Microsoft.VisualBasic.Interaction.Command());
         public ActualizarModulo()
         {
             InitializeComponent();

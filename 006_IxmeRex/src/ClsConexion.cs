@@ -17,6 +17,17 @@ namespace IxmeRex
         public string login_id;
         public string tabla_temp;
 
+        /// <summary>
+        /// Toma los datos de conexion del argumento de 4 campos: rut, servidor, usuario y clave encriptada
+        /// </summary>
+        public void CargarArgumentos(string[] argumentos)
+        {
+            rutempresa = argumentos[0];
+            mi_Servidor = argumentos[1];
+            usuario = argumentos[2];
+            pass = objoctEncDec.DecryptText(argumentos[3]);
+        }
+
         public bool leer_tablatemp()
         {            
             try

@@ -25,7 +25,7 @@ namespace IxmeRex
 
         bool update_ok = false;
 
-        string[] argu = Microsoft.VisualBasic.Strings.Split(Microsoft.VisualBasic.Interaction.Command(), "&&&", -1, Microsoft.VisualBasic.CompareMethod.Binary);
+        string[] argu = ClsMetodos.LeerArgumentos(Microsoft.VisualBasic.Interaction.Command());
         public ClsInstalador(string urlFTP)
         {
             this.urlFTP = urlFTP;

@@ -35,7 +35,7 @@ namespace IxmeRex
         public static void Comparar(ref System.Windows.Controls.Label miLabel1, ref System.Windows.Controls.Label miLabel2, ref Image image, System.Windows.Controls.Label miLabel3 = null)
         {
             //valida si el miLabel2 es null
-            if (miLabel2.Content != null && (miLabel1.Content.ToString() != miLabel2.Content.ToString() & miLabel2.Content.ToString() != ""))
+            if (VersionesDistintas(miLabel1.Content, miLabel2.Content))
             {
                 image.Visibility = System.Windows.Visibility.Visible;
             }
@@ -44,6 +44,28 @@ namespace IxmeRex
                 image.Visibility = System.Windows.Visibility.Hidden;
             }
 
+        }
+
+
+        /// <summary>
+        /// Compara dos versiones: true si la segunda existe, no esta vacia y es distinta de la primera
+        /// </summary>
+        /// <param name="version1"></param>
+        /// <param name="version2"></param>
+        /// <returns></returns>
+        public static bool VersionesDistintas(object version1, object version2)
+        {
+            return version2 != null && (version1.ToString() != version2.ToString() & version2.ToString() != "");
+        }
+
+        /// <summary>
+        /// Separa el argumento de la linea de comandos en sus campos, que vienen unidos por "&amp;&amp;&amp;"
+        /// </summary>
+        /// <param name="comando"></param>
+        /// <returns></returns>
+        public static string[] LeerArgumentos(string comando)
+        {
+            return Microsoft.VisualBasic.Strings.Split(comando, "&&&", -1, Microsoft.VisualBasic.CompareMethod.Binary);
         }
 
 

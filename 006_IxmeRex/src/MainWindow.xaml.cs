@@ -50,7 +50,7 @@ namespace IxmeRex
         Grid gridArrastre = new Grid();
         DispatcherTimer dispatcherTimer = new DispatcherTimer();
 
-        public string[] argumentos = Microsoft.VisualBasic.Strings.Split(Microsoft.VisualBasic.Interaction.Command(), "&&&", -1, Microsoft.VisualBasic.CompareMethod.Binary);
+        public string[] argumentos = ClsMetodos.LeerArgumentos(Microsoft.VisualBasic.Interaction.Command());
         public MainWindow()
         {
             if (argumentos.Length != 4)
@@ -64,10 +64,7 @@ namespace IxmeRex
 
             if (argumentos.Length == 4)
             {
-                miBD.rutempresa = argumentos[0];
-                miBD.mi_Servidor = argumentos[1];
-                miBD.usuario = argumentos[2];
-                miBD.pass = objoctEncDec.DecryptText(argumentos[3]);
+                miBD.CargarArgumentos(argumentos);
             }
 
             this.LblEmpresa.Content = miBD.ObtenerValor($"SELECT empresa FROM PELDAREX.dbo.Empresas WHERE rut = {RutNumerico()}");
