@@ -337,15 +337,15 @@ namespace IxmeRex
 
             #region DICCIONARIO DIRECTORIOS
 
-            dicDirectorios.Add("CON", @"C:\Program Files (x86)\Soltecs\Contabilidad\Contabilidad.exe");
-            dicDirectorios.Add("FIN", @"C:\Program Files (x86)\Soltecs\Finanzas\Finanzas.exe");
-            dicDirectorios.Add("REM", @"C:\Program Files (x86)\Soltecs\Remuneraciones\Recursos Humanos.exe");
-            dicDirectorios.Add("VEN", @"C:\Program Files (x86)\Soltecs\Ventas y Distribución\Ventas y Distribucion.exe");
-            dicDirectorios.Add("INV", @"C:\Program Files (x86)\Soltecs\Abastecimiento e Inventario\Abastecimiento e Inventario.exe");
-            dicDirectorios.Add("PRO", @"C:\Program Files (x86)\Soltecs\Produccion\Produccion.exe");
-            dicDirectorios.Add("PVE", @"C:\Program Files (x86)\Soltecs\PostVenta\Sistema PostVenta.exe");
-            dicDirectorios.Add("SER", @"C:\Program Files (x86)\Soltecs\Servicios\Servicios.exe");
-            dicDirectorios.Add("APB", @"C:\Program Files (x86)\Soltecs\Aprobaciones\Aprobaciones.exe");
+            dicDirectorios.Add("CON", @"C:\Program Files (x86)\Alremex\Contabilidad\Contabilidad.exe");
+            dicDirectorios.Add("FIN", @"C:\Program Files (x86)\Alremex\Finanzas\Finanzas.exe");
+            dicDirectorios.Add("REM", @"C:\Program Files (x86)\Alremex\Remuneraciones\Recursos Humanos.exe");
+            dicDirectorios.Add("VEN", @"C:\Program Files (x86)\Alremex\Ventas y Distribución\Ventas y Distribucion.exe");
+            dicDirectorios.Add("INV", @"C:\Program Files (x86)\Alremex\Abastecimiento e Inventario\Abastecimiento e Inventario.exe");
+            dicDirectorios.Add("PRO", @"C:\Program Files (x86)\Alremex\Produccion\Produccion.exe");
+            dicDirectorios.Add("PVE", @"C:\Program Files (x86)\Alremex\PostVenta\Sistema PostVenta.exe");
+            dicDirectorios.Add("SER", @"C:\Program Files (x86)\Alremex\Servicios\Servicios.exe");
+            dicDirectorios.Add("APB", @"C:\Program Files (x86)\Alremex\Aprobaciones\Aprobaciones.exe");
             #endregion
 
             #region DICCIONARIO DIRECTORIOS FTP
