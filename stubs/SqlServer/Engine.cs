@@ -52,8 +52,11 @@ sealed partial class Engine
     static readonly bool Debug = Environment.GetEnvironmentVariable("SQLSTANDIN_DEBUG") == "1";
     static readonly CultureInfo Inv = CultureInfo.InvariantCulture;
 
+    readonly string dataDir;
+
     public Engine(string dataDir)
     {
+        this.dataDir = dataDir;
         Db = new SqliteConnection("Data Source=" + Path.Combine(dataDir, "data.sqlite"));
         Db.Open();
         Db.CreateCollation("TSQL_CI", (a, b) => string.Compare(a.TrimEnd(' '), b.TrimEnd(' '), StringComparison.OrdinalIgnoreCase));
@@ -384,6 +387,33 @@ sealed partial class Engine
                 }
                 return;
             case CreateTableStatement ct: CreateTable(ct, sc); return;
+            case BackupDatabaseStatement bk:
+                {
+                    var db = NameOf(bk.DatabaseName, sc);
+                    if (!DbExists(db)) throw new TsqlError(911, $"Database '{db}' does not exist. Make sure that the name is entered correctly.");
+                    var file = BackupFile(bk.Devices, sc);
+                    File.Delete(file);
+                    Run($"ATTACH DATABASE {Translator.Q(file)} AS bak");
+                    try
+                    {
+                        Run("CREATE TABLE bak.__procs(db, name, text, crdate); CREATE TABLE bak.__identity(tbl, col)");
+                        CopyDb(Canon(db), "main", "x", "bak");
+                    }
+                    finally { Run("DETACH DATABASE bak"); }
+                    return;
+                }
+            case RestoreStatement rs:
+                {
+                    var db = NameOf(rs.DatabaseName, sc);
+                    if (DbExists(db)) throw new TsqlError(3154, $"The backup set holds a backup of a database other than the existing '{db}' database.");
+                    var file = BackupFile(rs.Devices, sc);
+                    if (!File.Exists(file)) throw new TsqlError(3201, $"Cannot open backup device '{file}'. Operating system error 2.");
+                    Scalar("INSERT INTO __databases(name, crdate) VALUES (@n, tsql_getdate())", ("@n", db));
+                    Run($"ATTACH DATABASE {Translator.Q(file)} AS bak");
+                    try { CopyDb("x", "bak", db, "main"); }
+                    finally { Run("DETACH DATABASE bak"); }
+                    return;
+                }
             case DropTableStatement dt:
                 foreach (var o in dt.Objects)
                 {
@@ -549,6 +579,40 @@ sealed partial class Engine
             var t = p.Trim().Split((char[])null, 2, StringSplitOptions.RemoveEmptyEntries);
             if (t.Length == 2) yield return (Translator.VarName(t[0]), t[1].Replace(" OUTPUT", "", StringComparison.OrdinalIgnoreCase).Replace(" OUT", "", StringComparison.OrdinalIgnoreCase).Trim().ToLowerInvariant());
         }
+    }
+
+    string NameOf(IdentifierOrValueExpression n, Scope sc) =>
+        n.Identifier != null ? n.Identifier.Value : Convert.ToString(EvalValue(n.ValueExpression, sc), Inv);
+
+    // A backup is a SQLite file under DATADIR/backups named after the device.
+    string BackupFile(IList<DeviceInfo> devices, Scope sc)
+    {
+        var dev = devices.Count > 0 && devices[0].PhysicalDevice != null ? Convert.ToString(EvalValue(devices[0].PhysicalDevice, sc), Inv) : "backup";
+        var name = string.Concat(Path.GetFileName(dev.Replace('\\', '/')).Select(ch => char.IsLetterOrDigit(ch) || ch is '_' or '.' or '-' ? ch : '_'));
+        var dir = Path.Combine(dataDir, "backups");
+        Directory.CreateDirectory(dir);
+        return Path.Combine(dir, name + ".sqlite");
+    }
+
+    // Copies the tables (declared columns and rows), procedures and identity columns of one database to another.
+    void CopyDb(string src, string srcSchema, string dst, string dstSchema)
+    {
+        var tables = Names($"SELECT name FROM {srcSchema}.sqlite_master WHERE type='table' AND substr(name,1,{src.Length + 1}) = {Translator.Q(src + ".")} COLLATE NOCASE");
+        foreach (var t in tables)
+        {
+            var rest = t.Substring(src.Length + 1);
+            var ddl = (string)Scalar($"SELECT sql FROM {srcSchema}.sqlite_master WHERE name = @n", ("@n", t));
+            var to = dstSchema + "." + Translator.Br(dst + "." + rest);
+            Run("CREATE TABLE " + to + " " + ddl.Substring(ddl.IndexOf('(')));
+            Run("INSERT INTO " + to + " SELECT * FROM " + srcSchema + "." + Translator.Br(t));
+            var ident = Scalar($"SELECT col FROM {srcSchema}.__identity WHERE tbl = @t", ("@t", t)) as string;
+            if (ident != null)
+            {
+                if (dstSchema == "main") IdentityTrigger(dst + "." + rest, ident);
+                else Scalar($"INSERT INTO {dstSchema}.__identity VALUES (@t, @c)", ("@t", dst + "." + rest), ("@c", ident));
+            }
+        }
+        Run($"INSERT INTO {dstSchema}.__procs SELECT {Translator.Q(dst)}, name, text, crdate FROM {srcSchema}.__procs WHERE db = {Translator.Q(src)}");
     }
 
     void DropDatabase(string db)

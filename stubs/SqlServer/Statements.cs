@@ -450,6 +450,13 @@ sealed partial class Engine
         Db.CreateFunction("tsql_charindex", (string n, string h, long s) => n == null || h == null ? null : (object)(long)(h.IndexOf(n, (int)Math.Max(0, s - 1), StringComparison.OrdinalIgnoreCase) + 1), true);
         Db.CreateFunction("tsql_right", (string s, long n) => s == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n)), true);
         Db.CreateFunction("tsql_replicate", (string s, long n) => s == null ? null : string.Concat(Enumerable.Repeat(s, (int)Math.Max(0, n))), true);
+        Db.CreateFunction("tsql_serverproperty", (string p) => p?.ToLowerInvariant() switch
+        {
+            "instancedefaultdatapath" or "instancedefaultlogpath" => dataDir.TrimEnd('/') + "/",
+            "productversion" => "15.0.2000.5", "productlevel" => "RTM", "edition" => "Developer Edition (64-bit)",
+            "servername" or "machinename" => "localhost", "collation" => "SQL_Latin1_General_CP1_CI_AS", "engineedition" => "3",
+            _ => null
+        }, true);
         Db.CreateFunction("tsql_newid", () => Guid.NewGuid().ToString().ToUpperInvariant(), false);
         Db.CreateFunction("tsql_floor", (double x) => Math.Floor(x), true);
         Db.CreateFunction("tsql_ceiling", (double x) => Math.Ceiling(x), true);

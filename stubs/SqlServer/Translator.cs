@@ -208,6 +208,7 @@ sealed class Translator
             case "HOST_NAME": return Q(sc.Session.Host);
             case "APP_NAME": return Q(sc.Session.App);
             case "SUSER_SNAME": case "SUSER_NAME": case "USER_NAME": return Q(sc.Session.User);
+            case "SERVERPROPERTY": return "tsql_serverproperty(" + A(0) + ")";
             case "STR": return "tsql_convert('varchar'," + A(0) + ",NULL)";
         }
         var inner = ps.Count == 1 && ps[0] is ColumnReferenceExpression { ColumnType: ColumnType.Wildcard } ? "*" : Args(ps);
