@@ -59,6 +59,7 @@ sealed partial class Engine
         this.dataDir = dataDir;
         Db = new SqliteConnection("Data Source=" + Path.Combine(dataDir, "data.sqlite"));
         Db.Open();
+        Current = Db;
         Db.CreateCollation("TSQL_CI", (a, b) => string.Compare(a.TrimEnd(' '), b.TrimEnd(' '), StringComparison.OrdinalIgnoreCase));
         Functions();
         Run("PRAGMA journal_mode=WAL; PRAGMA synchronous=OFF;" +

@@ -264,6 +264,23 @@ sealed partial class Engine
         return null;
     }
 
+    // GetDataTypeName drops "(p,s)"; the declared type of a plain column comes from its table.
+    static string FullType(SqliteDataReader r, int i)
+    {
+        try
+        {
+            var row = r.GetSchemaTable().Rows[i];
+            var t = row["BaseTableName"] as string; var col = row["BaseColumnName"] as string; var sch = row["BaseSchemaName"] as string ?? "main";
+            if (t == null || col == null) return null;
+            using var cmd = new SqliteCommand($"SELECT type FROM {sch}.pragma_table_info(@t) WHERE name = @c", Current);
+            cmd.Parameters.AddWithValue("@t", t); cmd.Parameters.AddWithValue("@c", col);
+            return cmd.ExecuteScalar() as string;
+        }
+        catch (Exception) { return null; }
+    }
+
+    static SqliteConnection Current;
+
     static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names, List<string> hints = null)
     {
         int n = r.FieldCount;
@@ -272,7 +289,10 @@ sealed partial class Engine
         for (int i = 0; i < n; i++)
         {
             try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { }
-            if (hints != null && hints.Count == n && hints[i] != null && (decl[i] == null || decl[i] is "INTEGER" or "TEXT" or "REAL" or "BLOB")) decl[i] = hints[i];
+            if (decl[i] is "decimal" or "numeric") decl[i] = FullType(r, i) ?? decl[i];
+            // Upper-case storage classes mean SQLite had no declared type (an expression): type from hints or values.
+            if (decl[i] is "INTEGER" or "TEXT" or "REAL" or "BLOB") decl[i] = null;
+            if (hints != null && hints.Count == n && hints[i] != null && decl[i] == null) decl[i] = hints[i];
         }
         while (r.Read())
         {
@@ -322,6 +342,7 @@ sealed partial class Engine
         if (vals.All(v => v is long)) { c.Kind = vals.All(v => (long)v is >= int.MinValue and <= int.MaxValue) ? Kind.Int4 : Kind.Int8; return; }
         if (vals.All(v => v is long or double)) { c.Kind = Kind.Flt; return; }
         if (vals.All(v => v is byte[])) { c.Kind = Kind.VarBin; return; }
+        if (vals.All(v => v is string s && s.Length == 23 && s[4] == '-' && s[10] == ' ' && ToDate(s) != null)) { c.Kind = Kind.DateTime; return; }
         c.Kind = vals.Any(v => v is string s && s.Length > 4000) ? Kind.NVarMax : Kind.NVar;
     }
 
