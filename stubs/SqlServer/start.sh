@@ -8,12 +8,14 @@ DATA=${2:?falta la carpeta de datos}
 here=$(cd "$(dirname "$0")" && pwd)
 root=$(cd "$here/../.." && pwd)
 dll=$here/bin/Release/net10.0/SqlServer.dll
-if [ ! -f "$dll" ] || [ "$here/SqlServer.csproj" -nt "$dll" ] || \
-   [ -n "$(find "$here" -maxdepth 1 -name '*.cs' -newer "$dll" | head -1)" ]; then
-  dotnet build "$here/SqlServer.csproj" -c Release -nologo -v:q >&2 || exit 1
-fi
 mkdir -p "$DATA"
 DATA=$(cd "$DATA" && pwd)
+if [ ! -f "$dll" ] || [ "$here/SqlServer.csproj" -nt "$dll" ] || \
+   [ -n "$(find "$here" -maxdepth 1 -name '*.cs' -newer "$dll" | head -1)" ]; then
+  # Sin servidores de compilación que hereden la salida de quien llama (TestSupport la lee hasta el final).
+  dotnet build "$here/SqlServer.csproj" -c Release -nologo -v:q -nodeReuse:false -p:UseSharedCompilation=false \
+    </dev/null >"$DATA/build.log" 2>&1 || { cat "$DATA/build.log" >&2; exit 1; }
+fi
 scripts=()
 if [ ! -f "$DATA/data.sqlite" ]; then
   for f in "$root"/db/*.sql; do [ -f "$f" ] && scripts+=("$f"); done
