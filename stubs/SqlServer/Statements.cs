@@ -124,45 +124,42 @@ sealed partial class Engine
                                        && (n.SchemaObject.DatabaseIdentifier?.Value ?? "").Equals(tn.DatabaseIdentifier?.Value ?? n.SchemaObject.DatabaseIdentifier?.Value ?? "", StringComparison.OrdinalIgnoreCase));
     }
 
-    (string table, string alias, string where) Target(NamedTableReference target, FromClause from, WhereClause where, Translator t)
-    {
-        var inFrom = FindTarget(from, target);
-        var w = where != null ? t.E(where) : "";
-        if (inFrom != null)
-        {
-            var alias = inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value;
-            var table = t.TableName(inFrom.SchemaObject);
-            var sub = "SELECT " + Translator.Br(alias) + ".rowid FROM " + string.Join(",", from.TableReferences.Select(t.E)) + " " + w;
-            return (table, alias, " WHERE rowid IN (" + sub + ")");
-        }
-        var name = t.TableName(target.SchemaObject);
-        var f = from != null ? " FROM " + string.Join(",", from.TableReferences.Select(t.E)) : "";
-        return (name, target.Alias?.Value ?? target.SchemaObject.BaseIdentifier.Value, f + " " + w);
-    }
-
+    // UPDATE/DELETE with FROM: the target is found among the FROM tables (by alias or name); its rows are picked by
+    // rowid from the joined query, and SET values are read from the same joined row.
     void Update(UpdateStatement s, Scope sc)
     {
         var spec = s.UpdateSpecification;
         if (spec.Target is not NamedTableReference nt) throw new TsqlError(40000, "UPDATE target not supported");
         var t = new Translator(this, sc, s);
+        var inFrom = FindTarget(spec.FromClause, nt);
+        var from = spec.FromClause != null ? string.Join(",", spec.FromClause.TableReferences.Select(t.E)) : null;
+        var cond = spec.WhereClause?.SearchCondition != null ? "(" + t.E(spec.WhereClause.SearchCondition) + ")" : "1=1";
+        var alias = inFrom != null ? inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value : nt.Alias?.Value ?? nt.SchemaObject.BaseIdentifier.Value;
+        var table = t.TableName((inFrom ?? nt).SchemaObject);
         var sets = new List<string>();
         foreach (var cl in spec.SetClauses)
         {
             if (cl is not AssignmentSetClause a || a.Column == null) throw new TsqlError(40000, "SET clause not supported");
             var col = Translator.Br(a.Column.MultiPartIdentifier.Identifiers.Last().Value);
+            var cur = inFrom != null ? Translator.Br(alias) + "." + col : col;
             var v = t.E(a.NewValue);
             v = a.AssignmentKind switch
             {
                 AssignmentKind.Equals => v,
-                AssignmentKind.AddEquals => "tsql_add(" + col + "," + v + ")",
-                AssignmentKind.SubtractEquals => col + " - (" + v + ")",
-                AssignmentKind.MultiplyEquals => col + " * (" + v + ")",
-                _ => col + " / (" + v + ")"
+                AssignmentKind.AddEquals => "tsql_add(" + cur + "," + v + ")",
+                AssignmentKind.SubtractEquals => cur + " - (" + v + ")",
+                AssignmentKind.MultiplyEquals => cur + " * (" + v + ")",
+                _ => cur + " / (" + v + ")"
             };
+            if (inFrom != null) v = "(SELECT " + v + " FROM " + from + " WHERE " + cond + " AND " + Translator.Br(alias) + ".rowid = [__upd].rowid LIMIT 1)";
             sets.Add(col + " = " + v);
         }
-        var (table, alias, rest) = Target(nt, spec.FromClause, spec.WhereClause, t);
-        using var c = Cmd("UPDATE " + table + " AS " + Translator.Br(alias) + " SET " + string.Join(",", sets) + rest, t, sc);
+        string sql;
+        if (inFrom != null)
+            sql = "UPDATE " + table + " AS [__upd] SET " + string.Join(",", sets) + " WHERE rowid IN (SELECT " + Translator.Br(alias) + ".rowid FROM " + from + " WHERE " + cond + ")";
+        else
+            sql = "UPDATE " + table + " AS " + Translator.Br(alias) + " SET " + string.Join(",", sets) + (from != null ? " FROM " + from : "") + " WHERE " + cond;
+        using var c = Cmd(sql, t, sc);
         Done(sc, CmdUpdate, c.ExecuteNonQuery());
     }
 
@@ -171,14 +168,20 @@ sealed partial class Engine
         var spec = s.DeleteSpecification;
         if (spec.Target is not NamedTableReference nt) throw new TsqlError(40000, "DELETE target not supported");
         var t = new Translator(this, sc, s);
-        var (table, alias, rest) = Target(nt, spec.FromClause, spec.WhereClause, t);
-        if (rest.Contains(" FROM ") && !rest.StartsWith(" WHERE rowid IN"))
+        var inFrom = FindTarget(spec.FromClause, nt);
+        var cond = spec.WhereClause?.SearchCondition != null ? "(" + t.E(spec.WhereClause.SearchCondition) + ")" : "1=1";
+        var alias = inFrom != null ? inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value : nt.Alias?.Value ?? nt.SchemaObject.BaseIdentifier.Value;
+        var table = t.TableName((inFrom ?? nt).SchemaObject);
+        string sql;
+        if (spec.FromClause == null)
+            sql = "DELETE FROM " + table + " AS " + Translator.Br(alias) + " WHERE " + cond;
+        else
         {
-            // DELETE t FROM other WHERE ...: rows of t that match
             var from = string.Join(",", spec.FromClause.TableReferences.Select(t.E));
-            rest = " WHERE rowid IN (SELECT " + Translator.Br(alias) + ".rowid FROM " + t.TableName(nt.SchemaObject) + " AS " + Translator.Br(alias) + "," + from + " " + (spec.WhereClause != null ? t.E(spec.WhereClause) : "") + ")";
+            if (inFrom == null) from = table + " AS " + Translator.Br(alias) + "," + from;
+            sql = "DELETE FROM " + table + " WHERE rowid IN (SELECT " + Translator.Br(alias) + ".rowid FROM " + from + " WHERE " + cond + ")";
         }
-        using var c = Cmd("DELETE FROM " + table + " AS " + Translator.Br(alias) + rest, t, sc);
+        using var c = Cmd(sql, t, sc);
         Done(sc, CmdDelete, c.ExecuteNonQuery());
     }
 
