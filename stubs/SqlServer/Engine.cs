@@ -221,6 +221,7 @@ sealed partial class Engine
         else if (m.Contains("UNIQUE constraint failed")) r = new TsqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key. " + m, 14);
         else if (m.Contains("NOT NULL constraint failed")) r = new TsqlError(515, "Cannot insert the value NULL into column. " + m);
         else if (m.Contains("already exists")) r = new TsqlError(2714, "There is already an object named " + m);
+        else if (m.Contains("Divide by zero")) r = new TsqlError(8134, "Divide by zero error encountered.");
         else if (m.Contains("syntax error")) r = new TsqlError(102, "Incorrect syntax (stand-in: " + m + ")", 15);
         else r = new TsqlError(50000, m);
         r.Line = st.StartLine; r.Proc = sc.Proc;

@@ -92,7 +92,16 @@ sealed partial class Engine
         var cols = spec.Columns.Count > 0 ? " (" + string.Join(",", spec.Columns.Select(c => Translator.Br(c.MultiPartIdentifier.Identifiers.Last().Value))) + ")" : "";
         string src;
         if (spec.InsertSource is ExecuteInsertSource) throw new TsqlError(40000, "INSERT ... EXEC is not supported by the stand-in");
-        src = spec.InsertSource is SelectInsertSource ss ? t.E(ss.Select) : t.E(spec.InsertSource);
+        if (spec.InsertSource is ValuesInsertSource vs && vs.RowValues.Count > 0)
+        {
+            // datetime columns get their values as datetimes (culture-formatted text is read as SQL Server would)
+            var types = ColumnTypes(table);
+            var names = spec.Columns.Count > 0 ? spec.Columns.Select(c => c.MultiPartIdentifier.Identifiers.Last().Value).ToList() : types.Keys.ToList();
+            src = "VALUES " + string.Join(",", vs.RowValues.Select(rv => "(" + string.Join(",", rv.ColumnValues.Select((v, i) =>
+                i < names.Count && types.TryGetValue(names[i], out var ty) && IsDate(ty) && v is not NullLiteral
+                    ? "tsql_convert(" + Translator.Q(ty) + "," + t.E(v) + ",NULL)" : t.E(v))) + ")"));
+        }
+        else src = spec.InsertSource is SelectInsertSource ss ? t.E(ss.Select) : t.E(spec.InsertSource);
         using var c = Cmd("INSERT INTO " + table + cols + " " + src, t, sc);
         var n = c.ExecuteNonQuery();
         var bare = Translator.Unquote(table.Replace("temp.", ""));
@@ -137,12 +146,15 @@ sealed partial class Engine
         var alias = inFrom != null ? inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value : nt.Alias?.Value ?? nt.SchemaObject.BaseIdentifier.Value;
         var table = t.TableName((inFrom ?? nt).SchemaObject);
         var sets = new List<string>();
+        Dictionary<string, string> types = null;
         foreach (var cl in spec.SetClauses)
         {
             if (cl is not AssignmentSetClause a || a.Column == null) throw new TsqlError(40000, "SET clause not supported");
             var col = Translator.Br(a.Column.MultiPartIdentifier.Identifiers.Last().Value);
             var cur = inFrom != null ? Translator.Br(alias) + "." + col : col;
             var v = t.E(a.NewValue);
+            if (a.AssignmentKind == AssignmentKind.Equals && a.NewValue is not NullLiteral && (types ??= ColumnTypes(table)).TryGetValue(a.Column.MultiPartIdentifier.Identifiers.Last().Value, out var ty) && IsDate(ty))
+                v = "tsql_convert(" + Translator.Q(ty) + "," + v + ",NULL)";
             v = a.AssignmentKind switch
             {
                 AssignmentKind.Equals => v,
@@ -183,6 +195,20 @@ sealed partial class Engine
         }
         using var c = Cmd(sql, t, sc);
         Done(sc, CmdDelete, c.ExecuteNonQuery());
+    }
+
+    static bool IsDate(string ty) => ty.StartsWith("datetime") || ty.StartsWith("smalldatetime") || ty == "date";
+
+    Dictionary<string, string> ColumnTypes(string table)
+    {
+        var r = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        var sch = table.StartsWith("temp.") ? "temp" : "main";
+        using var c = Db.CreateCommand();
+        c.CommandText = $"SELECT name, lower(type) FROM {sch}.pragma_table_info(@t)";
+        c.Parameters.AddWithValue("@t", Translator.Unquote(table.Replace("temp.", "")));
+        using var rd = c.ExecuteReader();
+        while (rd.Read()) r[rd.GetString(0)] = rd.GetString(1);
+        return r;
     }
 
     // ---- CREATE TABLE ---------------------------------------------------------------------------------------------
@@ -470,6 +496,14 @@ sealed partial class Engine
         Db.CreateFunction("tsql_getutcdate", () => Fmt(DateTime.UtcNow), false);
         Db.CreateFunction("tsql_add", (object a, object b) => Add(a is DBNull ? null : a, b is DBNull ? null : b), true);
         Db.CreateFunction("tsql_convert", (string ty, object v, object style) => ConvertTo(ty, v is DBNull ? null : v, style is long l ? l : null), true);
+        Db.CreateFunction("tsql_div", (object a, object b) =>
+        {
+            if (a == null || b == null || a is DBNull || b is DBNull) return null;
+            if (a is long x && b is long y) return y == 0 ? throw new InvalidOperationException("Divide by zero error encountered.") : (object)(x / y);
+            var d = ToNum(b) ?? 0;
+            if (d == 0) throw new InvalidOperationException("Divide by zero error encountered.");
+            return (ToNum(a) ?? 0) / d;
+        }, true);
         Db.CreateFunction("tsql_len", (object v) => v == null || v is DBNull ? null : (object)(long)Convert.ToString(v, Inv).TrimEnd(' ').Length, true);
         Db.CreateFunction("tsql_charindex", (string n, string h, long s) => n == null || h == null ? null : (object)(long)(h.IndexOf(n, (int)Math.Max(0, s - 1), StringComparison.OrdinalIgnoreCase) + 1), true);
         Db.CreateFunction("tsql_right", (string s, long n) => s == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n)), true);

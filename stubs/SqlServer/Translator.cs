@@ -42,7 +42,7 @@ sealed class Translator
             or BinaryLiteral or ParameterlessCall or LeftFunctionCall or RightFunctionCall or IIfCall
             or SelectSetVariable or BooleanComparisonExpression or ExistsPredicate => true,
         QuerySpecification q => q.TopRowFilter != null,
-        BinaryExpression b => b.BinaryExpressionType == BinaryExpressionType.Add,
+        BinaryExpression b => b.BinaryExpressionType is BinaryExpressionType.Add or BinaryExpressionType.Divide,
         SelectScalarExpression s => s.ColumnName != null,
         _ => false
     };
@@ -135,6 +135,8 @@ sealed class Translator
                     var top = q.TopRowFilter.Expression;
                     return Range(q.FirstTokenIndex, q.LastTokenIndex) + " LIMIT (" + E(top) + ")";
                 }
+            case BinaryExpression { BinaryExpressionType: BinaryExpressionType.Divide } d:
+                return "tsql_div(" + E(d.FirstExpression) + "," + E(d.SecondExpression) + ")";
             case BinaryExpression b:
                 if (b.FirstExpression is IntegerLiteral or NumericLiteral && b.SecondExpression is IntegerLiteral or NumericLiteral)
                     return "(" + E(b.FirstExpression) + " + " + E(b.SecondExpression) + ")";
