@@ -453,6 +453,12 @@ sealed partial class Engine
             case AlterDatabaseStatement: case CreateLoginStatement: case CreateUserStatement:
                 return;
         }
+        if (st.GetType().Name.StartsWith("Set")) return; // SET options: no effect here
+        if (st is WaitForStatement wf && wf.WaitForOption == WaitForOption.Delay && TimeSpan.TryParse(Convert.ToString(EvalValue(wf.Parameter, sc), Inv), out var delay))
+        {
+            Thread.Sleep(delay);
+            return;
+        }
         throw new TsqlError(40000, "Statement not supported by the SQL Server stand-in: " + st.GetType().Name, 16);
     }
 

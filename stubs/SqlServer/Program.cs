@@ -1,22 +1,29 @@
 // Stand-in for Microsoft SQL Server on 127.0.0.1 (TDS 7.4, T-SQL translated to SQLite).
-// Usage: SqlServer PORT DATADIR [script.sql ...]   (the scripts are loaded first, batch by batch, before listening)
+// Usage: SqlServer PORT[,PORT...] DATADIR [script.sql ...]   (the scripts are loaded first, batch by batch, before listening)
 using System.Net;
 using System.Net.Sockets;
 using SqlServerStandIn;
 
 if (args.Length < 2) { Console.Error.WriteLine("usage: SqlServer PORT DATADIR [script.sql ...]"); return 2; }
-var port = int.Parse(args[0]);
+var ports = args[0].Split(',').Select(int.Parse).ToList();   // several ports (e.g. main, admin, tickets) share one store
 Directory.CreateDirectory(args[1]);
 var engine = new Engine(args[1]);
 foreach (var file in args.Skip(2)) ScriptLoader.Load(engine, file);
-var listener = new TcpListener(IPAddress.Loopback, port);
-listener.Start();
-Console.WriteLine($"SQL Server stand-in listening on 127.0.0.1:{port}, data in {args[1]}");
-while (true)
+var listeners = ports.Select(p => new TcpListener(IPAddress.Loopback, p)).ToList();
+foreach (var l in listeners) l.Start();
+Console.WriteLine($"SQL Server stand-in listening on 127.0.0.1:{args[0]}, data in {args[1]}");
+foreach (var l in listeners.Skip(1)) new Thread(() => Accept(l, engine)) { IsBackground = true }.Start();
+Accept(listeners[0], engine);
+return 0;
+
+static void Accept(TcpListener listener, Engine engine)
 {
-    var sock = listener.AcceptSocket();
-    sock.NoDelay = true;
-    new Thread(() => new TdsConnection(sock, engine).Run()) { IsBackground = true }.Start();
+    while (true)
+    {
+        var sock = listener.AcceptSocket();
+        sock.NoDelay = true;
+        new Thread(() => new TdsConnection(sock, engine).Run()) { IsBackground = true }.Start();
+    }
 }
 
 static class ScriptLoader

@@ -1,7 +1,7 @@
 #!/bin/bash
 # Arranca el sustituto de SQL Server (stubs/SqlServer) en 127.0.0.1:PUERTO con sus datos en CARPETA.
 # Compila si hace falta; si la carpeta es nueva carga db/*.sql en orden de nombre. Imprime el pid del servidor.
-# Uso: stubs/SqlServer/start.sh PUERTO CARPETA      (detener: kill PID)
+# Uso: stubs/SqlServer/start.sh PUERTO[,PUERTO...] CARPETA      (detener: kill PID)
 set -u
 PORT=${1:?falta el puerto}
 DATA=${2:?falta la carpeta de datos}
@@ -23,7 +23,7 @@ fi
 nohup dotnet "$dll" "$PORT" "$DATA" "${scripts[@]}" >>"$DATA/server.log" 2>&1 </dev/null &
 pid=$!
 for _ in $(seq 1 600); do
-  if (exec 3<>"/dev/tcp/127.0.0.1/$PORT") 2>/dev/null; then
+  if (exec 3<>"/dev/tcp/127.0.0.1/${PORT%%,*}") 2>/dev/null; then
     grep -a "^ERROR" "$DATA/server.log" >&2
     echo "$pid"
     exit 0
