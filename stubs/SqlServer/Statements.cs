@@ -257,17 +257,16 @@ sealed partial class Engine
         {
             var bare = Translator.Unquote(table.Replace("temp.", ""));
             Scalar("INSERT OR REPLACE INTO __identity VALUES (@t, @c)", ("@t", bare), ("@c", ident.ColumnIdentifier.Value));
-            if (!rowid) IdentityTrigger(table.StartsWith("temp.") ? null : bare, ident.ColumnIdentifier.Value);
+            if (!rowid) IdentityTrigger(bare, ident.ColumnIdentifier.Value, table.StartsWith("temp."));
         }
     }
 
-    void IdentityTrigger(string table, string col)
+    void IdentityTrigger(string table, string col, bool temp = false)
     {
-        if (table == null) return;
         var tb = Translator.Br(table); var cb = Translator.Br(col);
         Scalar("INSERT OR REPLACE INTO __identity VALUES (@t, @c)", ("@t", table), ("@c", col));
-        if (Convert.ToString(Scalar("SELECT sql FROM sqlite_master WHERE name = @n", ("@n", table))).Contains("AUTOINCREMENT")) return;
-        Run($"CREATE TRIGGER {Translator.Br(table + "#identity")} AFTER INSERT ON {tb} WHEN new.{cb} IS NULL BEGIN " +
+        if (Convert.ToString(Scalar($"SELECT sql FROM {(temp ? "temp" : "main")}.sqlite_master WHERE name = @n", ("@n", table))).Contains("AUTOINCREMENT")) return;
+        Run($"CREATE {(temp ? "TEMP " : "")}TRIGGER {Translator.Br(table + "#identity")} AFTER INSERT ON {tb} WHEN new.{cb} IS NULL BEGIN " +
             $"UPDATE {tb} SET {cb} = (SELECT ifnull(max({cb}), 0) + 1 FROM {tb}) WHERE rowid = new.rowid; END");
     }
 
@@ -470,6 +469,39 @@ sealed partial class Engine
         return v;
     }
 
+    static readonly Dictionary<string, System.Text.RegularExpressions.Regex> likes = new();
+
+    static object Like(object p, object v, string esc)
+    {
+        if (p == null || v == null || p is DBNull || v is DBNull) return null;
+        var pat = Convert.ToString(p, Inv); var key = pat + "\u0001" + esc;
+        lock (likes)
+        {
+            if (!likes.TryGetValue(key, out var re))
+            {
+                var sb = new StringBuilder("^");
+                for (int i = 0; i < pat.Length; i++)
+                {
+                    char ch = pat[i];
+                    if (esc != null && esc.Length == 1 && ch == esc[0] && i + 1 < pat.Length) { sb.Append(System.Text.RegularExpressions.Regex.Escape(pat[++i].ToString())); continue; }
+                    if (ch == '%') sb.Append(".*");
+                    else if (ch == '_') sb.Append('.');
+                    else if (ch == '[' && pat.IndexOf(']', i + 1) > i + 1)
+                    {
+                        int j = pat.IndexOf(']', i + 1);
+                        var cls = pat.Substring(i + 1, j - i - 1);
+                        sb.Append('[').Append(cls.StartsWith('^') ? "^" + cls.Substring(1).Replace("\\", "\\\\") : cls.Replace("\\", "\\\\")).Append(']');
+                        i = j;
+                    }
+                    else sb.Append(System.Text.RegularExpressions.Regex.Escape(ch.ToString()));
+                }
+                sb.Append("$");
+                likes[key] = re = new System.Text.RegularExpressions.Regex(sb.ToString(), System.Text.RegularExpressions.RegexOptions.IgnoreCase | System.Text.RegularExpressions.RegexOptions.Singleline | System.Text.RegularExpressions.RegexOptions.CultureInvariant);
+            }
+            return re.IsMatch(Convert.ToString(v, Inv).TrimEnd(' ')) || re.IsMatch(Convert.ToString(v, Inv)) ? 1L : 0L;
+        }
+    }
+
     static object Add(object a, object b)
     {
         if (a == null || b == null || a is DBNull || b is DBNull) return null;
@@ -504,6 +536,9 @@ sealed partial class Engine
             if (d == 0) throw new InvalidOperationException("Divide by zero error encountered.");
             return (ToNum(a) ?? 0) / d;
         }, true);
+        // LIKE as SQL Server's: case-insensitive also outside ASCII, [abc] and [a-z] classes, optional ESCAPE.
+        Db.CreateFunction("like", (object p, object v) => Like(p, v, null), true);
+        Db.CreateFunction("like", (object p, object v, object e) => Like(p, v, e as string), true);
         Db.CreateFunction("tsql_len", (object v) => v == null || v is DBNull ? null : (object)(long)Convert.ToString(v, Inv).TrimEnd(' ').Length, true);
         Db.CreateFunction("tsql_charindex", (string n, string h, long s) => n == null || h == null ? null : (object)(long)(h.IndexOf(n, (int)Math.Max(0, s - 1), StringComparison.OrdinalIgnoreCase) + 1), true);
         Db.CreateFunction("tsql_right", (string s, long n) => s == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n)), true);
