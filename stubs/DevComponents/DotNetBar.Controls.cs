@@ -75,15 +75,22 @@ namespace DevComponents.DotNetBar.Controls
         {
             if (_ajustes.Visible && _boton == null)
             {
-                _boton = new Button { Dock = DockStyle.Right, Width = 20, TabStop = false, Cursor = Cursors.Default, FlatStyle = FlatStyle.Flat };
-                _boton.FlatAppearance.BorderSize = 0;
+                _boton = new Button { Dock = DockStyle.Right, Width = 20, TabStop = false, Cursor = Cursors.Default, BackColor = SystemColors.Control, UseVisualStyleBackColor = false };
                 _boton.Click += (s, e) => Pulsar();
+                _boton.Paint += PintarPuntos;
                 _caja.Controls.Add(_boton);
             }
             if (_boton == null) return;
             _boton.Visible = _ajustes.Visible;
             _boton.Image = _ajustes.Image;
-            _boton.Text = _ajustes.Image == null ? "..." : "";
+        }
+
+        /// <summary>Sin imagen, el botón muestra tres puntos.</summary>
+        private void PintarPuntos(object sender, PaintEventArgs e)
+        {
+            if (_boton.Image != null) return;
+            TextRenderer.DrawText(e.Graphics, "...", _boton.Font, _boton.ClientRectangle, _boton.Enabled ? SystemColors.ControlText : SystemColors.GrayText,
+                TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine | TextFormatFlags.NoPadding);
         }
 
         private void Pulsar()

@@ -187,7 +187,7 @@ namespace DevComponents.DotNetBar.Metro
                     else ControlPaint.DrawImageDisabled(e.Graphics, img, p.X, p.Y, fondo);
                 }
                 Color texto = estilo.TextColor.IsEmpty ? Color.White : estilo.TextColor;
-                if (!Enabled) texto = SystemColors.GrayText;
+                if (!Enabled) texto = Color.Gainsboro;
                 TextFormatFlags flags = TextFormatFlags.WordBreak | TextFormatFlags.NoPrefix | TextFormatFlags.Left
                     | (estilo.TextLineAlignment == eStyleTextAlignment.Near ? TextFormatFlags.Top
                     : estilo.TextLineAlignment == eStyleTextAlignment.Center ? TextFormatFlags.VerticalCenter : TextFormatFlags.Bottom);

@@ -89,7 +89,6 @@ namespace DevComponents.DotNetBar
         public TabControl()
         {
             SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
-            Padding = new Padding(0, AltoTira, 0, 0);
             Tabs.Cambiado += (s, e) => Actualizar();
         }
 
@@ -126,6 +125,16 @@ namespace DevComponents.DotNetBar
                 _seleccionada = value;
                 if (value != null) _selectedTabIndex = Tabs.IndexOf(value);
                 Actualizar();
+            }
+        }
+
+        /// <summary>Los paneles (Dock = Fill) ocupan lo que queda bajo la tira de pestañas.</summary>
+        public override Rectangle DisplayRectangle
+        {
+            get
+            {
+                Rectangle r = ClientRectangle;
+                return new Rectangle(r.X, r.Y + AltoTira, r.Width, Math.Max(0, r.Height - AltoTira));
             }
         }
 
