@@ -89,7 +89,7 @@ namespace DevComponents.DotNetBar
         public Bar()
         {
             SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
-            Items.Cambiado += (s, e) => { if (!_iniciando) Invalidate(); };
+            Items.Cambiado += (s, e) => Repintar();
         }
 
         public SubItemsCollection Items { get; } = new SubItemsCollection();
@@ -107,9 +107,28 @@ namespace DevComponents.DotNetBar
 
         public void EndInit() { _iniciando = false; Invalidate(); }
 
+        /// <summary>El código cambia el texto de estado en medio de trabajos largos: se repinta en el acto.</summary>
+        private void Repintar()
+        {
+            if (_iniciando) return;
+            if (!IsHandleCreated || InvokeRequired || !Visible)
+            {
+                Invalidate();
+                return;
+            }
+            Refresh();
+            // una consulta al servidor X vacía la cola de dibujo (Mono); en Windows no hace nada más
+            Point p = MousePosition;
+        }
+
         protected override void OnPaint(PaintEventArgs e)
         {
             base.OnPaint(e);
+            PintarItems(e.Graphics);
+        }
+
+        private void PintarItems(Graphics g)
+        {
             Rectangle area = ClientRectangle;
             area.Inflate(-4, 0);
             int izquierda = area.Left;
@@ -122,16 +141,16 @@ namespace DevComponents.DotNetBar
                 if (texto.Length == 0) continue;
                 LabelItem etiqueta = item as LabelItem;
                 Color color = etiqueta != null && !etiqueta.ForeColor.IsEmpty ? etiqueta.ForeColor : ForeColor;
-                int ancho = TextRenderer.MeasureText(e.Graphics, texto, Font, Size.Empty, flags).Width;
+                int ancho = TextRenderer.MeasureText(g, texto, Font, Size.Empty, flags).Width;
                 if (etiqueta != null && etiqueta.ItemAlignment == eItemAlignment.Far)
                 {
                     derecha -= ancho;
-                    TextRenderer.DrawText(e.Graphics, texto, Font, new Rectangle(derecha, area.Top, ancho, area.Height), color, flags);
+                    TextRenderer.DrawText(g, texto, Font, new Rectangle(derecha, area.Top, ancho, area.Height), color, flags);
                     derecha -= ItemSpacing + 8;
                 }
                 else
                 {
-                    TextRenderer.DrawText(e.Graphics, texto, Font, new Rectangle(izquierda, area.Top, ancho, area.Height), color, flags);
+                    TextRenderer.DrawText(g, texto, Font, new Rectangle(izquierda, area.Top, ancho, area.Height), color, flags);
                     izquierda += ancho + ItemSpacing + 8;
                 }
             }
