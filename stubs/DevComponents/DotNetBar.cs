@@ -37,6 +37,14 @@ namespace DevComponents.DotNetBar
         {
             if (!Alineacion.PintarSinMarcado(this, e)) base.OnPaint(e);
         }
+
+        /// <summary>Con AutoSize, el tamaño es el del texto sin marcado.</summary>
+        public override Size GetPreferredSize(Size proposedSize)
+        {
+            if (!Marcado.Tiene(Text)) return base.GetPreferredSize(proposedSize);
+            Size texto = TextRenderer.MeasureText(Marcado.Limpiar(Text), Font);
+            return new Size(texto.Width + Padding.Horizontal + 2, texto.Height + Padding.Vertical);
+        }
     }
 
     internal static class Alineacion
@@ -155,6 +163,7 @@ namespace DevComponents.DotNetBar
     public class Balloon : Form
     {
         private Timer _cierre;
+        private bool _sinFoco;
 
         public Balloon()
         {
@@ -171,8 +180,14 @@ namespace DevComponents.DotNetBar
         public Font CaptionFont { get; set; }
         public eBallonStyle Style { get; set; } = eBallonStyle.Balloon;
 
+        protected override bool ShowWithoutActivation
+        {
+            get { return _sinFoco; }
+        }
+
         public void Show(bool balloonFocus)
         {
+            _sinFoco = !balloonFocus;
             base.Show();
             if (balloonFocus) Activate();
             if (AutoClose && AutoCloseTimeOut > 0)
