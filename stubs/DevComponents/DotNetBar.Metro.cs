@@ -191,7 +191,14 @@ namespace DevComponents.DotNetBar.Metro
                 TextFormatFlags flags = TextFormatFlags.WordBreak | TextFormatFlags.NoPrefix | TextFormatFlags.Left
                     | (estilo.TextLineAlignment == eStyleTextAlignment.Near ? TextFormatFlags.Top
                     : estilo.TextLineAlignment == eStyleTextAlignment.Center ? TextFormatFlags.VerticalCenter : TextFormatFlags.Bottom);
-                TextRenderer.DrawText(e.Graphics, Marcado.Limpiar(_item.Text), Font, area, texto, flags);
+                int aumento = Marcado.Aumento(_item.Text);
+                if (aumento == 0)
+                {
+                    TextRenderer.DrawText(e.Graphics, Marcado.Limpiar(_item.Text), Font, area, texto, flags);
+                    return;
+                }
+                using (Font grande = new Font(Font.FontFamily, Font.Size + aumento, Font.Style))
+                    TextRenderer.DrawText(e.Graphics, Marcado.Limpiar(_item.Text), grande, area, texto, flags);
             }
         }
     }

@@ -129,6 +129,15 @@ namespace DevComponents.DotNetBar
             return texto != null && texto.IndexOf('<') >= 0 && Etiqueta.IsMatch(texto);
         }
 
+        private static readonly Regex Tamano = new Regex(@"<font[^>]*size=""\+(\d+)""", RegexOptions.IgnoreCase);
+
+        /// <summary>Aumento de tamaño pedido con &lt;font size="+N"&gt; (0 si no hay).</summary>
+        internal static int Aumento(string texto)
+        {
+            Match m = texto == null ? null : Tamano.Match(texto);
+            return m != null && m.Success ? int.Parse(m.Groups[1].Value) : 0;
+        }
+
         internal static string Limpiar(string texto)
         {
             if (string.IsNullOrEmpty(texto)) return "";
