@@ -14,6 +14,7 @@ sealed class Translator
     readonly Dictionary<int, int> skips = new();
     readonly HashSet<TSqlFragment> active = new();
     public readonly HashSet<string> Vars = new(StringComparer.OrdinalIgnoreCase);
+    readonly HashSet<string> ctes = new(StringComparer.OrdinalIgnoreCase);
 
     public Translator(Engine en, Scope sc, TSqlFragment root)
     {
@@ -29,6 +30,7 @@ sealed class Translator
         public Collector(Translator t) { this.t = t; }
         public override void Visit(TSqlFragment f)
         {
+            if (f is CommonTableExpression cte) t.ctes.Add(cte.ExpressionName.Value);
             if (!Interesting(f) || f.FirstTokenIndex < 0) return;
             if (!t.starts.TryGetValue(f.FirstTokenIndex, out var l)) t.starts[f.FirstTokenIndex] = l = new List<TSqlFragment>();
             l.Add(f);
@@ -245,6 +247,7 @@ sealed class Translator
     {
         var sch = n.SchemaIdentifier?.Value;
         var b = n.BaseIdentifier.Value;
+        if (sch == null && n.DatabaseIdentifier == null && ctes.Contains(b)) return Br(b);
         if (sch != null && (sch.Equals("sys", StringComparison.OrdinalIgnoreCase) || sch.Equals("INFORMATION_SCHEMA", StringComparison.OrdinalIgnoreCase))
             || (sch == null || sch.Equals("dbo", StringComparison.OrdinalIgnoreCase)) && sysNames.Contains(b))
         {
