@@ -539,6 +539,8 @@ sealed partial class Engine
         // LIKE as SQL Server's: case-insensitive also outside ASCII, [abc] and [a-z] classes, optional ESCAPE.
         Db.CreateFunction("like", (object p, object v) => Like(p, v, null), true);
         Db.CreateFunction("like", (object p, object v, object e) => Like(p, v, e as string), true);
+        Db.CreateFunction("tsql_datelit", (object col, object lit) =>
+            col is string v && v.Length == 23 && v[4] == '-' && v[10] == ' ' && lit is string l && l.Length != 23 && ToDate(l) is DateTime d ? Fmt(d) : lit is DBNull ? null : lit, true);
         Db.CreateFunction("tsql_len", (object v) => v == null || v is DBNull ? null : (object)(long)Convert.ToString(v, Inv).TrimEnd(' ').Length, true);
         Db.CreateFunction("tsql_charindex", (string n, string h, long s) => n == null || h == null ? null : (object)(long)(h.IndexOf(n, (int)Math.Max(0, s - 1), StringComparison.OrdinalIgnoreCase) + 1), true);
         Db.CreateFunction("tsql_right", (string s, long n) => s == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n)), true);

@@ -155,7 +155,11 @@ sealed class Translator
                         BooleanComparisonType.LessThanOrEqualTo or BooleanComparisonType.NotGreaterThan => "<=",
                         _ => throw new TsqlError(102, "Comparison not supported")
                     };
-                    return E(c.FirstExpression) + " " + op + " " + E(c.SecondExpression) + " COLLATE TSQL_CI";
+                    string a = E(c.FirstExpression), b = E(c.SecondExpression);
+                    // a date written as text against a datetime column compares as a datetime (decided per row, at run time)
+                    if (c.FirstExpression is ColumnReferenceExpression && c.SecondExpression is StringLiteral or VariableReference) b = "tsql_datelit(" + a + "," + b + ")";
+                    else if (c.SecondExpression is ColumnReferenceExpression && c.FirstExpression is StringLiteral or VariableReference) a = "tsql_datelit(" + b + "," + a + ")";
+                    return a + " " + op + " " + b + " COLLATE TSQL_CI";
                 }
             case SelectScalarExpression s:
                 return E(s.Expression) + " AS " + Br(s.ColumnName.Value);
