@@ -14,6 +14,7 @@ sealed class Translator
     readonly Dictionary<int, int> skips = new();
     readonly HashSet<TSqlFragment> active = new();
     public readonly HashSet<string> Vars = new(StringComparer.OrdinalIgnoreCase);
+    readonly HashSet<string> ctes = new(StringComparer.OrdinalIgnoreCase);
 
     public Translator(Engine en, Scope sc, TSqlFragment root)
     {
@@ -29,6 +30,7 @@ sealed class Translator
         public Collector(Translator t) { this.t = t; }
         public override void Visit(TSqlFragment f)
         {
+            if (f is CommonTableExpression cte) t.ctes.Add(cte.ExpressionName.Value);
             if (!Interesting(f) || f.FirstTokenIndex < 0) return;
             if (!t.starts.TryGetValue(f.FirstTokenIndex, out var l)) t.starts[f.FirstTokenIndex] = l = new List<TSqlFragment>();
             l.Add(f);
@@ -42,7 +44,7 @@ sealed class Translator
             or BinaryLiteral or ParameterlessCall or LeftFunctionCall or RightFunctionCall or IIfCall
             or SelectSetVariable or BooleanComparisonExpression or ExistsPredicate => true,
         QuerySpecification q => q.TopRowFilter != null,
-        BinaryExpression b => b.BinaryExpressionType == BinaryExpressionType.Add,
+        BinaryExpression b => b.BinaryExpressionType is BinaryExpressionType.Add or BinaryExpressionType.Divide,
         SelectScalarExpression s => s.ColumnName != null,
         _ => false
     };
@@ -135,6 +137,8 @@ sealed class Translator
                     var top = q.TopRowFilter.Expression;
                     return Range(q.FirstTokenIndex, q.LastTokenIndex) + " LIMIT (" + E(top) + ")";
                 }
+            case BinaryExpression { BinaryExpressionType: BinaryExpressionType.Divide } d:
+                return "tsql_div(" + E(d.FirstExpression) + "," + E(d.SecondExpression) + ")";
             case BinaryExpression b:
                 if (b.FirstExpression is IntegerLiteral or NumericLiteral && b.SecondExpression is IntegerLiteral or NumericLiteral)
                     return "(" + E(b.FirstExpression) + " + " + E(b.SecondExpression) + ")";
@@ -151,7 +155,11 @@ sealed class Translator
                         BooleanComparisonType.LessThanOrEqualTo or BooleanComparisonType.NotGreaterThan => "<=",
                         _ => throw new TsqlError(102, "Comparison not supported")
                     };
-                    return E(c.FirstExpression) + " " + op + " " + E(c.SecondExpression) + " COLLATE TSQL_CI";
+                    string a = E(c.FirstExpression), b = E(c.SecondExpression);
+                    // a date written as text against a datetime column compares as a datetime (decided per row, at run time)
+                    if (c.FirstExpression is ColumnReferenceExpression && c.SecondExpression is StringLiteral or VariableReference) b = "tsql_datelit(" + a + "," + b + ")";
+                    else if (c.SecondExpression is ColumnReferenceExpression && c.FirstExpression is StringLiteral or VariableReference) a = "tsql_datelit(" + b + "," + a + ")";
+                    return a + " " + op + " " + b + " COLLATE TSQL_CI";
                 }
             case SelectScalarExpression s:
                 return E(s.Expression) + " AS " + Br(s.ColumnName.Value);
@@ -208,6 +216,7 @@ sealed class Translator
             case "HOST_NAME": return Q(sc.Session.Host);
             case "APP_NAME": return Q(sc.Session.App);
             case "SUSER_SNAME": case "SUSER_NAME": case "USER_NAME": return Q(sc.Session.User);
+            case "SERVERPROPERTY": return "tsql_serverproperty(" + A(0) + ")";
             case "STR": return "tsql_convert('varchar'," + A(0) + ",NULL)";
         }
         var inner = ps.Count == 1 && ps[0] is ColumnReferenceExpression { ColumnType: ColumnType.Wildcard } ? "*" : Args(ps);
@@ -242,6 +251,7 @@ sealed class Translator
     {
         var sch = n.SchemaIdentifier?.Value;
         var b = n.BaseIdentifier.Value;
+        if (sch == null && n.DatabaseIdentifier == null && ctes.Contains(b)) return Br(b);
         if (sch != null && (sch.Equals("sys", StringComparison.OrdinalIgnoreCase) || sch.Equals("INFORMATION_SCHEMA", StringComparison.OrdinalIgnoreCase))
             || (sch == null || sch.Equals("dbo", StringComparison.OrdinalIgnoreCase)) && sysNames.Contains(b))
         {
