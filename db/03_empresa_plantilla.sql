@@ -37,6 +37,20 @@ GO
 CREATE TABLE proPerfiles (Codigo int NOT NULL PRIMARY KEY, Nombre varchar(100) NOT NULL)
 GO
 
+-- Valores por defecto que puede tener un usuario en la empresa (priParametrosUsuario)
+CREATE TABLE PriSucursales (codsuc int NOT NULL PRIMARY KEY, nomsuc varchar(100) NULL)
+GO
+CREATE TABLE venVendedores (codven int NOT NULL PRIMARY KEY, nomven varchar(100) NULL)
+GO
+CREATE TABLE invBodegas (codbod int NOT NULL PRIMARY KEY, nombod varchar(100) NULL)
+GO
+CREATE TABLE venAnalisisVentas (codana int NOT NULL PRIMARY KEY, nomana varchar(100) NULL)
+GO
+CREATE TABLE priUnidadesNegocio (codunineg int NOT NULL PRIMARY KEY, nomunineg varchar(100) NULL)
+GO
+CREATE TABLE cobCobradores (codcob int NOT NULL PRIMARY KEY, nomcob varchar(100) NULL)
+GO
+
 CREATE TABLE priParametrosUsuario (
     login varchar(100) NOT NULL PRIMARY KEY,
     sucursal varchar(20) NULL,
@@ -90,6 +104,12 @@ BEGIN
     DELETE FROM venPerfiles
     DELETE FROM remPerfiles
     DELETE FROM proPerfiles
+    DELETE FROM PriSucursales
+    DELETE FROM venVendedores
+    DELETE FROM invBodegas
+    DELETE FROM venAnalisisVentas
+    DELETE FROM priUnidadesNegocio
+    DELETE FROM cobCobradores
     DELETE FROM priParametrosUsuario
     DELETE FROM Registro
 END

@@ -114,6 +114,19 @@ CREATE TABLE venEncabezado (
 )
 GO
 
+-- Documentos adjuntos a un registro (tabla, campo, valor)
+CREATE TABLE Documentos (
+    id int IDENTITY(1,1) PRIMARY KEY,
+    tabla varchar(100) NOT NULL,
+    campo varchar(100) NOT NULL,
+    valor varchar(100) NOT NULL,
+    nombre varchar(260) NULL,
+    archivo varbinary(max) NULL,
+    loging varchar(100) NULL,
+    fecing datetime NULL
+)
+GO
+
 -- Tickets del usuario (@abiertos = 1: solo los abiertos)
 CREATE PROCEDURE sp_postventa_cargaGrillaMenuPeldarex @login_id varchar(100), @abiertos int
 AS
