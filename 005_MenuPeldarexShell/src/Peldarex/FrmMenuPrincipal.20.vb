@@ -525,7 +525,8 @@ Partial Public Class FrmMenuPrincipal
         Catch ex As Exception
             Log(dirdellog, String.Format("ERROR – ‘{0}’", "Error Leyendo Usuario " & ex.Message), ex.StackTrace, False, MessageBoxIcon.Information, "Cuadro de Mensaje", False)
         End Try
-        logadmin = Obus.UsuarioAdmnistrador
+        ' Un SUPER administra como el ADM del contrato.
+        logadmin = Obus.UsuarioAdmnistrador OrElse Obus.UsuarioSuper
         logedit = False
 
         Dim avatar = MdlCacheAvatar.CargarAvatar(login_id, rutconexion)
@@ -627,6 +628,21 @@ Partial Public Class FrmMenuPrincipal
 
 #Region "Barra superior"
     ''' <summary>
+    ''' CONECTAR se ofrece en la página de ingreso. Con la sesión abierta en los módulos, ACTUALIZADOR queda para
+    ''' administradores y ADMIN para usuarios SUPER del ingreso Obus (paChallenge lo vuelve a revisar).
+    ''' </summary>
+    Private Sub PageLogin_VisibleChanged(sender As Object, e As EventArgs) Handles PageLogin.VisibleChanged, PageModulos.VisibleChanged
+        navConectar.Visible = PageLogin.Visible
+        If PageModulos.Visible Then
+            navActualizador.Visible = logadmin Or superAdmin
+            navAdmin.Visible = modalidadIngreso = enumModalidadIngreso.Obus AndAlso Obus.UsuarioSuper
+        ElseIf PageLogin.Visible Then
+            navActualizador.Visible = False
+            navAdmin.Visible = False
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Panel de super administrador: paChallenge solo acepta usuarios SUPER.
     ''' </summary>
     Private Sub navAdmin_Click(sender As Object, e As EventArgs) Handles navAdmin.Click
@@ -638,6 +654,7 @@ Partial Public Class FrmMenuPrincipal
         Dim aceptar As Action = Sub()
                                     superAdmin = True
                                     cerrar()
+                                    PageLogin_VisibleChanged(Me, EventArgs.Empty)
                                     MessageBoxEx.Show("Modo Super Administrador activado", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 End Sub
         panel = New paChallenge(cerrar, aceptar, MdlObusAuthentication.Obus)
