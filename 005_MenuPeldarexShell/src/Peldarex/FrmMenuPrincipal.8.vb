@@ -160,6 +160,12 @@ Partial Public Class FrmMenuPrincipal
         entradaSistema("Servicios", "ser", rutaServicios)
     End Sub
     Private Sub btnTicket_Click(sender As Object, e As EventArgs)
+        ' El ticket es del cliente de la conexión: su nombre, sucursales y contactos, y los tipos de caso.
+        txtRutCliente.Value = Val(rutconexion)
+        CargaClienteTicket()
+        cargaTipoCasos()
+        generaGrillaMisTicket()
+        PageSlider1.SelectedPage = PageTicket
     End Sub
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
         PageSlider1.SelectedPage = PageModulos
@@ -437,6 +443,7 @@ Partial Public Class FrmMenuPrincipal
         If txtNomCliente.Text <> "" And cmbSucursalCliente.Text <> "" Then
             Dim Fcontactos As FrmContactos
             Fcontactos = New FrmContactos(txtRutCliente.Text, txtDvCliente.Text, txtNomCliente.Text, cmbSucursalCliente.SelectedValue, cmbSucursalCliente.Text)
+            Fcontactos.ShowDialog()
             cargaContactos()
 
             If unContacto.LeerUno Then
@@ -496,7 +503,8 @@ Partial Public Class FrmMenuPrincipal
         Try
             ' Verificar que tengamos token, contrato y empresa
             If String.IsNullOrEmpty(tokenUsuario) Then
-                MessageBoxEx.Show("No hay sesión activa. Por favor inicie sesión nuevamente.", "Error SSO", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                ' Sin sesión Obus no hay portal: los tickets se crean y consultan en el menú.
+                btnTicket_Click(sender, e)
                 Return
             End If
 

@@ -130,7 +130,8 @@ Partial Public Class FrmMenuPrincipal
     End Sub
 
     Private Sub txtUsuarioNuevo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCargoUsuarioNuevo.KeyPress, txtDvUsuarioNuevo.KeyPress, txtUsuarioNuevo.KeyPress, txtNomUsuarioNuevo.KeyPress, txtApeUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevoRep.KeyPress, txtContraseñaUsuarioAdmin.KeyPress, txtRutUsuarioNuevo.KeyPress, txtEmailUsuarioNuevo.KeyPress, _
-        ConexionCmbRutConex.KeyPress, ConexionCmbServidores.KeyPress, ConexionTxtUsuario.KeyPress, ConexionTxtPass.KeyPress, LoginTxtUser.KeyPress, contratoEmpresaCmbNumeroContrato.KeyPress
+        ConexionCmbRutConex.KeyPress, ConexionCmbServidores.KeyPress, ConexionTxtUsuario.KeyPress, ConexionTxtPass.KeyPress, LoginTxtUser.KeyPress, contratoEmpresaCmbNumeroContrato.KeyPress, _
+        cmbComEmpresaConfi.KeyPress, cmbPaisEmpresaConfi.KeyPress, cmbRegEmpresaConfi.KeyPress, txtCiudadEmpresaConfi.KeyPress, txtCodActEcoEmpresaConfi.KeyPress, txtCodigoPostalEmpresaConfi.KeyPress, txtDireccionEmpresaConfi.KeyPress, txtGiroEmpresaConfi.KeyPress, txtNomFantasiaEmpresaConfi.KeyPress, txtNumLegalEmpresaConfi.KeyPress, txtRazonSocialEmpresaConfi.KeyPress, txtRepLegalEmpresaConfi.KeyPress, txtRutEmpresaConfi.KeyPress, txtRutRepLegalEmpresaConfi.KeyPress, cmbMesFactor.KeyPress, cmbPestañasFactores.KeyPress, txtPeriodoFactor.KeyPress, cmbSucursalCliente.KeyPress, cmbContactosCliente.KeyPress, cmbTipoCaso.KeyPress, txtEmailCliente.KeyPress
         ' Enter moves focus to the next control in tab order, like Tab.
         If e.KeyChar = Chr(Keys.Enter) Then
             GetNextControl(DirectCast(sender, Control), True).Focus()
