@@ -31,6 +31,21 @@ CREATE TABLE conCtacte (
     coment varchar(500) NULL,
     cuentaclientes varchar(50) NULL,
     cuentapago varchar(50) NULL,
+    discred varchar(20) NULL,
+    ingcte varchar(20) NULL,
+    codlis varchar(20) NULL,
+    codven varchar(20) NULL,
+    codcen varchar(20) NULL,
+    cobrador varchar(20) NULL,
+    ciudad varchar(100) NULL,
+    medpag varchar(20) NULL,
+    fantasia varchar(200) NULL,
+    retenedor varchar(20) NULL,
+    pais varchar(50) NULL,
+    logmod varchar(100) NULL,
+    fecmod datetime NULL,
+    logmodestado varchar(100) NULL,
+    fecmodestado datetime NULL,
     PRIMARY KEY (rutcte, tipo)
 )
 GO

@@ -192,9 +192,9 @@ Partial Public Class FrmMenuPrincipal
                 Dim dataTable As New System.Data.DataTable("Sucursales")
                 comando.Fill(dataTable)
                 With cmbSucursalCliente
-                    .DataSource = dataTable
                     .DisplayMember = "nomsuc"
                     .ValueMember = "codsuc"
+                    .DataSource = dataTable
                 End With
             End Using
 
@@ -224,9 +224,9 @@ Partial Public Class FrmMenuPrincipal
                 Dim dataTable As New System.Data.DataTable("Tabla")
                 comando.Fill(dataTable)
                 With cmbContactosCliente
-                    .DataSource = dataTable
                     .DisplayMember = "nomcon"
                     .ValueMember = "codcon"
+                    .DataSource = dataTable
                 End With
                 ' Starting on the placeholder forces the user to pick a contact before reporting.
                 cmbContactosCliente.SelectedValue = 0

@@ -1,0 +1,249 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Peldarex
+
+''' <summary>
+''' Lo que hay tras el ingreso: pestañas de configuración, conexiones, tickets y el sensor de sesión.
+''' Cada prueba entra como lo hace el programa (ingreso tradicional y empresa) con filas propias.
+''' </summary>
+Public Class ConfiguracionTests
+
+    Private Shared ReadOnly azar As New Random()
+
+    Private Shared Function Numero(minimo As Integer, maximo As Integer) As Integer
+        SyncLock azar
+            Return azar.Next(minimo, maximo)
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Un administrador con contrato (cupos dados), clave en la plataforma y una empresa asignada.
+    ''' </summary>
+    Private Class Admin
+        Public Login As String = "a" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        Public Clave As String = "claveAdm"
+        Public RutCliente As String = Numero(1000000, 9999999).ToString
+        Public IdContrato As Integer = Numero(100000, 999999)
+        Public RutEmpresa As Integer = Numero(10000000, 99999999)
+    End Class
+
+    Private Shared Function CrearAdmin(maxEmpresas As Integer, maxUsuarios As Integer) As Admin
+        Dim a As New Admin
+        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, @p1, 1, 0)", a.IdContrato, a.RutCliente)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosDetallesErp (idContrato, maxEmpresas, maxUsuarios) VALUES (@p0, @p1, @p2)", a.IdContrato, maxEmpresas, maxUsuarios)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosAutenticacion (idTipoUsuario, loginUsuario, claveUsuario) VALUES (2, @p0, @p1)", a.Login, a.Clave)
+        Dim idUsuario As Integer = CInt(Valor("AutoServicio", "SELECT idUsuario FROM UsuariosAutenticacion WHERE loginUsuario = @p0", a.Login))
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 2, 1)", idUsuario, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM, idUsuario, idContrato) VALUES (@p0, @p1, @p2, 1, 0, @p3, @p4)",
+                 a.Login, a.Clave, a.RutCliente, idUsuario, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, @p3, @p4)",
+                 a.RutEmpresa, dv(a.RutEmpresa.ToString), "Empresa " & a.RutEmpresa, a.RutCliente, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", a.RutEmpresa, a.Login)
+        Ejecutar("master", "CREATE DATABASE PELDAREX_" & a.RutEmpresa)
+        Return a
+    End Function
+
+    ''' <summary>
+    ''' El menú con su config.ini; ingreso tradicional, empresa y, si se pide, la configuración.
+    ''' </summary>
+    Private Shared Function Entrar(a As Admin, Optional configurar As Boolean = True, Optional iniExtra As String = "") As FrmMenuPrincipal
+        PrepararConfig(0, a.RutCliente)
+        If iniExtra <> "" Then IO.File.AppendAllText(dirini, iniExtra)
+        StrConAdmin = Sql.CadenaConexion("AutoServicio")
+        StrConTicket = Sql.CadenaConexion("PELDAREX_00000000")
+        Dim f = NuevoMenu()
+        f.LoginTxtUser.Text = a.Login
+        f.LoginTxtPassword.Text = a.Clave
+        Assert.Empty(Mensajes(Sub() f.LoginBtnIngresar.PerformClick()))
+        Assert.Empty(Mensajes(Sub() f.btnIngresarCliente.PerformClick()))
+        Assert.Same(f.PageModulos, f.PageSlider1.SelectedPage)
+        If configurar Then
+            Assert.Empty(Mensajes(Sub() Clic(f.navConfigurar)))
+            Assert.Same(f.PageConfigurar, f.PageSlider1.SelectedPage)
+        End If
+        Return f
+    End Function
+
+    Private Shared Sub Evento(c As Object, metodo As String, args As EventArgs)
+        Dim t As Type = c.GetType()
+        Dim m As MethodInfo = Nothing
+        While m Is Nothing AndAlso t IsNot Nothing
+            m = t.GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            t = t.BaseType
+        End While
+        m.Invoke(c, {args})
+    End Sub
+
+    <Fact>
+    Public Sub UsuarioNuevo_SeGrabaYSeLeeDeVuelta()
+        Dim a = CrearAdmin(1, 5)
+        Dim f = Entrar(a)
+        Try
+            f.TabControl1.SelectedTab = f.TabItemUsuarios
+            Dim login = "n" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+            f.txtUsuarioNuevo.Text = login
+            Evento(f.txtUsuarioNuevo, "OnLeave", EventArgs.Empty)
+            Assert.True(usuarioNuevo)
+            f.txtNomUsuarioNuevo.Text = "Rosa"
+            f.txtApeUsuarioNuevo.Text = "Pérez"
+            f.txtRutUsuarioNuevo.Value = 12345678
+            f.txtCargoUsuarioNuevo.Text = "Contadora"
+            f.txtEmailUsuarioNuevo.Text = "rosa@otra.cl"
+            f.txtContraseñaUsuarioNuevo.Text = "nueva1"
+            f.txtContraseñaUsuarioNuevoRep.Text = "nueva1"
+            f.txtContraseñaUsuarioAdmin.Text = a.Clave
+            f.RdbEditor.Checked = True
+            f.chkUsuarioActivo.Checked = True
+
+            Dim textos = Mensajes(Sub() f.btnGuardarUsuarioNuevo.PerformClick())
+
+            Assert.Equal(1, textos.Count)
+            Assert.Contains("Datos Guardados Correctamente", textos(0))
+            Assert.Equal("", f.txtNomUsuarioNuevo.Text)
+            Assert.Equal("nueva1", Valor("AutoServicio", "SELECT claveUsuario FROM UsuariosAutenticacion WHERE loginUsuario = @p0", login))
+
+            f.txtUsuarioNuevo.Text = login
+            Evento(f.txtUsuarioNuevo, "OnLeave", EventArgs.Empty)
+            Assert.False(usuarioNuevo)
+            Assert.False(f.txtUsuarioNuevo.Enabled)
+            Assert.Equal("Rosa", f.txtNomUsuarioNuevo.Text)
+            Assert.Equal("Contadora", f.txtCargoUsuarioNuevo.Text)
+            Assert.Equal(12345678, f.txtRutUsuarioNuevo.Value)
+            Assert.True(f.RdbEditor.Checked)
+            Assert.Equal(a.IdContrato, f.txtIdContratoUsuario.Value)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UsuarioNuevo_ConElCupoLlenoNoSeCrea()
+        Dim a = CrearAdmin(1, 1)
+        Dim f = Entrar(a)
+        Try
+            f.TabControl1.SelectedTab = f.TabItemUsuarios
+            Dim login = "n" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+            f.txtUsuarioNuevo.Text = login
+            Evento(f.txtUsuarioNuevo, "OnLeave", EventArgs.Empty)
+            f.txtNomUsuarioNuevo.Text = "Rosa"
+            f.txtRutUsuarioNuevo.Value = 12345678
+            f.txtCargoUsuarioNuevo.Text = "Contadora"
+            f.txtEmailUsuarioNuevo.Text = "rosa@otra.cl"
+            f.txtContraseñaUsuarioNuevo.Text = "nueva1"
+            f.txtContraseñaUsuarioNuevoRep.Text = "nueva1"
+            f.txtContraseñaUsuarioAdmin.Text = a.Clave
+
+            Dim textos = Mensajes(Sub() f.btnGuardarUsuarioNuevo.PerformClick())
+
+            Assert.Contains(textos, Function(t) t.Contains("limite de cantidad de usuarios"))
+            Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM Usuarios WHERE login = @p0", login)))
+            Assert.Equal(0, CInt(Valor("AutoServicio", "SELECT COUNT(*) FROM UsuariosAutenticacion WHERE loginUsuario = @p0", login)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Factores_SeInsertanYLuegoSeActualizan()
+        Dim a = CrearAdmin(1, 1)
+        Dim f = Entrar(a)
+        Try
+            f.TabControl1.SelectedTab = f.TabItemFactores
+            Dim periodo As Integer = Numero(1901, 2000)
+            f.cmbMesFactor.SelectedIndex = 2
+            f.txtPeriodoFactor.Value = periodo
+            Dim filas As Integer = f.dgvFactores.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow)
+            Assert.True(filas > 0)
+            For Each r As DataGridViewRow In f.dgvFactores.Rows
+                r.Cells(f.columnFactorValor.Index).Value = 10 + r.Index
+            Next
+
+            Assert.Contains("Factores guardados correctamente", Mensajes(Sub() f.btnGuardarFactores.PerformClick()).Single())
+            Assert.Equal(filas, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM remFactores WHERE periodo = @p0 AND mes = 3", periodo)))
+
+            Dim codigo = f.dgvFactores.Rows(0).Cells(0).Value
+            f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value = 4321
+            Assert.Contains("Factores guardados correctamente", Mensajes(Sub() f.btnGuardarFactores.PerformClick()).Single())
+            Assert.Equal(filas, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM remFactores WHERE periodo = @p0 AND mes = 3", periodo)))
+            Assert.Equal("4321", CStr(Valor("PELDAREX", "SELECT valor FROM remFactores WHERE periodo = @p0 AND mes = 3 AND codigo = @p1", periodo, codigo)))
+            Assert.Equal(4321D, CDec(f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Conexiones_DesconectarBorraLaSesionDeEsaFila()
+        Dim a = CrearAdmin(1, 1)
+        Ejecutar("PELDAREX", "INSERT INTO ObusToken (contrato, usuario, token, host, fecha) VALUES (@p0, @p1, 't1', 'equipo1', GETDATE())", a.IdContrato, a.Login)
+        Ejecutar("PELDAREX", "INSERT INTO ObusToken (contrato, usuario, token, host, fecha) VALUES (@p0, @p1, 't2', 'equipo2', GETDATE())", a.IdContrato + 1, a.Login)
+        Dim f = Entrar(a)
+        Try
+            Assert.Equal(2, f.dgvConexiones.Rows.Count)
+            Dim fila = f.dgvConexiones.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(f.columnHost.Index).Value) = "equipo1")
+
+            Evento(f.dgvConexiones, "OnCellContentClick", New DataGridViewCellEventArgs(f.columnAccion.Index, fila.Index))
+
+            Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM ObusToken WHERE usuario = @p0 AND contrato = @p1", a.Login, a.IdContrato)))
+            Assert.Equal(1, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM ObusToken WHERE usuario = @p0", a.Login)))
+            Assert.Equal(1, f.dgvConexiones.Rows.Count)
+            Assert.Equal("equipo2", CStr(f.dgvConexiones.Rows(0).Cells(f.columnHost.Index).Value))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Ticket_SeCreaYApareceEnMisTickets()
+        Dim a = CrearAdmin(1, 1)
+        Ejecutar("PELDAREX_00000000", "INSERT INTO conCtacte (rutcte, tipo, nomcte) VALUES (@p0, 1, 'CLIENTE DE PRUEBA')", a.RutCliente)
+        Ejecutar("PELDAREX_00000000", "INSERT INTO ConSucursales (rutcte, codsuc, nomsuc) VALUES (@p0, 1, 'CASA MATRIZ')", a.RutCliente)
+        Ejecutar("PELDAREX_00000000", "INSERT INTO conContactos (rutcte, codsuc, codcon, nomcon, emacon, foncon1) VALUES (@p0, 1, 7, 'JUANA', 'juana@cliente.cl', '221234')", a.RutCliente)
+        Dim f = Entrar(a, configurar:=False)
+        Try
+            Assert.Empty(Mensajes(Sub() f.btnAyuda.PerformClick()))
+            Assert.Same(f.PageTicket, f.PageSlider1.SelectedPage)
+            Assert.Equal("CLIENTE DE PRUEBA", f.txtNomCliente.Text)
+            f.cmbContactosCliente.SelectedValue = 7
+            Assert.Equal("juana@cliente.cl", f.txtEmailCliente.Text)
+            Dim comentario = "No imprime " & Numero(1000, 9999)
+            f.txtComentarioCaso.Text = comentario
+
+            Dim textos = Mensajes(Sub() f.btnReportarCaso.PerformClick())
+
+            Assert.Contains(textos, Function(t) t.Contains("Ingresado correctamente"))
+            Dim fila = f.dgvTicket.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(f.dgvTicketComentarioCaso.Index).Value) = comentario)
+            Assert.Equal(folio, CStr(fila.Cells(f.dgvTicketNumTicket.Index).Value))
+            Assert.Equal(a.Login, CStr(Valor("PELDAREX_00000000", "SELECT usuariocliente FROM postventaCasos WHERE numcaso = @p0", CInt(folio))))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FinalizarSesionRemota_CierraElMenu()
+        Dim a = CrearAdmin(1, 1)
+        Dim f = Entrar(a, configurar:=False, iniExtra:="[SENSORBD]" & vbLf & "TIEMPO=1" & vbLf)
+        ' La sesión del módulo abierto: su fila [Log] y su conexión a la base de la empresa.
+        Insertar_Log(True)
+        Using cn As New SqlConnection(Sql.CadenaConexion("PELDAREX_" & a.RutEmpresa))
+            cn.Open()
+            Try
+                ' Otro equipo finaliza la sesión.
+                Ejecutar("PELDAREX", "UPDATE [Log] SET estado = 1 WHERE login_id = @p0 AND hostprocess = @p1", a.Login, Process.GetCurrentProcess().Id)
+                Dim limite = Date.Now.AddSeconds(20)
+                While Not f.IsDisposed AndAlso Date.Now < limite
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+                Assert.True(terminarapp)
+                Assert.True(f.IsDisposed)
+            Finally
+                terminarapp = False
+                f.Dispose()
+            End Try
+        End Using
+    End Sub
+
+End Class
