@@ -21,11 +21,12 @@ public Dictionary<string, string> dicDirectorios = new Dictionary<string, string
 public Dictionary<string, string> dicDirectoriosFTP = new Dictionary<string, string>();        // MODULO, ACCESO FTP DE INSTALADOR
         #endregion Diccionarios Globales
 
-        string[] argumento = Microsoft.VisualBasic.Strings.Split(Microsoft.VisualBasic.Interaction.Command(), "&&&", -1, Microsoft.VisualBasic.CompareMethod.Binary);
+        string[] argumento = ClsMetodos.LeerArgumentos(Microsoft.VisualBasic.Interaction.Command());
         public ActualizarModulo()
         {
             InitializeComponent();
 
+            InicializarDiccionarios();
             CargarDiccionarios_GUID_Ver(); // Estos son indispensabels
 
 
@@ -249,8 +250,7 @@ public Dictionary<string, string> dicDirectoriosFTP = new Dictionary<string, str
         {
             dicAplicacionesGuid.Clear();
             dicAplicacionesVer.Clear();
-            Type installer_type = Type.GetTypeFromProgID("WindowsInstaller.Installer");
-            WindowsInstaller.Installer installer = (WindowsInstaller.Installer)Activator.CreateInstance(installer_type);
+            WindowsInstaller.Installer installer = new WindowsInstaller.Installer();
 
             WindowsInstaller.StringList productCodeList = installer.Products;
 

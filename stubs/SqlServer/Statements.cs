@@ -46,7 +46,10 @@ sealed partial class Engine
             names = spec.SelectElements.Cast<SelectScalarExpression>().Select(e =>
                 e.ColumnName?.Value ?? (e.Expression is ColumnReferenceExpression cr && cr.MultiPartIdentifier != null
                     ? cr.MultiPartIdentifier.Identifiers.Last().Value : "")).ToList();
-        var (cols, rows) = Read(r, names);
+        List<string> hints = null;
+        if (spec != null && spec.SelectElements.All(e => e is SelectScalarExpression))
+            hints = spec.SelectElements.Cast<SelectScalarExpression>().Select(e => TypeHint(e.Expression, sc)).ToList();
+        var (cols, rows) = Read(r, names, hints);
         Sink.Result(cols, rows);
         Done(sc, CmdSelect, rows.Count);
     }
@@ -240,12 +243,57 @@ sealed partial class Engine
     }
 
     // ---- results ---------------------------------------------------------------------------------------------------
-    static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names)
+    // Declared type of an expression whose SQLite result has none (GETDATE(), CONVERT, variables).
+    static string TypeHint(ScalarExpression e, Scope sc)
+    {
+        switch (e)
+        {
+            case ParenthesisExpression p: return TypeHint(p.Expression, sc);
+            case ConvertCall c: return Translator.TypeText(c.DataType);
+            case CastCall c: return Translator.TypeText(c.DataType);
+            case TryConvertCall c: return Translator.TypeText(c.DataType);
+            case VariableReference v: return sc.Types.TryGetValue(Translator.VarName(v.Name), out var t) ? t : null;
+            case ParameterlessCall p when p.ParameterlessCallType == ParameterlessCallType.CurrentTimestamp: return "datetime";
+            case FunctionCall f:
+                var n = f.FunctionName.Value.ToUpperInvariant();
+                if (n is "GETDATE" or "GETUTCDATE" or "SYSDATETIME" or "DATEADD" or "EOMONTH") return "datetime";
+                if (n is "COUNT" or "LEN" or "CHARINDEX" or "DATEDIFF" or "DATEPART" or "YEAR" or "MONTH" or "DAY") return "int";
+                if (n is "ISNULL" or "COALESCE" && f.Parameters.Count > 0) return TypeHint(f.Parameters[0], sc);
+                return null;
+        }
+        return null;
+    }
+
+    // GetDataTypeName drops "(p,s)"; the declared type of a plain column comes from its table.
+    static string FullType(SqliteDataReader r, int i)
+    {
+        try
+        {
+            var row = r.GetSchemaTable().Rows[i];
+            var t = row["BaseTableName"] as string; var col = row["BaseColumnName"] as string; var sch = row["BaseSchemaName"] as string ?? "main";
+            if (t == null || col == null) return null;
+            using var cmd = new SqliteCommand($"SELECT type FROM {sch}.pragma_table_info(@t) WHERE name = @c", Current);
+            cmd.Parameters.AddWithValue("@t", t); cmd.Parameters.AddWithValue("@c", col);
+            return cmd.ExecuteScalar() as string;
+        }
+        catch (Exception) { return null; }
+    }
+
+    static SqliteConnection Current;
+
+    static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names, List<string> hints = null)
     {
         int n = r.FieldCount;
         var rows = new List<object[]>();
         var decl = new string[n];
-        for (int i = 0; i < n; i++) { try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { } }
+        for (int i = 0; i < n; i++)
+        {
+            try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { }
+            if (decl[i] is "decimal" or "numeric") decl[i] = FullType(r, i) ?? decl[i];
+            // Upper-case storage classes mean SQLite had no declared type (an expression): type from hints or values.
+            if (decl[i] is "INTEGER" or "TEXT" or "REAL" or "BLOB") decl[i] = null;
+            if (hints != null && hints.Count == n && hints[i] != null && decl[i] == null) decl[i] = hints[i];
+        }
         while (r.Read())
         {
             var row = new object[n];
@@ -294,6 +342,7 @@ sealed partial class Engine
         if (vals.All(v => v is long)) { c.Kind = vals.All(v => (long)v is >= int.MinValue and <= int.MaxValue) ? Kind.Int4 : Kind.Int8; return; }
         if (vals.All(v => v is long or double)) { c.Kind = Kind.Flt; return; }
         if (vals.All(v => v is byte[])) { c.Kind = Kind.VarBin; return; }
+        if (vals.All(v => v is string s && s.Length == 23 && s[4] == '-' && s[10] == ' ' && ToDate(s) != null)) { c.Kind = Kind.DateTime; return; }
         c.Kind = vals.Any(v => v is string s && s.Length > 4000) ? Kind.NVarMax : Kind.NVar;
     }
 
@@ -422,6 +471,13 @@ sealed partial class Engine
         Db.CreateFunction("tsql_charindex", (string n, string h, long s) => n == null || h == null ? null : (object)(long)(h.IndexOf(n, (int)Math.Max(0, s - 1), StringComparison.OrdinalIgnoreCase) + 1), true);
         Db.CreateFunction("tsql_right", (string s, long n) => s == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n)), true);
         Db.CreateFunction("tsql_replicate", (string s, long n) => s == null ? null : string.Concat(Enumerable.Repeat(s, (int)Math.Max(0, n))), true);
+        Db.CreateFunction("tsql_serverproperty", (string p) => p?.ToLowerInvariant() switch
+        {
+            "instancedefaultdatapath" or "instancedefaultlogpath" => dataDir.TrimEnd('/') + "/",
+            "productversion" => "15.0.2000.5", "productlevel" => "RTM", "edition" => "Developer Edition (64-bit)",
+            "servername" or "machinename" => "localhost", "collation" => "SQL_Latin1_General_CP1_CI_AS", "engineedition" => "3",
+            _ => null
+        }, true);
         Db.CreateFunction("tsql_newid", () => Guid.NewGuid().ToString().ToUpperInvariant(), false);
         Db.CreateFunction("tsql_floor", (double x) => Math.Floor(x), true);
         Db.CreateFunction("tsql_ceiling", (double x) => Math.Ceiling(x), true);
