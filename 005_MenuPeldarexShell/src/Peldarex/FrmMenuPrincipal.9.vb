@@ -65,6 +65,8 @@ Partial Public Class FrmMenuPrincipal
             Me.TabItemConexiones.Visible = False
         End If
 
+        ' La empresa de la pestaña EMPRESAS (consultar, crear, editar), también sin haber abierto un módulo.
+        laEmpresa = New Empresas(StrCon)
         limpiarEmpresaConfi()
 
         CargaCombosPerfiles()

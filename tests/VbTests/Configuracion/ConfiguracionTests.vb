@@ -28,7 +28,7 @@ Public Class ConfiguracionTests
         Public RutEmpresa As Integer = Numero(10000000, 99999999)
     End Class
 
-    Private Shared Function CrearAdmin(maxEmpresas As Integer, maxUsuarios As Integer) As Admin
+    Private Shared Function CrearAdmin(maxEmpresas As Integer, maxUsuarios As Integer, Optional desdePlantilla As Boolean = False) As Admin
         Dim a As New Admin
         Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, @p1, 1, 0)", a.IdContrato, a.RutCliente)
         Ejecutar("AutoServicio", "INSERT INTO ContratosDetallesErp (idContrato, maxEmpresas, maxUsuarios) VALUES (@p0, @p1, @p2)", a.IdContrato, maxEmpresas, maxUsuarios)
@@ -40,7 +40,12 @@ Public Class ConfiguracionTests
         Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, @p3, @p4)",
                  a.RutEmpresa, dv(a.RutEmpresa.ToString), "Empresa " & a.RutEmpresa, a.RutCliente, a.IdContrato)
         Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", a.RutEmpresa, a.Login)
-        Ejecutar("master", "CREATE DATABASE PELDAREX_" & a.RutEmpresa)
+        If desdePlantilla Then
+            Ejecutar("PELDAREX", "EXEC nueva_empresa 'PLANTILLA', @p0", a.RutEmpresa.ToString)
+            Ejecutar("PELDAREX", "EXEC nueva_empresa_archivo 'PLANTILLA', @p0", a.RutEmpresa.ToString)
+        Else
+            Ejecutar("master", "CREATE DATABASE PELDAREX_" & a.RutEmpresa)
+        End If
         Return a
     End Function
 
@@ -139,6 +144,65 @@ Public Class ConfiguracionTests
             Assert.Contains(textos, Function(t) t.Contains("limite de cantidad de usuarios"))
             Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM Usuarios WHERE login = @p0", login)))
             Assert.Equal(0, CInt(Valor("AutoServicio", "SELECT COUNT(*) FROM UsuariosAutenticacion WHERE loginUsuario = @p0", login)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Crea la empresa rut copiando la del administrador, elegida en AyuEmpresas; devuelve los mensajes.
+    ''' </summary>
+    Private Shared Function CrearEmpresa(f As FrmMenuPrincipal, rut As Integer) As List(Of String)
+        f.txtRutEmpresaConfi.Value = rut
+        Evento(f.txtRutEmpresaConfi, "OnLeave", EventArgs.Empty)
+        Assert.True(f.chkNuevaEmpresa.Checked)
+        f.txtRazonSocialEmpresaConfi.Text = "Nueva " & rut
+        f.txtGiroEmpresaConfi.Text = "Comercio"
+        f.txtDireccionEmpresaConfi.Text = "Calle 1"
+        f.cmbRegEmpresaConfi.SelectedIndex = 0
+        f.cmbComEmpresaConfi.SelectedIndex = 0
+        f.cmbPaisEmpresaConfi.SelectedIndex = 0
+        f.bntSiguienteEmpresaConfi.PerformClick()
+        Dim textos As New List(Of String)
+        Dim reloj As New Timer With {.Interval = 50}
+        AddHandler reloj.Tick, Sub()
+                                   For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       If Not m.Modal Then Continue For
+                                       If TypeOf m Is AyuEmpresas Then
+                                           If DirectCast(m, AyuEmpresas).dgvLista.Rows.Count > 0 Then DirectCast(m, AyuEmpresas).btnAceptar.PerformClick()
+                                       ElseIf m.Visible Then
+                                           textos.Add(m.Text & " | " & String.Join(" | ", m.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(m)))))
+                                           m.DialogResult = DialogResult.OK
+                                       End If
+                                   Next
+                               End Sub
+        reloj.Start()
+        Try
+            f.bntGuardarEmpresaConfi.PerformClick()
+            Application.DoEvents()
+        Finally
+            reloj.Dispose()
+        End Try
+        Return textos
+    End Function
+
+    <Fact>
+    Public Sub Empresa_DentroDelCupoSeCreaYPasadoElCupoSeRechaza()
+        Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
+        Dim f = Entrar(a)
+        Try
+            Dim primera As Integer = Numero(10000000, 99999999)
+            Dim textos = CrearEmpresa(f, primera)
+            Assert.Contains(textos, Function(t) t.Contains("Empresa Creada Correctamente"))
+            Assert.Equal(1, CInt(Valor("AutoServicio", "SELECT COUNT(*) FROM ContratosEmpresas WHERE idContrato = @p0 AND numeroLegal = @p1", a.IdContrato, primera.ToString)))
+            Assert.Equal(1, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM Empresas WHERE rut = @p0", primera)))
+            Assert.Equal(1, CInt(Valor("master", "SELECT COUNT(*) FROM sys.databases WHERE name = @p0", "PELDAREX_" & primera)))
+
+            Dim segunda As Integer = primera + 1
+            textos = CrearEmpresa(f, segunda)
+            Assert.Contains(textos, Function(t) t.Contains("limite de cantidad de empresas"))
+            Assert.Equal(0, CInt(Valor("AutoServicio", "SELECT COUNT(*) FROM ContratosEmpresas WHERE numeroLegal = @p0", segunda.ToString)))
+            Assert.Equal(0, CInt(Valor("master", "SELECT COUNT(*) FROM sys.databases WHERE name = @p0", "PELDAREX_" & segunda)))
         Finally
             f.Dispose()
         End Try
