@@ -133,7 +133,7 @@ Partial Public Class FrmMenuPrincipal
             Dim cmd As New SqlCommand(sSQL, cn)
             parametrosUsuario(cmd)
             cmd.Parameters.Add(New SqlParameter("@clave", SqlDbType.VarChar, 50)).Value = txtContraseñaUsuarioNuevo.Text
-            cmd.Parameters.AddWithValue("@rutcliente", Val(rutconexion))
+            cmd.Parameters.AddWithValue("@rutcliente", CInt(Val(rutconexion)))
             cmd.Parameters.AddWithValue("@idUsuario", idUsuarioNuevo)
             cmd.Parameters.AddWithValue("@idContrato", idContrato)
             cn.Open()
@@ -214,7 +214,7 @@ Partial Public Class FrmMenuPrincipal
         Using cn As New SqlConnection(BuildConnString("Peldarex"))
             Dim da As New SqlDataAdapter(sSQL, cn)
             da.SelectCommand.Parameters.AddWithValue("@login", txtUsuarioNuevo.Text)
-            da.SelectCommand.Parameters.AddWithValue("@rutcliente", Val(rutconexion))
+            da.SelectCommand.Parameters.AddWithValue("@rutcliente", CInt(Val(rutconexion)))
             da.Fill(dt)
         End Using
 
@@ -338,12 +338,12 @@ Partial Public Class FrmMenuPrincipal
                 Dim sSQL As String = "UPDATE PELDAREX.dbo.Usuarios SET perfilVen = @ven, perfilInv = @inv, perfilCon = @con,"
                 sSQL &= " perfilFin = @fin, perfilPro = @pro, perfilRem = @rem WHERE login = @login"
                 Dim cmd As New SqlCommand(sSQL, cn)
-                cmd.Parameters.AddWithValue("@ven", Val(cmbVentas.SelectedValue & ""))
-                cmd.Parameters.AddWithValue("@inv", Val(cmbInventario.SelectedValue & ""))
-                cmd.Parameters.AddWithValue("@con", Val(cmbContabilidad.SelectedValue & ""))
-                cmd.Parameters.AddWithValue("@fin", Val(cmbFinanzas.SelectedValue & ""))
-                cmd.Parameters.AddWithValue("@pro", Val(cmbProduccion.SelectedValue & ""))
-                cmd.Parameters.AddWithValue("@rem", Val(cmbRemuneraciones.SelectedValue & ""))
+                cmd.Parameters.AddWithValue("@ven", CInt(Val(cmbVentas.SelectedValue & "")))
+                cmd.Parameters.AddWithValue("@inv", CInt(Val(cmbInventario.SelectedValue & "")))
+                cmd.Parameters.AddWithValue("@con", CInt(Val(cmbContabilidad.SelectedValue & "")))
+                cmd.Parameters.AddWithValue("@fin", CInt(Val(cmbFinanzas.SelectedValue & "")))
+                cmd.Parameters.AddWithValue("@pro", CInt(Val(cmbProduccion.SelectedValue & "")))
+                cmd.Parameters.AddWithValue("@rem", CInt(Val(cmbRemuneraciones.SelectedValue & "")))
                 cmd.Parameters.AddWithValue("@login", txtUsuarioEmpresa.Text)
                 cn.Open()
                 cmd.ExecuteNonQuery()
@@ -371,12 +371,12 @@ Partial Public Class FrmMenuPrincipal
         End Try
         If dt.Rows.Count > 0 Then
             Dim fila As DataRow = dt.Rows(0)
-            CmbCodSucUsuario.SelectedValue = fila("codsuc")
-            CmbCodvenUsuario.SelectedValue = fila("codvendedor")
-            CmbCodbodUsuario.SelectedValue = fila("codbodega")
-            CmbCodAnaUsuario.SelectedValue = fila("codanaventa")
-            CmbUniNegUsuario.SelectedValue = fila("codunineg")
-            CmbCobradorUsuario.SelectedValue = fila("codcobrador")
+            CmbCodSucUsuario.SelectedValue = CInt(Val(fila("sucursal") & ""))
+            CmbCodvenUsuario.SelectedValue = CInt(Val(fila("vendedor") & ""))
+            CmbCodbodUsuario.SelectedValue = CInt(Val(fila("bodega") & ""))
+            CmbCodAnaUsuario.SelectedValue = CInt(Val(fila("analisisventa") & ""))
+            CmbUniNegUsuario.SelectedValue = CInt(Val(fila("unineg") & ""))
+            CmbCobradorUsuario.SelectedValue = CInt(Val(fila("cobrador") & ""))
         End If
         PageSliderUsuarios.SelectedPage = PageParametrosUsuarios
     End Sub
