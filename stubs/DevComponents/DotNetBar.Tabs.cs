@@ -93,17 +93,6 @@ namespace DevComponents.DotNetBar
         }
 
         public TabsCollection Tabs { get; } = new TabsCollection();
-
-        /// <summary>El área de los paneles queda bajo la tira (el Dock de Mono no descuenta Padding en un Control).</summary>
-        public override Rectangle DisplayRectangle
-        {
-            get
-            {
-                Rectangle r = ClientRectangle;
-                return new Rectangle(r.X, r.Y + AltoTira, r.Width, Math.Max(0, r.Height - AltoTira));
-            }
-        }
-
         public bool CanReorderTabs { get; set; }
         public Font SelectedTabFont { get; set; }
         public eTabStripStyle Style { get; set; } = eTabStripStyle.Flat;
