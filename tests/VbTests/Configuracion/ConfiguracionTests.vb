@@ -209,6 +209,30 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
+    Public Sub Perfiles_SeGrabanEnElUsuario()
+        Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
+        Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
+        Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO remPerfiles (Codigo, Nombre) VALUES (2, 'CONSULTA')")
+        Dim f = Entrar(a)
+        Try
+            f.TabControl1.SelectedTab = f.TabItemUsuarios
+            f.PageSliderUsuarios.SelectedPage = f.PagePerfilUsuario
+            f.txtUsuarioEmpresa.Text = a.Login
+            f.cmbVentas.SelectedValue = 3
+            f.cmbRemuneraciones.SelectedValue = 2
+            f.cmbInventario.SelectedValue = 0
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.btnGuardarPerfil.PerformClick()).Single())
+
+            Assert.Equal(3, CInt(Valor("PELDAREX", "SELECT perfilVen FROM Usuarios WHERE login = @p0", a.Login)))
+            Assert.Equal(2, CInt(Valor("PELDAREX", "SELECT perfilRem FROM Usuarios WHERE login = @p0", a.Login)))
+            Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT perfilInv FROM Usuarios WHERE login = @p0", a.Login)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Factores_SeInsertanYLuegoSeActualizan()
         Dim a = CrearAdmin(1, 1)
         Dim f = Entrar(a)
