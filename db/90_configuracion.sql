@@ -56,9 +56,9 @@ GO
 USE Peldarex_Web_Cobranza
 GO
 
--- Una suscripción es el correo, la hora de envío (0-23) y el rut de la empresa juntos
-CREATE TABLE NotificadorSubscripcion (
-    email varchar(100) NOT NULL,
+-- Una suscripción es el correo, la hora de envío (0-23) y el rut del cliente juntos
+CREATE TABLE NotificadorRecaudo (
+    email varchar(200) NOT NULL,
     nombre varchar(200) NULL,
     rut bigint NOT NULL,
     razonSocial varchar(200) NULL,

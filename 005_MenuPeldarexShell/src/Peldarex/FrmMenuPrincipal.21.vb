@@ -387,7 +387,7 @@ Partial Public Class FrmMenuPrincipal
 
     Private Sub btnServiciosIr_Click(sender As Object, e As EventArgs) Handles btnServiciosIr.Click
         If cmbServicios.SelectedItem Is NotificadorRecaudoDiario Then
-            Dim frm As New FrmNotificadorRecaudo(Val(rutconexion))
+            Dim frm As New FrmNotificadorRecaudo(CLng(Val(rutconexion)), lblEmpresa.Text)
             frm.ShowDialog()
         Else
             MessageBoxEx.Show("Seleccione Servicio", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

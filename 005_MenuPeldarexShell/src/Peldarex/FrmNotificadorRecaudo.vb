@@ -3,30 +3,31 @@ Imports DevComponents.DotNetBar
 
 Namespace Peldarex
 ''' <summary>
-''' Configuración del servicio NOTIFICADOR DE RECAUDO DIARIO: suscripciones (correo, nombre, empresa y
-''' hora de envío) en Peldarex_Web_Cobranza.dbo.NotificadorSubscripcion, la misma tabla que usa el
-''' menú WPF. Una suscripción es el correo, la hora y el rut de la empresa juntos.
+''' Configuración del servicio NOTIFICADOR DE RECAUDO DIARIO: suscripciones (correo, nombre y hora de
+''' envío) del cliente de la conexión en Peldarex_Web_Cobranza.dbo.NotificadorRecaudo, la misma tabla que
+''' usa el menú WPF. Una suscripción es el correo, la hora y el rut juntos.
 ''' </summary>
 Public Class FrmNotificadorRecaudo
     Inherits System.Windows.Forms.Form
 
-    Private Const Tabla As String = "Peldarex_Web_Cobranza.dbo.NotificadorSubscripcion"
+    Private Const Tabla As String = "Peldarex_Web_Cobranza.dbo.NotificadorRecaudo"
 
     Private ReadOnly rutCliente As Long
+    Private ReadOnly nombreEmpresa As String
     Friend WithEvents dgvSubscripciones As New DataGridView
     Friend WithEvents txtEmail As New TextBox
     Friend WithEvents txtNombre As New TextBox
-    Friend WithEvents cmbEmpresa As New ComboBox
     Friend WithEvents numHora As New NumericUpDown
     Friend WithEvents btnAgregar As New Button
     Friend WithEvents btnEliminar As New Button
     Friend WithEvents btnActivar As New Button
 
-    Public Sub New(rutCliente As Long)
+    Public Sub New(rutCliente As Long, nombreEmpresa As String)
         Me.rutCliente = rutCliente
+        Me.nombreEmpresa = nombreEmpresa
         Text = "NOTIFICADOR DE RECAUDO DIARIO"
         StartPosition = FormStartPosition.CenterParent
-        ClientSize = New Size(640, 380)
+        ClientSize = New Size(640, 350)
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
@@ -47,23 +48,18 @@ Public Class FrmNotificadorRecaudo
         numHora.Minimum = 0
         numHora.Maximum = 23
         numHora.Value = 8
-        y += 30
-        Controls.Add(New Label With {.Text = "Empresa", .Bounds = New Rectangle(10, y, 60, 20)})
-        cmbEmpresa.SetBounds(70, y, 460, 22)
-        cmbEmpresa.DropDownStyle = ComboBoxStyle.DropDownList
         y += 32
         btnAgregar.Text = "Agregar"
-        btnAgregar.SetBounds(330, y, 95, 26)
+        btnAgregar.SetBounds(290, y, 95, 26)
+        btnEliminar.SetBounds(390, y, 95, 26)
         btnEliminar.Text = "Eliminar"
-        btnEliminar.SetBounds(430, y, 95, 26)
         btnActivar.Text = "Activar/Desactivar"
-        btnActivar.SetBounds(530, y, 100, 26)
-        Controls.AddRange(New Control() {dgvSubscripciones, txtEmail, txtNombre, numHora, cmbEmpresa, btnAgregar, btnEliminar, btnActivar})
+        btnActivar.SetBounds(490, y, 140, 26)
+        Controls.AddRange(New Control() {dgvSubscripciones, txtEmail, txtNombre, numHora, btnAgregar, btnEliminar, btnActivar})
     End Sub
 
     Private Sub FrmNotificadorRecaudo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
-            cargaEmpresas()
             cargaGrilla()
         Catch ex As Exception
             Log(dirdellog, String.Format("ERROR – ‘{0}’", "Notificador de recaudo " & ex.Message), ex.StackTrace, True, MessageBoxIcon.Information, "Cuadro de Mensaje", True)
@@ -71,28 +67,13 @@ Public Class FrmNotificadorRecaudo
     End Sub
 
     ''' <summary>
-    ''' Empresas del cliente de la conexión.
-    ''' </summary>
-    Private Sub cargaEmpresas()
-        Dim dt As New DataTable
-        Using cn As New SqlConnection(BuildConnString("Peldarex"))
-            Dim da As New SqlDataAdapter("SELECT rut, empresa FROM PELDAREX.dbo.Empresas WHERE rut_cliente = @rutCliente ORDER BY empresa", cn)
-            da.SelectCommand.Parameters.AddWithValue("@rutCliente", rutCliente)
-            da.Fill(dt)
-        End Using
-        cmbEmpresa.DisplayMember = "empresa"
-        cmbEmpresa.ValueMember = "rut"
-        cmbEmpresa.DataSource = dt
-    End Sub
-
-    ''' <summary>
-    ''' Suscripciones de las empresas del cliente.
+    ''' Suscripciones del cliente.
     ''' </summary>
     Private Sub cargaGrilla()
         Dim dt As New DataTable
         Using cn As New SqlConnection(BuildConnString("Peldarex_Web_Cobranza"))
             Dim sSQL As String = "SELECT email, nombre, rut, razonSocial, activo, hora, ultimoEnvio FROM " & Tabla
-            sSQL &= " WHERE rut IN (SELECT rut FROM PELDAREX.dbo.Empresas WHERE rut_cliente = @rutCliente) ORDER BY rut, hora, email"
+            sSQL &= " WHERE rut = @rutCliente ORDER BY email, hora"
             Dim da As New SqlDataAdapter(sSQL, cn)
             da.SelectCommand.Parameters.AddWithValue("@rutCliente", rutCliente)
             da.Fill(dt)
@@ -119,17 +100,14 @@ Public Class FrmNotificadorRecaudo
             txtEmail.Select()
             Exit Sub
         End If
-        If IsNothing(cmbEmpresa.SelectedValue) Then
-            MessageBoxEx.Show("Seleccione Empresa", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Exit Sub
-        End If
         Dim sSQL As String = "IF NOT EXISTS (SELECT 1 FROM " & Tabla & " WHERE email = @email AND hora = @hora AND rut = @rut)"
-        sSQL &= " INSERT INTO " & Tabla & " (email, nombre, rut, razonSocial, activo, hora) VALUES (@email, @nombre, @rut, @razonSocial, 1, @hora)"
+        sSQL &= " INSERT INTO " & Tabla & " (email, nombre, rut, razonSocial, activo, hora, ultimoEnvio) VALUES (@email, @nombre, @rut, @razonSocial, 1, @hora, GETDATE())"
         Try
-            Ejecutar(sSQL, txtEmail.Text, CInt(numHora.Value), CLng(cmbEmpresa.SelectedValue),
+            ' Sin nombre la suscripción queda como "Usuario"; la razón social es la de la empresa en uso.
+            Ejecutar(sSQL, txtEmail.Text, CInt(numHora.Value), rutCliente,
                      Sub(cmd)
-                         cmd.Parameters.AddWithValue("@nombre", txtNombre.Text)
-                         cmd.Parameters.AddWithValue("@razonSocial", cmbEmpresa.Text)
+                         cmd.Parameters.AddWithValue("@nombre", If(txtNombre.Text = "", "Usuario", txtNombre.Text))
+                         cmd.Parameters.AddWithValue("@razonSocial", UCase(nombreEmpresa))
                      End Sub)
             txtEmail.Text = ""
             txtNombre.Text = ""
