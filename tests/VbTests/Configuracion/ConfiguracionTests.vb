@@ -290,6 +290,8 @@ Public Class ConfiguracionTests
         Ejecutar("PELDAREX_00000000", "INSERT INTO conContactos (rutcte, codsuc, codcon, nomcon, emacon, foncon1) VALUES (@p0, 1, 7, 'JUANA', 'juana@cliente.cl', '221234')", a.RutCliente)
         Dim f = Entrar(a, configurar:=False)
         Try
+            ' Ingreso tradicional: sin token OBUS (otra prueba pudo dejar uno en la variable global).
+            tokenUsuario = ""
             Assert.Empty(Mensajes(Sub() f.btnAyuda.PerformClick()))
             Assert.Same(f.PageTicket, f.PageSlider1.SelectedPage)
             Assert.Equal("CLIENTE DE PRUEBA", f.txtNomCliente.Text)
