@@ -331,7 +331,7 @@ Partial Public Class FrmMenuPrincipal
         contratosFiltrados = New List(Of Object)
         For Each contratoApi As ContratoEntidad In Obus.Api1AutoServicio.Contratos
             If Obus.UsuarioSuper OrElse Obus.UsuarioAutenticado.Usuario.UsuarioContratos.Any(Function(x) x.IdContrato = contratoApi.IdContrato AndAlso x.Activo) Then
-                contratosFiltrados.Add(New ItemContrato With {.Text = contratoApi.IdContrato & " - " & contratoApi.DescripcionContrato, .Value = contratoApi.IdContrato, .RutCliente = If(contratoApi.RutCliente, 0)})
+                contratosFiltrados.Add(New ItemContrato With {.Text = contratoApi.IdContrato & If(String.IsNullOrEmpty(contratoApi.DescripcionContrato), "", " - " & contratoApi.DescripcionContrato), .Value = contratoApi.IdContrato, .RutCliente = If(contratoApi.RutCliente, 0)})
             End If
         Next
         Pn_Buscar.Visible = contratosFiltrados.Count > 1
