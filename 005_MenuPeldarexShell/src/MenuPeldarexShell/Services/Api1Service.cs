@@ -65,7 +65,7 @@ namespace MenuPeldarexShell.Services
 
                     if (esSuper)
                     {
-                        empresas = PeldarexEmpresas.Listar2(token, out error, idUsuario: 0);
+                        empresas = PeldarexEmpresas.Listar2(token, out error, idEmpresa: 0);
                     }
                     else
                     {

@@ -23,7 +23,7 @@ namespace MenuPeldarexShell.Services
 
             try
             {
-                await using var sql = SqlConnectionFactory.Crear(conn, connectTimeoutSeconds: 10);
+                await using var sql = SqlConnectionFactory.Crear(conn, timeoutSegundos: 10);
                 await sql.OpenAsync();
                 await using var cmd = new SqlCommand(
                     "UPDATE PELDAREX.dbo.Usuarios SET avatar = @avatar WHERE login = @login", sql);

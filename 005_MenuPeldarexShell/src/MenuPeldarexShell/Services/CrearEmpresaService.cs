@@ -2,7 +2,6 @@ using System.Diagnostics;
 using Microsoft.Data.SqlClient;
 using Microsoft.SqlServer.Management.Common;
 using Microsoft.SqlServer.Management.Smo;
-using MenuPeldarexShell.Helpers;
 
 namespace MenuPeldarexShell.Services;
 

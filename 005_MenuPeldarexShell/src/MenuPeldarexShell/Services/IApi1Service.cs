@@ -18,8 +18,8 @@ public interface IApi1Service
     Task<List<Empresa>> ListarEmpresasPorContratoAsync(string token, int idContrato);
 
     // Pide por correo un código para recuperar la contraseña de un usuario.
-    Task<(bool Ok, string Mensaje)> SolicitarRecuperarPasswordAsync(string correo);
+    Task<(bool ok, string mensaje)> SolicitarRecuperarPasswordAsync(string correo);
 
     // Aplica la nueva contraseña usando el código recibido por correo.
-    Task<(bool Ok, string Mensaje)> ConfirmarRecuperarPasswordAsync(string correo, string codigo, string nuevaPassword);
+    Task<(bool ok, string mensaje)> ConfirmarRecuperarPasswordAsync(string correo, string codigo, string nuevaPassword);
 }

@@ -11,17 +11,17 @@ public interface ICrearEmpresaService
     Task EliminarBdAsync(long rutEmpresa);
 
     // Fase 1 — creación de la BD y copia del esquema desde bdOrigen, con reporte de progreso.
-    Task<(bool ok, string mensaje)> CrearYCopiarEsquemaAsync(
+    Task<(bool ok, string msg)> CrearYCopiarEsquemaAsync(
         string bdOrigen, long rutEmpresa,
         IProgress<EtapaCreacion> progreso,
         CancellationToken ct = default);
 
     // Fase 2 — inicialización del sistema nuevo.
-    Task<(bool ok, string mensaje)> InicializarSistemaAsync(
+    Task<(bool ok, string msg)> InicializarSistemaAsync(
         string bdOrigen, long rutEmpresa);
 
     // Paso 3 — actualiza Sucursal + Contacto de la BD de la empresa.
-    Task<(bool ok, string mensaje)> ActualizarInfoBdAsync(
+    Task<(bool ok, string msg)> ActualizarInfoBdAsync(
         long rutEmpresa, string sucursal, string contacto);
 
     // Lista de BDs origen disponibles.

@@ -10,7 +10,7 @@ public interface IEmpresasUsuarioService
     Task<List<EmpresaUsuarioItem>> ListarEmpresasDelContratoAsync(long rutCliente, string login);
 
     // Reemplaza las asignaciones del usuario por las marcadas.
-    Task<(bool Ok, string Mensaje)> GuardarAsignacionesAsync(
+    Task<(bool ok, string mensaje)> GuardarAsignacionesAsync(
         string login, long rutCliente, int idUsuario, int idContrato,
         IReadOnlyList<EmpresaUsuarioItem> empresas);
 

@@ -76,6 +76,7 @@ public interface ILegacyShellLauncher
     /// <summary>
     /// Product Code de un módulo resuelto por DisplayName contra el Registro de Windows
     /// (técnica heredada de svc/installer.js). Null si no lo encuentra.
+    /// Module lookups here and in EstaInstalado go by nombreModulo, not by sigla.
     /// </summary>
     string? ObtenerProductCode(string nombreModulo);
 

@@ -20,7 +20,7 @@ public interface IParametrosUsuarioService
     Task<ParametrosUsuario> LeerAsync(string login, string rutEmpresa);
     Task<bool> ExisteAsync(string login, string rutEmpresa);
     /// <summary>
-    /// Failure is reported through Ok and Mensaje.
+    /// Failure is reported through ok and msg; check ok before trusting the save.
     /// </summary>
-    Task<(bool Ok, string Mensaje)> GuardarAsync(string login, string rutEmpresa, ParametrosUsuario valores);
+    Task<(bool ok, string msg)> GuardarAsync(string login, string rutEmpresa, ParametrosUsuario valores);
 }

@@ -18,9 +18,10 @@ public interface IPermisosService
     Task<List<PerfilItem>> ListarRemuneracionesAsync(string rutEmpresa);
     Task<List<PerfilItem>> ListarProduccionAsync(string rutEmpresa);
 
-    /// <summary>Lee todos los perfiles del usuario en todas las empresas (sin importar empresa).</summary>
+    /// <summary>Lee todos los perfiles del usuario en todas las empresas (sin importar empresa).
+    /// Permissions are read and saved by login alone. The profile lists are per company rut.</summary>
     Task<PermisosUsuario> LeerAsync(string login);
 
     /// <summary>Guarda los perfiles por módulo del usuario en Peldarex_Server.dbo.sis_usuarioperfilacceso.</summary>
-    Task<(bool Ok, string Mensaje)> GuardarAsync(string login, PermisosUsuario p);
+    Task<(bool ok, string msg)> GuardarAsync(string login, PermisosUsuario p);
 }

@@ -10,7 +10,7 @@ public interface IPersistenciaService
     /// <summary>
     /// esNuevo tells creating from editing; rut and dv arrive as separate strings.
     /// </summary>
-    Task<(bool Ok, string Mensaje)> GuardarEmpresaAsync(
+    Task<(bool ok, string mensaje)> GuardarEmpresaAsync(
         string rut, string dv, string razonSocial, string nombreFantasia,
         string giro, string direccion, string ciudad, string region,
         string comuna, string pais, string email, bool esNuevo);
@@ -27,7 +27,7 @@ public interface IPersistenciaService
     /// Devuelve en el mensaje un hint de licenciamiento cuando el rut pertenece a varios
     /// contratos activos, para que la UI pregunte antes de auto-registrarla en otro contrato.
     /// </summary>
-    Task<(bool Ok, string Mensaje, int? IdEmpresaCreada)> GuardarEmpresaCompletaAsync(
+    Task<(bool ok, string mensaje, int? idEmpresa)> GuardarEmpresaCompletaAsync(
         int idContrato, int idUsuario,
         string rut, string dv, string razonSocial, string nombreFantasia,
         string giro, string direccion, string ciudad, string region,
@@ -41,28 +41,28 @@ public interface IPersistenciaService
     /// cliente administrador (EsPagador = S en sis_contratoscomerciales) o si ya alcanzó
     /// su cantidad_empresa.
     /// </summary>
-    Task<(bool Ok, string Mensaje)> PuedeCrearEmpresaAsync(int idContrato);
+    Task<(bool ok, string mensaje)> PuedeCrearEmpresaAsync(int idContrato);
 
     /// <summary>Mismas reglas de cuota que PuedeCrearEmpresaAsync, pero sobre usr_usuario.cantidad_usuarios.</summary>
-    Task<(bool Ok, string Mensaje)> PuedeCrearUsuarioAsync(int idContrato);
+    Task<(bool ok, string mensaje)> PuedeCrearUsuarioAsync(int idContrato);
 
     /// <summary>
     /// For a new user, PuedeCrearUsuarioAsync should pass first for the same idContrato, because
     /// the quota rules live there.
     /// </summary>
-    Task<(bool Ok, string Mensaje)> GuardarUsuarioAsync(
+    Task<(bool ok, string mensaje)> GuardarUsuarioAsync(
         string correo, bool activo, string nombres, string apellidos, string rut,
         string dv, string cargo, string emailAlternativo,
         bool esAdministrador, bool esSuperAdm, long rutCliente,
-        string nuevaPassword, int idContrato);
+        string? nuevaPassword, int idContrato);
 
     /// <summary>
     /// A factor belongs to a month, given as a string, and a period number. decimal keeps the value
     /// exact, with no binary rounding.
     /// </summary>
-    Task<(bool Ok, string Mensaje)> GuardarFactorAsync(
+    Task<(bool ok, string mensaje)> GuardarFactorAsync(
         int codigo, string descripcion, decimal valor, string mes, int periodo, string tipo);
 
     /// <summary>Desconecta una sesión del usuario en el contrato identificado.</summary>
-    Task<(bool Ok, string Mensaje)> DesconectarSesionAsync(int idContrato, string usuario, string host);
+    Task<(bool ok, string mensaje)> DesconectarSesionAsync(int idContrato, string usuario, string host);
 }

@@ -26,9 +26,13 @@ public interface ISesionSqlService
     Task<string?> LeerHostSesionAsync(int idContrato, string usuario);
     Task<int> ObtenerIdContratoEmpresaClienteAsync(string rutEmpresa);
     Task<bool> EstaUsuarioActivoAsync(string login);
-    Task<(bool esSuperAdm, bool esAdmin)> ResolverRolesAsync(string login, int idContrato);
+    /// <summary>
+    /// esAdmin and esSuper are separate flags resolved for one contract.
+    /// </summary>
+    Task<(bool esAdmin, bool esSuper)> ResolverRolesAsync(string login, int idContrato);
     /// <summary>
     /// Null when no stored login matches what was typed.
+    /// Use the returned login, not the typed one, for later lookups.
     /// </summary>
     Task<string?> ResolverLoginCanonicoAsync(string loginIngresado);
     /// <summary>

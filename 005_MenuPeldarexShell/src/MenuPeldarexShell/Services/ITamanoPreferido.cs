@@ -7,6 +7,7 @@ public interface ITamanoPreferido
 {
     /// <summary>
     /// A module page implements this; the shell reads both values to size its area.
+    /// Values are WPF device-independent units.
     /// </summary>
     double AnchoPreferido { get; }
     double AltoPreferido { get; }

@@ -13,6 +13,7 @@ namespace MenuPeldarexShell.Services;
 public interface IValidacionContratoService
 {
     /// <summary>
+    /// Checks the user, the contract and the company together in one call.
     /// numeroLegal defaults to empty, so callers without one still reach the same SP.
     /// </summary>
     Task<ResultadoValidacion> ValidarAsync(int idUsuario, int idContrato, int idEmpresa, string numeroLegal = "");

@@ -49,7 +49,7 @@ public sealed class PermisosService : IPermisosService
             return null;
         }
         var initialCatalog = $"PELDAREX_{rutNum}";
-        return SqlConnectionFactory.Crear(ci, initialCatalog, comandoTimeoutSec: 10);
+        return SqlConnectionFactory.Crear(ci, initialCatalog, timeoutSegundos: 10);
     }
 
     // ------------------------------------------------------------------
@@ -135,7 +135,7 @@ public sealed class PermisosService : IPermisosService
 
         try
         {
-            using var sql = SqlConnectionFactory.Crear(ci, "Peldarex", comandoTimeoutSec: 10);
+            using var sql = SqlConnectionFactory.Crear(ci, "Peldarex", timeoutSegundos: 10);
             await sql.OpenAsync();
             // ISNULL turns a NULL column into 0, which is the "(sin perfil)" code.
             using var cmd = new SqlCommand(
@@ -173,7 +173,7 @@ public sealed class PermisosService : IPermisosService
 
         try
         {
-            using var sql = SqlConnectionFactory.Crear(ci, "Peldarex", comandoTimeoutSec: 10);
+            using var sql = SqlConnectionFactory.Crear(ci, "Peldarex", timeoutSegundos: 10);
             await sql.OpenAsync();
             using var cmd = new SqlCommand(
                 "UPDATE PELDAREX.dbo.Usuarios SET " +

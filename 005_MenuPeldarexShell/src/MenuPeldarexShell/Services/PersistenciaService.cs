@@ -1,7 +1,6 @@
 using System;
 using System.Data;
 using System.Threading.Tasks;
-using MenuPeldarexShell.Abstracciones;
 using Microsoft.Data.SqlClient;
 
 namespace MenuPeldarexShell.Services;

@@ -522,7 +522,7 @@ public sealed class SesionSqlService : ISesionSqlService
             if (string.IsNullOrEmpty(plano)) plano = admin.PassCifrado;
 
             using var sqlAdmin = SqlConnectionFactory.CrearConPasswordPlano(
-                admin.Servidor, admin.Usuario, plano, "AutoServicio", connectTimeoutSegundos: 4);
+                admin.Servidor, admin.Usuario, plano, "AutoServicio", timeoutSegundos: 4);
             await sqlAdmin.OpenAsync();
 
             using var cmd = new SqlCommand(
@@ -648,7 +648,7 @@ public sealed class SesionSqlService : ISesionSqlService
             if (string.IsNullOrEmpty(plano)) plano = conn.PassCifrado;
 
             using var sqlConn = SqlConnectionFactory.CrearConPasswordPlano(
-                conn.Servidor, conn.Usuario, plano, "AutoServicio", connectTimeoutSegundos: 10);
+                conn.Servidor, conn.Usuario, plano, "AutoServicio", timeoutSegundos: 10);
             await sqlConn.OpenAsync();
 
             using var cmd = new SqlCommand(

@@ -326,8 +326,8 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
                 idContrato: idContrato, idUsuario: idUsuario,
                 rut: Rut, dv: Dv, razonSocial: RazonSocial, nombreFantasia: NombreFantasia,
                 giro: Giro, direccion: Direccion, ciudad: Ciudad,
-                regionIdStr: regionId, comunaIdStr: comunaId,
-                paisNombre: paisNombre, email: Email,
+                region: regionId, comuna: comunaId,
+                pais: paisNombre, email: Email,
                 esNuevo: false, extra: ConstruirExtra());
             MensajeEsError = !ok;
             Mensaje        = msg;
@@ -454,12 +454,12 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
                 idContrato: idContrato, idUsuario: idUsuario,
                 rut: Rut, dv: Dv, razonSocial: RazonSocial, nombreFantasia: NombreFantasia,
                 giro: Giro, direccion: Direccion, ciudad: Ciudad,
-                regionIdStr: regionId, comunaIdStr: comunaId,
-                paisNombre: paisNombre, email: Email,
+                region: regionId, comuna: comunaId,
+                pais: paisNombre, email: Email,
                 esNuevo: true,
-                bdOrigen: crearVm.BdOrigen,
+                rutOrigen: crearVm.BdOrigen,
                 extra: ConstruirExtra(),
-                login: _sesion.Login);
+                loginCreador: _sesion.Login);
 
             if (ok)
             {

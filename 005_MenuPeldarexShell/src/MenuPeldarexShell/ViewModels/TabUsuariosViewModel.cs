@@ -199,19 +199,19 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
             // A new user always sends NuevaPassword, even with CambiarPassword off. Null is sent
             // only for an existing user with no password change.
             var (ok, msg) = await _persistencia.GuardarUsuarioAsync(
-                login: Login,
+                correo: Login,
                 activo: Activo,
-                nombre: Nombre,
-                email: "",
+                nombres: Nombre,
+                apellidos: "",
                 rut: Rut,
                 dv: Dv,
                 cargo: Cargo,
-                celular: "",
-                admin: Admin,
-                super: SuperAdm,
+                emailAlternativo: "",
+                esAdministrador: Admin,
+                esSuperAdm: SuperAdm,
                 rutCliente: rutCli,
                 nuevaPassword: (CambiarPassword || esNuevo) ? NuevaPassword : null,
-                idContratoPara: idContrato);
+                idContrato: idContrato);
 
             // Mensaje shows the service message on both success and failure.
             Mensaje = msg;
