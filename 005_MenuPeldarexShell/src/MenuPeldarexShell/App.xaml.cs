@@ -30,6 +30,8 @@ public partial class App : Application
     protected override void OnStartup(StartupEventArgs e)
     {
         base.OnStartup(e);
+        // CifraSol usa la página de códigos 1252, que .NET solo trae con este proveedor.
+        System.Text.Encoding.RegisterProvider(System.Text.CodePagesEncodingProvider.Instance);
         // This runs before culture setup and service registration, so a second launch signals the
         // running copy and exits without building anything.
         if (!IntentarTomarInstancia())

@@ -4,6 +4,7 @@ using System.Runtime.CompilerServices;
 using Microsoft.Win32;
 using System.Text.Json;
 using MenuPeldarexShell.Models;
+using DorriRexCSharp;
 
 namespace MenuPeldarexShell.Services;
 

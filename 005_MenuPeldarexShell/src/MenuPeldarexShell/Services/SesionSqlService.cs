@@ -6,6 +6,7 @@ using System.Linq;
 using System.Threading.Tasks;
 using Microsoft.Data.SqlClient;
 using MenuPeldarexShell.Models;
+using DorriRexCSharp;
 using Newtonsoft.Json.Linq;
 
 namespace MenuPeldarexShell.Services;
