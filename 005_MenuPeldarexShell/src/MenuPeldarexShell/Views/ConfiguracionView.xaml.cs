@@ -47,4 +47,22 @@ public partial class ConfiguracionView : System.Windows.Controls.UserControl
             }
         }
     }
+
+    /// <summary>
+    /// PasswordBox.Password cannot be bound, so each box copies its text into the Usuarios tab.
+    /// </summary>
+    private void PbNueva_Changed(object sender, System.Windows.RoutedEventArgs e)
+    {
+        if (DataContext is ConfiguracionViewModel vm) vm.TabUsuarios.NuevaPassword = ((PasswordBox)sender).Password;
+    }
+
+    private void PbRepita_Changed(object sender, System.Windows.RoutedEventArgs e)
+    {
+        if (DataContext is ConfiguracionViewModel vm) vm.TabUsuarios.RepitaPassword = ((PasswordBox)sender).Password;
+    }
+
+    private void PbAdmin_Changed(object sender, System.Windows.RoutedEventArgs e)
+    {
+        if (DataContext is ConfiguracionViewModel vm) vm.TabUsuarios.PasswordAdmin = ((PasswordBox)sender).Password;
+    }
 }

@@ -36,6 +36,10 @@ public partial class NotificadorRecaudoWindow : Window
 
     private void Dgv_RightClick(object sender, MouseButtonEventArgs e)
     {
+        // El clic derecho selecciona la fila bajo el puntero, así el menú contextual actúa sobre ella.
+        var dep = e.OriginalSource as DependencyObject;
+        while (dep != null && dep is not DataGridRow) dep = System.Windows.Media.VisualTreeHelper.GetParent(dep);
+        if (dep is DataGridRow fila) fila.IsSelected = true;
     }
 
     private void Cerrar_Click(object sender, RoutedEventArgs e) => Close();
