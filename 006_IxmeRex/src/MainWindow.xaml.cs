@@ -7,7 +7,6 @@ using System.Windows.Controls;
 using System.Windows.Documents;
 using System.Windows.Input;
 using System.Windows.Media;
-using CifraSol;
 using System.Data;
 using System.Windows.Threading;
 using WindowsInstaller;
@@ -51,7 +50,7 @@ namespace IxmeRex
         Grid gridArrastre = new Grid();
         DispatcherTimer dispatcherTimer = new DispatcherTimer();
 
-        public string[] argumentos = Microsoft.VisualBasic.Strings.Split(Microsoft.VisualBasic.Interaction.Command(), "&&&", -1, Microsoft.VisualBasic.CompareMethod.Binary);
+        public string[] argumentos = ClsMetodos.LeerArgumentos(Microsoft.VisualBasic.Interaction.Command());
         public MainWindow()
         {
             if (argumentos.Length != 4)
@@ -59,15 +58,13 @@ namespace IxmeRex
                 ActualizarModulo actualizar = new ActualizarModulo();
                 actualizar.ShowDialog();
                 this.Close();
+                return;
             }
             InitializeComponent();
 
             if (argumentos.Length == 4)
             {
-                miBD.rutempresa = argumentos[0];
-                miBD.mi_Servidor = argumentos[1];
-                miBD.usuario = argumentos[2];
-                miBD.pass = objoctEncDec.DecryptText(argumentos[3]);
+                miBD.CargarArgumentos(argumentos);
             }
 
             this.LblEmpresa.Content = miBD.ObtenerValor($"SELECT empresa FROM PELDAREX.dbo.Empresas WHERE rut = {RutNumerico()}");
@@ -99,7 +96,7 @@ namespace IxmeRex
 
         private void ContentBoton()
         {
-            if (this.LblInstaladoCon.Content == "N/Inst.")
+            if ((string)this.LblInstaladoCon.Content == "N/Inst.")
             {
                 this.BtnActContabilidad.Content = "Instalar";
             }
@@ -108,7 +105,7 @@ namespace IxmeRex
                 this.BtnActContabilidad.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoFin.Content == "N/Inst.")
+            if ((string)this.LblInstaladoFin.Content == "N/Inst.")
             {
                 this.BtnActFinanzas.Content = "Instalar";
             }
@@ -117,7 +114,7 @@ namespace IxmeRex
                 this.BtnActFinanzas.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoRem.Content == "N/Inst.")
+            if ((string)this.LblInstaladoRem.Content == "N/Inst.")
             {
                 this.BtnActRrhh.Content = "Instalar";
             }
@@ -126,7 +123,7 @@ namespace IxmeRex
                 this.BtnActRrhh.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoVen.Content == "N/Inst.")
+            if ((string)this.LblInstaladoVen.Content == "N/Inst.")
             {
                 this.BtnActVentas.Content = "Instalar";
             }
@@ -135,7 +132,7 @@ namespace IxmeRex
                 this.BtnActVentas.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoPro.Content == "N/Inst.")
+            if ((string)this.LblInstaladoPro.Content == "N/Inst.")
             {
                 this.BtnActPro.Content = "Instalar";
             }
@@ -143,7 +140,7 @@ namespace IxmeRex
             {
                 this.BtnActPro.Content = "Actualizar";
             }
-            if (this.LblInstaladoInv.Content == "N/Inst.")
+            if ((string)this.LblInstaladoInv.Content == "N/Inst.")
             {
                 this.BtnActInv.Content = "Instalar";
             }
@@ -152,7 +149,7 @@ namespace IxmeRex
                 this.BtnActInv.Content = "Actualizar";
             }
 
-            if (this.LblInstaladoPostV.Content == "N/Inst.")
+            if ((string)this.LblInstaladoPostV.Content == "N/Inst.")
             {
                 this.BtnActPostV.Content = "Instalar";
             }
@@ -160,7 +157,7 @@ namespace IxmeRex
             {
                 this.BtnActPostV.Content = "Actualizar";
             }
-            if (this.LblInstaladoSer.Content == "N/Inst.")
+            if ((string)this.LblInstaladoSer.Content == "N/Inst.")
             {
                 this.BtnActSer.Content = "Instalar";
             }
@@ -168,7 +165,7 @@ namespace IxmeRex
             {
                 this.BtnActSer.Content = "Actualizar";
             }
-            if (this.LblInstaladoApb.Content == "N/Inst.")
+            if ((string)this.LblInstaladoApb.Content == "N/Inst.")
             {
                 this.BtnActApb.Content = "Instalar";
             }
@@ -340,15 +337,15 @@ namespace IxmeRex
 
             #region DICCIONARIO DIRECTORIOS
 
-            dicDirectorios.Add("CON", @"C:\Program Files (x86)\Soltecs\Contabilidad\Contabilidad.exe");
-            dicDirectorios.Add("FIN", @"C:\Program Files (x86)\Soltecs\Finanzas\Finanzas.exe");
-            dicDirectorios.Add("REM", @"C:\Program Files (x86)\Soltecs\Remuneraciones\Recursos Humanos.exe");
-            dicDirectorios.Add("VEN", @"C:\Program Files (x86)\Soltecs\Ventas y Distribución\Ventas y Distribucion.exe");
-            dicDirectorios.Add("INV", @"C:\Program Files (x86)\Soltecs\Abastecimiento e Inventario\Abastecimiento e Inventario.exe");
-            dicDirectorios.Add("PRO", @"C:\Program Files (x86)\Soltecs\Produccion\Produccion.exe");
-            dicDirectorios.Add("PVE", @"C:\Program Files (x86)\Soltecs\PostVenta\Sistema PostVenta.exe");
-            dicDirectorios.Add("SER", @"C:\Program Files (x86)\Soltecs\Servicios\Servicios.exe");
-            dicDirectorios.Add("APB", @"C:\Program Files (x86)\Soltecs\Aprobaciones\Aprobaciones.exe");
+            dicDirectorios.Add("CON", @"C:\Program Files (x86)\Alremex\Contabilidad\Contabilidad.exe");
+            dicDirectorios.Add("FIN", @"C:\Program Files (x86)\Alremex\Finanzas\Finanzas.exe");
+            dicDirectorios.Add("REM", @"C:\Program Files (x86)\Alremex\Remuneraciones\Recursos Humanos.exe");
+            dicDirectorios.Add("VEN", @"C:\Program Files (x86)\Alremex\Ventas y Distribución\Ventas y Distribucion.exe");
+            dicDirectorios.Add("INV", @"C:\Program Files (x86)\Alremex\Abastecimiento e Inventario\Abastecimiento e Inventario.exe");
+            dicDirectorios.Add("PRO", @"C:\Program Files (x86)\Alremex\Produccion\Produccion.exe");
+            dicDirectorios.Add("PVE", @"C:\Program Files (x86)\Alremex\PostVenta\Sistema PostVenta.exe");
+            dicDirectorios.Add("SER", @"C:\Program Files (x86)\Alremex\Servicios\Servicios.exe");
+            dicDirectorios.Add("APB", @"C:\Program Files (x86)\Alremex\Aprobaciones\Aprobaciones.exe");
             #endregion
 
             #region DICCIONARIO DIRECTORIOS FTP
@@ -410,8 +407,7 @@ namespace IxmeRex
         {
             dicAplicacionesGuid.Clear();
             dicAplicacionesVer.Clear();
-            Type classtype = Type.GetTypeFromProgID("WindowsInstaller.Installer");
-            var inst = Activator.CreateInstance(classtype) as Installer;
+            var inst = new Installer();
             var products = inst.Products;
 
             foreach (string product in products)
@@ -763,6 +759,7 @@ namespace IxmeRex
 
                 
                     ClsInstalador miInstalador = new ClsInstalador(instalador);
+                    miInstalador.IniciarInstalacion();
                 
             }
         }
@@ -852,7 +849,7 @@ namespace IxmeRex
 
         private void BtnActContabilidad_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActContabilidad.Content == "Actualizar")
+            if ((string)this.BtnActContabilidad.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("CON", ref dicAplicacionesGuid), true);
             }
@@ -878,7 +875,7 @@ namespace IxmeRex
 
         private void BtnActFinanzas_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActFinanzas.Content == "Actualizar")
+            if ((string)this.BtnActFinanzas.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("FIN", ref dicAplicacionesGuid), true);
             }
@@ -912,7 +909,7 @@ namespace IxmeRex
 
         private void BtnActRrhh_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActRrhh.Content == "Actualizar")
+            if ((string)this.BtnActRrhh.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("REM", ref dicAplicacionesGuid), true);
             }
@@ -937,7 +934,7 @@ namespace IxmeRex
 
         private void BtnActVentas_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActVentas.Content == "Actualizar")
+            if ((string)this.BtnActVentas.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("VEN", ref dicAplicacionesGuid), true);
             }
@@ -961,7 +958,7 @@ namespace IxmeRex
 
         private void BtnActInv_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActInv.Content == "Actualizar")
+            if ((string)this.BtnActInv.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("INV", ref dicAplicacionesGuid), true);
             }
@@ -984,7 +981,7 @@ namespace IxmeRex
 
         private void BtnActPro_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActPro.Content == "Actualizar")
+            if ((string)this.BtnActPro.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("PRO", ref dicAplicacionesGuid), true);
             }
@@ -1007,7 +1004,7 @@ namespace IxmeRex
 
         private void BtnActPostV_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActPostV.Content == "Actualizar")
+            if ((string)this.BtnActPostV.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("PVE", ref dicAplicacionesGuid), true);
             }
@@ -1030,7 +1027,7 @@ namespace IxmeRex
 
         private void BtnActSer_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActSer.Content == "Actualizar")
+            if ((string)this.BtnActSer.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("SER", ref dicAplicacionesGuid), true);
             }
@@ -1053,7 +1050,7 @@ namespace IxmeRex
 
         private void BtnActApb_Click(object sender, RoutedEventArgs e)
         {
-            if (this.BtnActApb.Content == "Actualizar")
+            if ((string)this.BtnActApb.Content == "Actualizar")
             {
                 ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("APB", ref dicAplicacionesGuid), true);
             }

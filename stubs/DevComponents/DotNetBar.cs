@@ -37,6 +37,14 @@ namespace DevComponents.DotNetBar
         {
             if (!Alineacion.PintarSinMarcado(this, e)) base.OnPaint(e);
         }
+
+        /// <summary>Con AutoSize, el tamaño es el del texto sin marcado.</summary>
+        public override Size GetPreferredSize(Size proposedSize)
+        {
+            if (!Marcado.Tiene(Text)) return base.GetPreferredSize(proposedSize);
+            Size texto = TextRenderer.MeasureText(Marcado.Limpiar(Text), Font);
+            return new Size(texto.Width + Padding.Horizontal + 2, texto.Height + Padding.Vertical);
+        }
     }
 
     internal static class Alineacion
@@ -104,6 +112,13 @@ namespace DevComponents.DotNetBar
             }
         }
 
+        /// <summary>Pulsa el botón aunque su página no esté a la vista (Button.PerformClick lo ignora entonces);
+        /// el menú pulsa así el ingreso desde "Cambiar Empresa".</summary>
+        public new void PerformClick()
+        {
+            if (Enabled) OnClick(EventArgs.Empty);
+        }
+
         protected override void Dispose(bool disposing)
         {
             if (disposing && _ayuda != null) _ayuda.Dispose();
@@ -155,6 +170,7 @@ namespace DevComponents.DotNetBar
     public class Balloon : Form
     {
         private Timer _cierre;
+        private bool _sinFoco;
 
         public Balloon()
         {
@@ -171,8 +187,14 @@ namespace DevComponents.DotNetBar
         public Font CaptionFont { get; set; }
         public eBallonStyle Style { get; set; } = eBallonStyle.Balloon;
 
+        protected override bool ShowWithoutActivation
+        {
+            get { return _sinFoco; }
+        }
+
         public void Show(bool balloonFocus)
         {
+            _sinFoco = !balloonFocus;
             base.Show();
             if (balloonFocus) Activate();
             if (AutoClose && AutoCloseTimeOut > 0)

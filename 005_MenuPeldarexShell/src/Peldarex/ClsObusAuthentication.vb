@@ -149,7 +149,7 @@ Public Class ClsObusAuthentication
             If UsuarioSuper Then
                 EmpresaSeleccionada = New UsuarioEmpresa With {.IdContrato = idContrato, .IdEmpresa = idEmpresa, .NumLegal = numeroLegal, .RepLegal = True, .Modulos = New List(Of UsuarioModulo)}
             Else
-                EmpresaSeleccionada = New UsuarioEmpresa With {.IdContrato = idContrato, .IdEmpresa = idEmpresa, .NumLegal = numeroLegal, .RepLegal = True, .Modulos = New List(Of UsuarioModulo)}
+                EmpresaSeleccionada = UsuarioAutenticado.Usuario.UsuarioEmpresas.FirstOrDefault(Function(x) x.IdContrato = idContrato AndAlso x.IdEmpresa = idEmpresa)
             End If
             If IsNothing(EmpresaSeleccionada) = True Then Throw New Exception("Empresa no encontrada.")
         Catch ex As Exception
@@ -239,7 +239,7 @@ Public Class ClsObusAuthentication
 
             Using stringContent = New StringContent(userJson, System.Text.Encoding.UTF8, "application/json")
                 ' Reusar el cliente compartido.
-                Using Response = Await _httpClient.PostAsync("https://auth.example/oauth2/v2/client_credentials/get_token", stringContent).ConfigureAwait(False)
+                Using Response = Await _httpClient.PostAsync(UrlObus & "/oauth2/v2/client_credentials/get_token", stringContent).ConfigureAwait(False)
                     Return Await Response.Content.ReadAsStringAsync().ConfigureAwait(False)
                 End Using
             End Using

@@ -75,6 +75,8 @@ Partial Public Class FrmMenuPrincipal
         user = Ini.LeeIni("CONEXION", "USER", "")
         pass = Desencriptar(Ini.LeeIni("CONEXION", "PASS", ""))
         rutconexion = Ini.LeeIni("CONEXION", "RUTCLIENTE", "")
+        ' TIPO es la modalidad de ingreso (enumModalidadIngreso): 0 tradicional, 1 Obus.
+        modalidadIngreso = Val(Ini.LeeIni("CONEXION", "TIPO", "0"))
         ' Los módulos reciben la clave de SQL cifrada con CifraSol.
         passencrypGuardada = DorriRexCSharp.CifraSol.EncryptText(pass)
 
@@ -87,6 +89,8 @@ Partial Public Class FrmMenuPrincipal
         contratoRecordado = Val(Ini.LeeIni("LOGIN", "ContratoRecordado", "0"))
         empresaRecordada = Val(Ini.LeeIni("LOGIN", "EmpresaRecordada", "0"))
         nomEmpresaRecordada = Ini.LeeIni("LOGIN", "NombreEmpresaRecordada", "")
+        ' La librería Api1 toma su dirección de [API1] URL.
+        Api1.Settings1.Default.BaseUrlApi1 = UrlApi1
     End Sub
 
     ''' <summary>

@@ -65,6 +65,8 @@ Partial Public Class FrmMenuPrincipal
             Me.TabItemConexiones.Visible = False
         End If
 
+        ' La empresa de la pestaña EMPRESAS (consultar, crear, editar), también sin haber abierto un módulo.
+        laEmpresa = New Empresas(StrCon)
         limpiarEmpresaConfi()
 
         CargaCombosPerfiles()
@@ -129,7 +131,9 @@ Partial Public Class FrmMenuPrincipal
         generaGrillaMisTicket()
     End Sub
 
-    Private Sub txtUsuarioNuevo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCargoUsuarioNuevo.KeyPress, txtDvUsuarioNuevo.KeyPress, txtUsuarioNuevo.KeyPress, txtNomUsuarioNuevo.KeyPress, txtApeUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevoRep.KeyPress, txtContraseñaUsuarioAdmin.KeyPress, txtRutUsuarioNuevo.KeyPress, txtEmailUsuarioNuevo.KeyPress
+    Private Sub txtUsuarioNuevo_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtCargoUsuarioNuevo.KeyPress, txtDvUsuarioNuevo.KeyPress, txtUsuarioNuevo.KeyPress, txtNomUsuarioNuevo.KeyPress, txtApeUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevo.KeyPress, txtContraseñaUsuarioNuevoRep.KeyPress, txtContraseñaUsuarioAdmin.KeyPress, txtRutUsuarioNuevo.KeyPress, txtEmailUsuarioNuevo.KeyPress, _
+        ConexionCmbRutConex.KeyPress, ConexionCmbServidores.KeyPress, ConexionTxtUsuario.KeyPress, ConexionTxtPass.KeyPress, LoginTxtUser.KeyPress, contratoEmpresaCmbNumeroContrato.KeyPress, _
+        cmbComEmpresaConfi.KeyPress, cmbPaisEmpresaConfi.KeyPress, cmbRegEmpresaConfi.KeyPress, txtCiudadEmpresaConfi.KeyPress, txtCodActEcoEmpresaConfi.KeyPress, txtCodigoPostalEmpresaConfi.KeyPress, txtDireccionEmpresaConfi.KeyPress, txtGiroEmpresaConfi.KeyPress, txtNomFantasiaEmpresaConfi.KeyPress, txtNumLegalEmpresaConfi.KeyPress, txtRazonSocialEmpresaConfi.KeyPress, txtRepLegalEmpresaConfi.KeyPress, txtRutEmpresaConfi.KeyPress, txtRutRepLegalEmpresaConfi.KeyPress, cmbMesFactor.KeyPress, cmbPestañasFactores.KeyPress, txtPeriodoFactor.KeyPress, cmbSucursalCliente.KeyPress, cmbContactosCliente.KeyPress, cmbTipoCaso.KeyPress, txtEmailCliente.KeyPress
         ' Enter moves focus to the next control in tab order, like Tab.
         If e.KeyChar = Chr(Keys.Enter) Then
             GetNextControl(DirectCast(sender, Control), True).Focus()
