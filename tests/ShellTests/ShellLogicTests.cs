@@ -117,7 +117,13 @@ public sealed class ConfigServiceTests : IDisposable
     private readonly string _home = Directory.CreateTempSubdirectory("shelltests").FullName;
     private readonly string? _homeAnterior = Environment.GetEnvironmentVariable("HOME");
 
-    public ConfigServiceTests() => Environment.SetEnvironmentVariable("HOME", _home);
+    public ConfigServiceTests()
+    {
+        // MyDocuments sale de $HOME/Documents, y solo si la carpeta existe.
+        Environment.SetEnvironmentVariable("HOME", _home);
+        Directory.CreateDirectory(Path.Combine(_home, "Documents"));
+        Assert.StartsWith(_home, RutaIni());
+    }
 
     public void Dispose()
     {
