@@ -31,6 +31,21 @@ public class RolesTests
     }
 }
 
+public class PerfilUsuarioTests
+{
+    [Theory]
+    [InlineData("Contabilidad")]
+    [InlineData("Rinde Online")]
+    public async Task SinConexionOModuloSinPerfil_NoDaAcceso(string modulo)
+    {
+        // La puerta de perfil por módulo no se abre cuando no puede leer el perfil.
+        var config = Substitute.For<IConfigService>();
+        config.LeerConexionSql().Returns((ConexionSqlInfo?)null);
+        var svc = new PerfilUsuarioService(config, Substitute.For<ILoggerService>());
+        Assert.False(await svc.TienePerfilModuloAsync("ana", 76377910, modulo));
+    }
+}
+
 public class JwtHelperTests
 {
     private static string Token(string payloadJson)
