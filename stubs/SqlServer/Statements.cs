@@ -46,7 +46,10 @@ sealed partial class Engine
             names = spec.SelectElements.Cast<SelectScalarExpression>().Select(e =>
                 e.ColumnName?.Value ?? (e.Expression is ColumnReferenceExpression cr && cr.MultiPartIdentifier != null
                     ? cr.MultiPartIdentifier.Identifiers.Last().Value : "")).ToList();
-        var (cols, rows) = Read(r, names);
+        List<string> hints = null;
+        if (spec != null && spec.SelectElements.All(e => e is SelectScalarExpression))
+            hints = spec.SelectElements.Cast<SelectScalarExpression>().Select(e => TypeHint(e.Expression, sc)).ToList();
+        var (cols, rows) = Read(r, names, hints);
         Sink.Result(cols, rows);
         Done(sc, CmdSelect, rows.Count);
     }
@@ -89,7 +92,16 @@ sealed partial class Engine
         var cols = spec.Columns.Count > 0 ? " (" + string.Join(",", spec.Columns.Select(c => Translator.Br(c.MultiPartIdentifier.Identifiers.Last().Value))) + ")" : "";
         string src;
         if (spec.InsertSource is ExecuteInsertSource) throw new TsqlError(40000, "INSERT ... EXEC is not supported by the stand-in");
-        src = spec.InsertSource is SelectInsertSource ss ? t.E(ss.Select) : t.E(spec.InsertSource);
+        if (spec.InsertSource is ValuesInsertSource vs && vs.RowValues.Count > 0)
+        {
+            // datetime columns get their values as datetimes (culture-formatted text is read as SQL Server would)
+            var types = ColumnTypes(table);
+            var names = spec.Columns.Count > 0 ? spec.Columns.Select(c => c.MultiPartIdentifier.Identifiers.Last().Value).ToList() : types.Keys.ToList();
+            src = "VALUES " + string.Join(",", vs.RowValues.Select(rv => "(" + string.Join(",", rv.ColumnValues.Select((v, i) =>
+                i < names.Count && types.TryGetValue(names[i], out var ty) && IsDate(ty) && v is not NullLiteral
+                    ? "tsql_convert(" + Translator.Q(ty) + "," + t.E(v) + ",NULL)" : t.E(v))) + ")"));
+        }
+        else src = spec.InsertSource is SelectInsertSource ss ? t.E(ss.Select) : t.E(spec.InsertSource);
         using var c = Cmd("INSERT INTO " + table + cols + " " + src, t, sc);
         var n = c.ExecuteNonQuery();
         var bare = Translator.Unquote(table.Replace("temp.", ""));
@@ -121,45 +133,45 @@ sealed partial class Engine
                                        && (n.SchemaObject.DatabaseIdentifier?.Value ?? "").Equals(tn.DatabaseIdentifier?.Value ?? n.SchemaObject.DatabaseIdentifier?.Value ?? "", StringComparison.OrdinalIgnoreCase));
     }
 
-    (string table, string alias, string where) Target(NamedTableReference target, FromClause from, WhereClause where, Translator t)
-    {
-        var inFrom = FindTarget(from, target);
-        var w = where != null ? t.E(where) : "";
-        if (inFrom != null)
-        {
-            var alias = inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value;
-            var table = t.TableName(inFrom.SchemaObject);
-            var sub = "SELECT " + Translator.Br(alias) + ".rowid FROM " + string.Join(",", from.TableReferences.Select(t.E)) + " " + w;
-            return (table, alias, " WHERE rowid IN (" + sub + ")");
-        }
-        var name = t.TableName(target.SchemaObject);
-        var f = from != null ? " FROM " + string.Join(",", from.TableReferences.Select(t.E)) : "";
-        return (name, target.Alias?.Value ?? target.SchemaObject.BaseIdentifier.Value, f + " " + w);
-    }
-
+    // UPDATE/DELETE with FROM: the target is found among the FROM tables (by alias or name); its rows are picked by
+    // rowid from the joined query, and SET values are read from the same joined row.
     void Update(UpdateStatement s, Scope sc)
     {
         var spec = s.UpdateSpecification;
         if (spec.Target is not NamedTableReference nt) throw new TsqlError(40000, "UPDATE target not supported");
         var t = new Translator(this, sc, s);
+        var inFrom = FindTarget(spec.FromClause, nt);
+        var from = spec.FromClause != null ? string.Join(",", spec.FromClause.TableReferences.Select(t.E)) : null;
+        var cond = spec.WhereClause?.SearchCondition != null ? "(" + t.E(spec.WhereClause.SearchCondition) + ")" : "1=1";
+        var alias = inFrom != null ? inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value : nt.Alias?.Value ?? nt.SchemaObject.BaseIdentifier.Value;
+        var table = t.TableName((inFrom ?? nt).SchemaObject);
         var sets = new List<string>();
+        Dictionary<string, string> types = null;
         foreach (var cl in spec.SetClauses)
         {
             if (cl is not AssignmentSetClause a || a.Column == null) throw new TsqlError(40000, "SET clause not supported");
             var col = Translator.Br(a.Column.MultiPartIdentifier.Identifiers.Last().Value);
+            var cur = inFrom != null ? Translator.Br(alias) + "." + col : col;
             var v = t.E(a.NewValue);
+            if (a.AssignmentKind == AssignmentKind.Equals && a.NewValue is not NullLiteral && (types ??= ColumnTypes(table)).TryGetValue(a.Column.MultiPartIdentifier.Identifiers.Last().Value, out var ty) && IsDate(ty))
+                v = "tsql_convert(" + Translator.Q(ty) + "," + v + ",NULL)";
             v = a.AssignmentKind switch
             {
                 AssignmentKind.Equals => v,
-                AssignmentKind.AddEquals => "tsql_add(" + col + "," + v + ")",
-                AssignmentKind.SubtractEquals => col + " - (" + v + ")",
-                AssignmentKind.MultiplyEquals => col + " * (" + v + ")",
-                _ => col + " / (" + v + ")"
+                AssignmentKind.AddEquals => "tsql_add(" + cur + "," + v + ")",
+                AssignmentKind.SubtractEquals => cur + " - (" + v + ")",
+                AssignmentKind.MultiplyEquals => cur + " * (" + v + ")",
+                _ => cur + " / (" + v + ")"
             };
+            if (inFrom != null) v = "(SELECT " + v + " FROM " + from + " WHERE " + cond + " AND " + Translator.Br(alias) + ".rowid = [__upd].rowid LIMIT 1)";
             sets.Add(col + " = " + v);
         }
-        var (table, alias, rest) = Target(nt, spec.FromClause, spec.WhereClause, t);
-        using var c = Cmd("UPDATE " + table + " AS " + Translator.Br(alias) + " SET " + string.Join(",", sets) + rest, t, sc);
+        string sql;
+        if (inFrom != null)
+            sql = "UPDATE " + table + " AS [__upd] SET " + string.Join(",", sets) + " WHERE rowid IN (SELECT " + Translator.Br(alias) + ".rowid FROM " + from + " WHERE " + cond + ")";
+        else
+            sql = "UPDATE " + table + " AS " + Translator.Br(alias) + " SET " + string.Join(",", sets) + (from != null ? " FROM " + from : "") + " WHERE " + cond;
+        using var c = Cmd(sql, t, sc);
         Done(sc, CmdUpdate, c.ExecuteNonQuery());
     }
 
@@ -168,15 +180,35 @@ sealed partial class Engine
         var spec = s.DeleteSpecification;
         if (spec.Target is not NamedTableReference nt) throw new TsqlError(40000, "DELETE target not supported");
         var t = new Translator(this, sc, s);
-        var (table, alias, rest) = Target(nt, spec.FromClause, spec.WhereClause, t);
-        if (rest.Contains(" FROM ") && !rest.StartsWith(" WHERE rowid IN"))
+        var inFrom = FindTarget(spec.FromClause, nt);
+        var cond = spec.WhereClause?.SearchCondition != null ? "(" + t.E(spec.WhereClause.SearchCondition) + ")" : "1=1";
+        var alias = inFrom != null ? inFrom.Alias?.Value ?? inFrom.SchemaObject.BaseIdentifier.Value : nt.Alias?.Value ?? nt.SchemaObject.BaseIdentifier.Value;
+        var table = t.TableName((inFrom ?? nt).SchemaObject);
+        string sql;
+        if (spec.FromClause == null)
+            sql = "DELETE FROM " + table + " AS " + Translator.Br(alias) + " WHERE " + cond;
+        else
         {
-            // DELETE t FROM other WHERE ...: rows of t that match
             var from = string.Join(",", spec.FromClause.TableReferences.Select(t.E));
-            rest = " WHERE rowid IN (SELECT " + Translator.Br(alias) + ".rowid FROM " + t.TableName(nt.SchemaObject) + " AS " + Translator.Br(alias) + "," + from + " " + (spec.WhereClause != null ? t.E(spec.WhereClause) : "") + ")";
+            if (inFrom == null) from = table + " AS " + Translator.Br(alias) + "," + from;
+            sql = "DELETE FROM " + table + " WHERE rowid IN (SELECT " + Translator.Br(alias) + ".rowid FROM " + from + " WHERE " + cond + ")";
         }
-        using var c = Cmd("DELETE FROM " + table + " AS " + Translator.Br(alias) + rest, t, sc);
+        using var c = Cmd(sql, t, sc);
         Done(sc, CmdDelete, c.ExecuteNonQuery());
+    }
+
+    static bool IsDate(string ty) => ty.StartsWith("datetime") || ty.StartsWith("smalldatetime") || ty == "date";
+
+    Dictionary<string, string> ColumnTypes(string table)
+    {
+        var r = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+        var sch = table.StartsWith("temp.") ? "temp" : "main";
+        using var c = Db.CreateCommand();
+        c.CommandText = $"SELECT name, lower(type) FROM {sch}.pragma_table_info(@t)";
+        c.Parameters.AddWithValue("@t", Translator.Unquote(table.Replace("temp.", "")));
+        using var rd = c.ExecuteReader();
+        while (rd.Read()) r[rd.GetString(0)] = rd.GetString(1);
+        return r;
     }
 
     // ---- CREATE TABLE ---------------------------------------------------------------------------------------------
@@ -225,27 +257,71 @@ sealed partial class Engine
         {
             var bare = Translator.Unquote(table.Replace("temp.", ""));
             Scalar("INSERT OR REPLACE INTO __identity VALUES (@t, @c)", ("@t", bare), ("@c", ident.ColumnIdentifier.Value));
-            if (!rowid) IdentityTrigger(table.StartsWith("temp.") ? null : bare, ident.ColumnIdentifier.Value);
+            if (!rowid) IdentityTrigger(bare, ident.ColumnIdentifier.Value, table.StartsWith("temp."));
         }
     }
 
-    void IdentityTrigger(string table, string col)
+    void IdentityTrigger(string table, string col, bool temp = false)
     {
-        if (table == null) return;
         var tb = Translator.Br(table); var cb = Translator.Br(col);
         Scalar("INSERT OR REPLACE INTO __identity VALUES (@t, @c)", ("@t", table), ("@c", col));
-        if (Convert.ToString(Scalar("SELECT sql FROM sqlite_master WHERE name = @n", ("@n", table))).Contains("AUTOINCREMENT")) return;
-        Run($"CREATE TRIGGER {Translator.Br(table + "#identity")} AFTER INSERT ON {tb} WHEN new.{cb} IS NULL BEGIN " +
+        if (Convert.ToString(Scalar($"SELECT sql FROM {(temp ? "temp" : "main")}.sqlite_master WHERE name = @n", ("@n", table))).Contains("AUTOINCREMENT")) return;
+        Run($"CREATE {(temp ? "TEMP " : "")}TRIGGER {Translator.Br(table + "#identity")} AFTER INSERT ON {tb} WHEN new.{cb} IS NULL BEGIN " +
             $"UPDATE {tb} SET {cb} = (SELECT ifnull(max({cb}), 0) + 1 FROM {tb}) WHERE rowid = new.rowid; END");
     }
 
     // ---- results ---------------------------------------------------------------------------------------------------
-    static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names)
+    // Declared type of an expression whose SQLite result has none (GETDATE(), CONVERT, variables).
+    static string TypeHint(ScalarExpression e, Scope sc)
+    {
+        switch (e)
+        {
+            case ParenthesisExpression p: return TypeHint(p.Expression, sc);
+            case ConvertCall c: return Translator.TypeText(c.DataType);
+            case CastCall c: return Translator.TypeText(c.DataType);
+            case TryConvertCall c: return Translator.TypeText(c.DataType);
+            case VariableReference v: return sc.Types.TryGetValue(Translator.VarName(v.Name), out var t) ? t : null;
+            case ParameterlessCall p when p.ParameterlessCallType == ParameterlessCallType.CurrentTimestamp: return "datetime";
+            case FunctionCall f:
+                var n = f.FunctionName.Value.ToUpperInvariant();
+                if (n is "GETDATE" or "GETUTCDATE" or "SYSDATETIME" or "DATEADD" or "EOMONTH") return "datetime";
+                if (n is "COUNT" or "LEN" or "CHARINDEX" or "DATEDIFF" or "DATEPART" or "YEAR" or "MONTH" or "DAY") return "int";
+                if (n is "ISNULL" or "COALESCE" && f.Parameters.Count > 0) return TypeHint(f.Parameters[0], sc);
+                return null;
+        }
+        return null;
+    }
+
+    // GetDataTypeName drops "(p,s)"; the declared type of a plain column comes from its table.
+    static string FullType(SqliteDataReader r, int i)
+    {
+        try
+        {
+            var row = r.GetSchemaTable().Rows[i];
+            var t = row["BaseTableName"] as string; var col = row["BaseColumnName"] as string; var sch = row["BaseSchemaName"] as string ?? "main";
+            if (t == null || col == null) return null;
+            using var cmd = new SqliteCommand($"SELECT type FROM {sch}.pragma_table_info(@t) WHERE name = @c", Current);
+            cmd.Parameters.AddWithValue("@t", t); cmd.Parameters.AddWithValue("@c", col);
+            return cmd.ExecuteScalar() as string;
+        }
+        catch (Exception) { return null; }
+    }
+
+    static SqliteConnection Current;
+
+    static (List<Col>, List<object[]>) Read(SqliteDataReader r, List<string> names, List<string> hints = null)
     {
         int n = r.FieldCount;
         var rows = new List<object[]>();
         var decl = new string[n];
-        for (int i = 0; i < n; i++) { try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { } }
+        for (int i = 0; i < n; i++)
+        {
+            try { decl[i] = r.GetDataTypeName(i); } catch (Exception) { }
+            if (decl[i] is "decimal" or "numeric") decl[i] = FullType(r, i) ?? decl[i];
+            // Upper-case storage classes mean SQLite had no declared type (an expression): type from hints or values.
+            if (decl[i] is "INTEGER" or "TEXT" or "REAL" or "BLOB") decl[i] = null;
+            if (hints != null && hints.Count == n && hints[i] != null && decl[i] == null) decl[i] = hints[i];
+        }
         while (r.Read())
         {
             var row = new object[n];
@@ -294,6 +370,7 @@ sealed partial class Engine
         if (vals.All(v => v is long)) { c.Kind = vals.All(v => (long)v is >= int.MinValue and <= int.MaxValue) ? Kind.Int4 : Kind.Int8; return; }
         if (vals.All(v => v is long or double)) { c.Kind = Kind.Flt; return; }
         if (vals.All(v => v is byte[])) { c.Kind = Kind.VarBin; return; }
+        if (vals.All(v => v is string s && s.Length == 23 && s[4] == '-' && s[10] == ' ' && ToDate(s) != null)) { c.Kind = Kind.DateTime; return; }
         c.Kind = vals.Any(v => v is string s && s.Length > 4000) ? Kind.NVarMax : Kind.NVar;
     }
 
@@ -392,6 +469,39 @@ sealed partial class Engine
         return v;
     }
 
+    static readonly Dictionary<string, System.Text.RegularExpressions.Regex> likes = new();
+
+    static object Like(object p, object v, string esc)
+    {
+        if (p == null || v == null || p is DBNull || v is DBNull) return null;
+        var pat = Convert.ToString(p, Inv); var key = pat + "\u0001" + esc;
+        lock (likes)
+        {
+            if (!likes.TryGetValue(key, out var re))
+            {
+                var sb = new StringBuilder("^");
+                for (int i = 0; i < pat.Length; i++)
+                {
+                    char ch = pat[i];
+                    if (esc != null && esc.Length == 1 && ch == esc[0] && i + 1 < pat.Length) { sb.Append(System.Text.RegularExpressions.Regex.Escape(pat[++i].ToString())); continue; }
+                    if (ch == '%') sb.Append(".*");
+                    else if (ch == '_') sb.Append('.');
+                    else if (ch == '[' && pat.IndexOf(']', i + 1) > i + 1)
+                    {
+                        int j = pat.IndexOf(']', i + 1);
+                        var cls = pat.Substring(i + 1, j - i - 1);
+                        sb.Append('[').Append(cls.StartsWith('^') ? "^" + cls.Substring(1).Replace("\\", "\\\\") : cls.Replace("\\", "\\\\")).Append(']');
+                        i = j;
+                    }
+                    else sb.Append(System.Text.RegularExpressions.Regex.Escape(ch.ToString()));
+                }
+                sb.Append("$");
+                likes[key] = re = new System.Text.RegularExpressions.Regex(sb.ToString(), System.Text.RegularExpressions.RegexOptions.IgnoreCase | System.Text.RegularExpressions.RegexOptions.Singleline | System.Text.RegularExpressions.RegexOptions.CultureInvariant);
+            }
+            return re.IsMatch(Convert.ToString(v, Inv).TrimEnd(' ')) || re.IsMatch(Convert.ToString(v, Inv)) ? 1L : 0L;
+        }
+    }
+
     static object Add(object a, object b)
     {
         if (a == null || b == null || a is DBNull || b is DBNull) return null;
@@ -418,10 +528,30 @@ sealed partial class Engine
         Db.CreateFunction("tsql_getutcdate", () => Fmt(DateTime.UtcNow), false);
         Db.CreateFunction("tsql_add", (object a, object b) => Add(a is DBNull ? null : a, b is DBNull ? null : b), true);
         Db.CreateFunction("tsql_convert", (string ty, object v, object style) => ConvertTo(ty, v is DBNull ? null : v, style is long l ? l : null), true);
+        Db.CreateFunction("tsql_div", (object a, object b) =>
+        {
+            if (a == null || b == null || a is DBNull || b is DBNull) return null;
+            if (a is long x && b is long y) return y == 0 ? throw new InvalidOperationException("Divide by zero error encountered.") : (object)(x / y);
+            var d = ToNum(b) ?? 0;
+            if (d == 0) throw new InvalidOperationException("Divide by zero error encountered.");
+            return (ToNum(a) ?? 0) / d;
+        }, true);
+        // LIKE as SQL Server's: case-insensitive also outside ASCII, [abc] and [a-z] classes, optional ESCAPE.
+        Db.CreateFunction("like", (object p, object v) => Like(p, v, null), true);
+        Db.CreateFunction("like", (object p, object v, object e) => Like(p, v, e as string), true);
+        Db.CreateFunction("tsql_datelit", (object col, object lit) =>
+            col is string v && v.Length == 23 && v[4] == '-' && v[10] == ' ' && lit is string l && l.Length != 23 && ToDate(l) is DateTime d ? Fmt(d) : lit is DBNull ? null : lit, true);
         Db.CreateFunction("tsql_len", (object v) => v == null || v is DBNull ? null : (object)(long)Convert.ToString(v, Inv).TrimEnd(' ').Length, true);
         Db.CreateFunction("tsql_charindex", (string n, string h, long s) => n == null || h == null ? null : (object)(long)(h.IndexOf(n, (int)Math.Max(0, s - 1), StringComparison.OrdinalIgnoreCase) + 1), true);
         Db.CreateFunction("tsql_right", (string s, long n) => s == null ? null : n >= s.Length ? s : s.Substring(s.Length - (int)Math.Max(0, n)), true);
         Db.CreateFunction("tsql_replicate", (string s, long n) => s == null ? null : string.Concat(Enumerable.Repeat(s, (int)Math.Max(0, n))), true);
+        Db.CreateFunction("tsql_serverproperty", (string p) => p?.ToLowerInvariant() switch
+        {
+            "instancedefaultdatapath" or "instancedefaultlogpath" => dataDir.TrimEnd('/') + "/",
+            "productversion" => "15.0.2000.5", "productlevel" => "RTM", "edition" => "Developer Edition (64-bit)",
+            "servername" or "machinename" => "localhost", "collation" => "SQL_Latin1_General_CP1_CI_AS", "engineedition" => "3",
+            _ => null
+        }, true);
         Db.CreateFunction("tsql_newid", () => Guid.NewGuid().ToString().ToUpperInvariant(), false);
         Db.CreateFunction("tsql_floor", (double x) => Math.Floor(x), true);
         Db.CreateFunction("tsql_ceiling", (double x) => Math.Ceiling(x), true);

@@ -14,6 +14,7 @@ sealed class Translator
     readonly Dictionary<int, int> skips = new();
     readonly HashSet<TSqlFragment> active = new();
     public readonly HashSet<string> Vars = new(StringComparer.OrdinalIgnoreCase);
+    readonly HashSet<string> ctes = new(StringComparer.OrdinalIgnoreCase);
 
     public Translator(Engine en, Scope sc, TSqlFragment root)
     {
@@ -29,6 +30,7 @@ sealed class Translator
         public Collector(Translator t) { this.t = t; }
         public override void Visit(TSqlFragment f)
         {
+            if (f is CommonTableExpression cte) t.ctes.Add(cte.ExpressionName.Value);
             if (!Interesting(f) || f.FirstTokenIndex < 0) return;
             if (!t.starts.TryGetValue(f.FirstTokenIndex, out var l)) t.starts[f.FirstTokenIndex] = l = new List<TSqlFragment>();
             l.Add(f);
@@ -40,9 +42,9 @@ sealed class Translator
         NamedTableReference or ColumnReferenceExpression or FunctionCall or ConvertCall or CastCall or TryConvertCall
             or TryCastCall or TopRowFilter or GlobalVariableExpression or VariableReference or StringLiteral
             or BinaryLiteral or ParameterlessCall or LeftFunctionCall or RightFunctionCall or IIfCall
-            or SelectSetVariable or BooleanComparisonExpression => true,
+            or SelectSetVariable or BooleanComparisonExpression or ExistsPredicate => true,
         QuerySpecification q => q.TopRowFilter != null,
-        BinaryExpression b => b.BinaryExpressionType == BinaryExpressionType.Add,
+        BinaryExpression b => b.BinaryExpressionType is BinaryExpressionType.Add or BinaryExpressionType.Divide,
         SelectScalarExpression s => s.ColumnName != null,
         _ => false
     };
@@ -79,6 +81,7 @@ sealed class Translator
         {
             case TSqlTokenType.WhiteSpace: case TSqlTokenType.SingleLineComment: case TSqlTokenType.MultilineComment:
             case TSqlTokenType.EndOfFile: case TSqlTokenType.Semicolon: return "";
+            case TSqlTokenType.Exists: return ""; // written by the ExistsPredicate handler
             case TSqlTokenType.QuotedIdentifier: return Br(Unquote(t.Text));
             case TSqlTokenType.Identifier: return Br(t.Text);
             case TSqlTokenType.UnicodeStringLiteral: return t.Text.Substring(1);
@@ -134,6 +137,8 @@ sealed class Translator
                     var top = q.TopRowFilter.Expression;
                     return Range(q.FirstTokenIndex, q.LastTokenIndex) + " LIMIT (" + E(top) + ")";
                 }
+            case BinaryExpression { BinaryExpressionType: BinaryExpressionType.Divide } d:
+                return "tsql_div(" + E(d.FirstExpression) + "," + E(d.SecondExpression) + ")";
             case BinaryExpression b:
                 if (b.FirstExpression is IntegerLiteral or NumericLiteral && b.SecondExpression is IntegerLiteral or NumericLiteral)
                     return "(" + E(b.FirstExpression) + " + " + E(b.SecondExpression) + ")";
@@ -150,7 +155,11 @@ sealed class Translator
                         BooleanComparisonType.LessThanOrEqualTo or BooleanComparisonType.NotGreaterThan => "<=",
                         _ => throw new TsqlError(102, "Comparison not supported")
                     };
-                    return E(c.FirstExpression) + " " + op + " " + E(c.SecondExpression) + " COLLATE TSQL_CI";
+                    string a = E(c.FirstExpression), b = E(c.SecondExpression);
+                    // a date written as text against a datetime column compares as a datetime (decided per row, at run time)
+                    if (c.FirstExpression is ColumnReferenceExpression && c.SecondExpression is StringLiteral or VariableReference) b = "tsql_datelit(" + a + "," + b + ")";
+                    else if (c.SecondExpression is ColumnReferenceExpression && c.FirstExpression is StringLiteral or VariableReference) a = "tsql_datelit(" + b + "," + a + ")";
+                    return a + " " + op + " " + b + " COLLATE TSQL_CI";
                 }
             case SelectScalarExpression s:
                 return E(s.Expression) + " AS " + Br(s.ColumnName.Value);
@@ -158,6 +167,7 @@ sealed class Translator
                 if (sv.AssignmentKind == AssignmentKind.AddEquals)
                     return "tsql_add(" + E(sv.Variable) + "," + E(sv.Expression) + ")";
                 return E(sv.Expression);
+            case ExistsPredicate ep: return "EXISTS (" + E(ep.Subquery.QueryExpression) + ")";
             case IIfCall i: return "iif(" + E(i.Predicate) + "," + E(i.ThenExpression) + "," + E(i.ElseExpression) + ")";
             case LeftFunctionCall l: return "substr(" + E(l.Parameters[0]) + ",1," + E(l.Parameters[1]) + ")";
             case RightFunctionCall r: return "tsql_right(" + E(r.Parameters[0]) + "," + E(r.Parameters[1]) + ")";
@@ -206,6 +216,7 @@ sealed class Translator
             case "HOST_NAME": return Q(sc.Session.Host);
             case "APP_NAME": return Q(sc.Session.App);
             case "SUSER_SNAME": case "SUSER_NAME": case "USER_NAME": return Q(sc.Session.User);
+            case "SERVERPROPERTY": return "tsql_serverproperty(" + A(0) + ")";
             case "STR": return "tsql_convert('varchar'," + A(0) + ",NULL)";
         }
         var inner = ps.Count == 1 && ps[0] is ColumnReferenceExpression { ColumnType: ColumnType.Wildcard } ? "*" : Args(ps);
@@ -240,6 +251,7 @@ sealed class Translator
     {
         var sch = n.SchemaIdentifier?.Value;
         var b = n.BaseIdentifier.Value;
+        if (sch == null && n.DatabaseIdentifier == null && ctes.Contains(b)) return Br(b);
         if (sch != null && (sch.Equals("sys", StringComparison.OrdinalIgnoreCase) || sch.Equals("INFORMATION_SCHEMA", StringComparison.OrdinalIgnoreCase))
             || (sch == null || sch.Equals("dbo", StringComparison.OrdinalIgnoreCase)) && sysNames.Contains(b))
         {
