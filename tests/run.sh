@@ -9,21 +9,32 @@ dotnet build Peldarex.sln -c Release -nologo -v:q || exit 1
 out=$(mktemp -d)
 RUNNER="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 rc=0
+# Un Xvfb propio para toda la corrida; -displayfd hace que él mismo elija un número de pantalla libre.
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$out/display" >/dev/null 2>&1 &
+xvfb=$!
+trap 'kill $xvfb 2>/dev/null' EXIT
+for _ in $(seq 1 100); do [ -s "$out/display" ] && break; sleep 0.1; done
+export DISPLAY=":$(head -1 "$out/display")"
 dlls=()
 for p in tests/*/*.csproj tests/*/*.vbproj; do
   n=$(basename "${p%.*}"); d=$(dirname "$p")/bin/Release/net48/$n.dll
   grep -q '<PackageReference Include="xunit"' "$p" && [ -f "$d" ] && dlls+=("$d")
 done
 passed=0; failed=0; skipped=0
-if [ ${#dlls[@]} -gt 0 ]; then
-  xvfb-run -a -s "-screen 0 1280x1024x24" mono --debug "$RUNNER" "${dlls[@]}" -noshadow -nologo -parallel none -xml "$out/results.xml" || rc=1
-  sum() { grep -o "<assembly [^>]*>" "$out/results.xml" | grep -o " $1=\"[0-9]*\"" | grep -o '[0-9]*' | awk '{s+=$1} END {print s+0}'; }
-  if [ -s "$out/results.xml" ]; then
-    passed=$(sum passed); failed=$(( $(sum failed) + $(sum errors) )); skipped=$(sum skipped)
+# Cada ensamblado en su propio proceso y sin AppDomain aparte: al descargar un dominio, Mono finaliza los formularios
+# que quedaron y puede agotar el tiempo sin escribir resultados.
+sum() { grep -o "<assembly [^>]*>" "$1" | grep -o " $2=\"[0-9]*\"" | grep -o '[0-9]*' | awk '{s+=$1} END {print s+0}'; }
+for d in "${dlls[@]}"; do
+  x="$out/$(basename "$d").xml"
+  # Cuenta lo que dice el XML: Mono puede terminar con error al finalizar, en la salida, formularios que las pruebas
+  # dejaron sin cerrar, después de escribir los resultados.
+  mono --debug "$RUNNER" "$d" -noshadow -nologo -parallel none -appdomains denied -xml "$x"
+  if [ -s "$x" ]; then
+    passed=$((passed + $(sum "$x" passed))); failed=$((failed + $(sum "$x" failed) + $(sum "$x" errors))); skipped=$((skipped + $(sum "$x" skipped)))
   else
-    rc=1
+    echo "sin resultados de $d"; rc=1
   fi
-fi
+done
 for p in tests/*/*.csproj; do
   grep -q "net10.0-windows" "$p" || continue
   dotnet test "$p" -c Release --no-build -nologo 2>&1 | tee "$out/dt.log" || rc=1

@@ -86,7 +86,7 @@ namespace TestSupport
 
         private static string RaizRepositorio()
         {
-            var dir = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+            var dir = new DirectoryInfo(Path.GetDirectoryName(typeof(ServidorSqlPrueba).Assembly.Location));
             while (dir != null && !File.Exists(Path.Combine(dir.FullName, "stubs", "SqlServer", "start.sh")))
                 dir = dir.Parent;
             if (dir == null) throw new InvalidOperationException("No se encontró stubs/SqlServer/start.sh");

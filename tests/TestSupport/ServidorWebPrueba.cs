@@ -39,7 +39,7 @@ namespace TestSupport
 
         public static ServidorWebPrueba Iniciar(ServidorSqlPrueba sql)
         {
-            var raiz = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+            var raiz = new DirectoryInfo(Path.GetDirectoryName(typeof(ServidorWebPrueba).Assembly.Location));
             while (raiz != null && !File.Exists(Path.Combine(raiz.FullName, "stubs", "WebApis", "start.sh")))
                 raiz = raiz.Parent;
             if (raiz == null) throw new InvalidOperationException("No se encontró stubs/WebApis/start.sh");

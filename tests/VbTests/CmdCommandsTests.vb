@@ -7,7 +7,7 @@ Public Class CmdCommandsTests
 
     <Fact>
     Public Sub EjecutaUnComandoQueEscribeUnArchivo()
-        Dim raiz = New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Dim raiz = New IO.DirectoryInfo(IO.Path.GetDirectoryName(GetType(CmdCommandsTests).Assembly.Location))
         Do Until raiz Is Nothing OrElse IO.File.Exists(IO.Path.Combine(raiz.FullName, "stubs", "bin", "cmd"))
             raiz = raiz.Parent
         Loop

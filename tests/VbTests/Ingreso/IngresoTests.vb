@@ -151,7 +151,7 @@ Public Class IngresoTests
         ' El módulo instalado: el sustituto con el nombre de Ventas, en la caché de sistemas instalados.
         Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "modulos-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(carpeta)
-        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Modulo.exe"), IO.Path.Combine(carpeta, "Ventas y Distribucion.exe"))
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(IngresoTests).Assembly.Location), "Modulo.exe"), IO.Path.Combine(carpeta, "Ventas y Distribucion.exe"))
         Dim anotados As String = IO.Path.Combine(carpeta, "args.txt")
         Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", anotados)
         MdlCacheSistemas.GuardarCache(New MdlCacheSistemas.CacheEntry With {.Ventas = carpeta & IO.Path.DirectorySeparatorChar})
