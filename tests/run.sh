@@ -21,7 +21,8 @@ if [ ${#dlls[@]} -gt 0 ]; then
   if [ -s "$out/results.xml" ]; then
     passed=$(sum passed); failed=$(( $(sum failed) + $(sum errors) )); skipped=$(sum skipped)
   else
-    rc=1
+    echo "xunit no dejó resultados (las pruebas net48 no se cuentan): se cuenta como falla" >&2
+    rc=1; failed=1
   fi
 fi
 for p in tests/*/*.csproj; do
