@@ -164,11 +164,13 @@ Public Class ConfiguracionTests
         f.cmbPaisEmpresaConfi.SelectedIndex = 0
         f.bntSiguienteEmpresaConfi.PerformClick()
         Dim textos As New List(Of String)
+        Dim ayudas As New List(Of Form)
         Dim reloj As New Timer With {.Interval = 50}
         AddHandler reloj.Tick, Sub()
                                    For Each m As Form In Application.OpenForms.Cast(Of Form).ToList()
                                        If Not m.Modal Then Continue For
                                        If TypeOf m Is AyuEmpresas Then
+                                           If Not ayudas.Contains(m) Then ayudas.Add(m)
                                            If DirectCast(m, AyuEmpresas).dgvLista.Rows.Count > 0 Then DirectCast(m, AyuEmpresas).btnAceptar.PerformClick()
                                        ElseIf m.Visible Then
                                            textos.Add(m.Text & " | " & String.Join(" | ", m.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(m)))))
@@ -182,6 +184,11 @@ Public Class ConfiguracionTests
             Application.DoEvents()
         Finally
             reloj.Dispose()
+            ' La ayuda (instancia por omisión) queda con el menú como dueño: se libera mientras el menú vive, no en el
+            ' finalizador al descargar el dominio de pruebas, donde Mono rehace el diseño de un menú ya liberado.
+            For Each m In ayudas
+                m.Dispose()
+            Next
         End Try
         Return textos
     End Function
