@@ -29,13 +29,14 @@ Public Class ClsEmpresasAdmin
     End Sub
 
     ''' <summary>
-    ''' Empresas activas del contrato IdContrato. Ante un error entrega 0.
+    ''' Empresas activas del contrato IdContrato. Ante un error entrega Integer.MaxValue, y entonces
+    ''' no se puede crear ninguna (el cupo no se abre sin haber contado).
     ''' </summary>
     Public Function LeerCantidadEmpresas() As Integer
         Dim parametros As New List(Of SqlParameter)
         parametros.Add(New SqlParameter("@idContrato", IdContrato))
         Dim valor = _bd.ObtenerObjeto("SELECT COUNT(idEmpresa) FROM ContratosEmpresas WHERE activo = 1 AND idContrato = @idContrato", parametros, CommandType.Text)
-        If IsNothing(valor) OrElse IsDBNull(valor) Then Return 0
+        If IsNothing(valor) OrElse IsDBNull(valor) Then Return Integer.MaxValue
         Return CInt(valor)
     End Function
 
