@@ -1,19 +1,14 @@
-Imports DevComponents.DotNetBar
-
 Namespace Peldarex
 ''' <summary>
 ''' Aviso de alerta de Mensaje_Balloom (tipo 2): el mismo de BalloonInfo con otro ícono.
 ''' </summary>
 Public Class BalloonAlert
+    Inherits BalloonInfo
 
-    ''' <summary>
-    ''' Read once on Load, so assign msjballoon1 and msjballoon2 before the balloon is shown.
-    ''' </summary>
-    Private Sub AlertCustom_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
-        Me.labelX1.Text = msjballoon1
-        Me.LabelX2.Text = msjballoon2
-
+    Public Sub New()
+        MyBase.New()
+        Name = "BalloonAlert"
+        reflectionImage1.Image = My.Resources.Resources.Alertr
     End Sub
 End Class
 End Namespace
