@@ -132,15 +132,5 @@ Public Class ClsUsuariosMenu
         End Try
     End Function
 
-    Private Shared Function Texto(ByVal valor As Object) As String
-        If IsNothing(valor) OrElse IsDBNull(valor) Then Return ""
-        Return valor.ToString.Trim
-    End Function
-
-    Private Shared Function Numero(ByVal valor As Object) As Integer
-        If IsNothing(valor) OrElse IsDBNull(valor) OrElse Not IsNumeric(valor) Then Return 0
-        Return CInt(valor)
-    End Function
-
 End Class
 End Namespace

@@ -50,16 +50,6 @@ Public Class Empresas
         _bd = New DorriRex.Conexion(strCon)
     End Sub
 
-    Private Shared Function Texto(ByVal valor As Object) As String
-        If IsNothing(valor) OrElse IsDBNull(valor) Then Return ""
-        Return valor.ToString.Trim
-    End Function
-
-    Private Shared Function Numero(ByVal valor As Object) As Integer
-        If IsNothing(valor) OrElse IsDBNull(valor) OrElse Not IsNumeric(valor) Then Return 0
-        Return CInt(valor)
-    End Function
-
     ''' <summary>
     ''' Lee la empresa rut del cliente rut_cliente. False si no existe o si la consulta falla.
     ''' </summary>

@@ -374,6 +374,22 @@ Module MdlVariables
     End Function
 
     ''' <summary>
+    ''' Valor de una columna leída como texto sin espacios ("" si es nulo).
+    ''' </summary>
+    Friend Function Texto(ByVal valor As Object) As String
+        If IsNothing(valor) OrElse IsDBNull(valor) Then Return ""
+        Return valor.ToString.Trim
+    End Function
+
+    ''' <summary>
+    ''' Valor de una columna leída como entero (0 si es nulo o no numérico).
+    ''' </summary>
+    Friend Function Numero(ByVal valor As Object) As Integer
+        If IsNothing(valor) OrElse IsDBNull(valor) OrElse Not IsNumeric(valor) Then Return 0
+        Return CInt(valor)
+    End Function
+
+    ''' <summary>
     ''' True means the character is none of a digit, Backspace or Enter.
     ''' </summary>
     Public Function SoloNumeros(valor As Char) As Boolean
