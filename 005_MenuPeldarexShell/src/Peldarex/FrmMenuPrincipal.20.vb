@@ -86,14 +86,21 @@ Partial Public Class FrmMenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' Usa los datos de la pagina para esta ejecucion, sin grabarlos.
+    ''' Servidor, usuario, clave y rut de la pagina pasan a las variables globales de la conexion.
     ''' </summary>
-    Private Sub ConexionBtnConectarConfig_Click(sender As Object, e As EventArgs) Handles ConexionBtnConectarConfig.Click
+    Private Sub UsarConexionDeLaPagina()
         mi_Servidor = ConexionCmbServidores.Text.Trim
         user = ConexionTxtUsuario.Text.Trim
         pass = ConexionTxtPass.Text.Trim
         rutconexion = ConexionCmbRutConex.Text.Trim
         passencryp = CifraSol.EncryptText(pass)
+    End Sub
+
+    ''' <summary>
+    ''' Usa los datos de la pagina para esta ejecucion, sin grabarlos.
+    ''' </summary>
+    Private Sub ConexionBtnConectarConfig_Click(sender As Object, e As EventArgs) Handles ConexionBtnConectarConfig.Click
+        UsarConexionDeLaPagina()
         If MdlVariables.ConexionOK(False) Then
             PageSlider1.SelectedPage = PageLogin
         Else
@@ -126,11 +133,7 @@ Partial Public Class FrmMenuPrincipal
             Ini.GrabaIni("SENSORBD", "ESTADO", "1")
             Ini.GrabaIni("DEFAULT", "INF_ERRORES", "1")
 
-            mi_Servidor = ConexionCmbServidores.Text.Trim
-            user = ConexionTxtUsuario.Text.Trim
-            pass = ConexionTxtPass.Text.Trim
-            rutconexion = ConexionCmbRutConex.Text.Trim
-            passencryp = CifraSol.EncryptText(pass)
+            UsarConexionDeLaPagina()
             MessageBoxEx.Show("Datos Guardados Correctamente", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             MessageBoxEx.Show("No fue posible guardar la conexión. " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)

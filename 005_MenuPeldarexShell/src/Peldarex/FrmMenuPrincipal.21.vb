@@ -13,9 +13,10 @@ Partial Public Class FrmMenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' El teléfono solo admite dígitos; Enter pasa al control siguiente.
+    ''' Los teléfonos (de la empresa y del cliente del ticket) solo admiten dígitos; Enter pasa al
+    ''' control siguiente.
     ''' </summary>
-    Private Sub txtTelefonoEmpresaConfi_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtTelefonoEmpresaConfi.KeyPress
+    Private Sub txtTelefonoEmpresaConfi_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtTelefonoEmpresaConfi.KeyPress, txtTelefonoCliente.KeyPress
         e.Handled = SoloNumeros(e.KeyChar)
         If e.KeyChar = Chr(Keys.Enter) Then
             GetNextControl(DirectCast(sender, Control), True).Focus()
@@ -432,13 +433,6 @@ Partial Public Class FrmMenuPrincipal
         If e.KeyChar = Chr(Keys.Enter) Then
             CargaClienteTicket()
             cmbSucursalCliente.Focus()
-        End If
-    End Sub
-
-    Private Sub txtTelefonoCliente_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtTelefonoCliente.KeyPress
-        e.Handled = SoloNumeros(e.KeyChar)
-        If e.KeyChar = Chr(Keys.Enter) Then
-            GetNextControl(DirectCast(sender, Control), True).Focus()
         End If
     End Sub
 
