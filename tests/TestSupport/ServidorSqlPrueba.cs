@@ -48,7 +48,16 @@ namespace TestSupport
             var raiz = RaizRepositorio();
             var puerto = PuertoLibre();
             var carpeta = Path.Combine(Path.GetTempPath(), "sqlprueba-" + Guid.NewGuid().ToString("N"));
-            var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(raiz, "stubs", "SqlServer", "start.sh") + "\" " + puerto + " \"" + carpeta + "\"")
+            var pid = Arrancar(raiz, Path.Combine("stubs", "SqlServer", "start.sh"), puerto + " \"" + carpeta + "\"", "el sustituto de SQL Server");
+            return new ServidorSqlPrueba { Puerto = puerto, Pid = pid, CarpetaDatos = carpeta };
+        }
+
+        /// <summary>
+        /// Corre el script de arranque de un sustituto (que imprime el pid en su última línea) y devuelve ese pid.
+        /// </summary>
+        internal static int Arrancar(string raiz, string script, string argumentos, string nombre)
+        {
+            var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(raiz, script) + "\" " + argumentos)
             {
                 UseShellExecute = false,
                 RedirectStandardOutput = true,
@@ -62,8 +71,8 @@ namespace TestSupport
                 p.WaitForExit();
                 var lineas = salida.Trim().Split('\n');
                 if (p.ExitCode != 0 || !int.TryParse(lineas[lineas.Length - 1].Trim(), out var pid))
-                    throw new InvalidOperationException("No arrancó el sustituto de SQL Server: " + salida + errores);
-                return new ServidorSqlPrueba { Puerto = puerto, Pid = pid, CarpetaDatos = carpeta };
+                    throw new InvalidOperationException("No arrancó " + nombre + ": " + salida + errores);
+                return pid;
             }
         }
 
@@ -75,7 +84,7 @@ namespace TestSupport
             try { Directory.Delete(CarpetaDatos, true); } catch (Exception) { }
         }
 
-        private static int PuertoLibre()
+        internal static int PuertoLibre()
         {
             var l = new TcpListener(IPAddress.Loopback, 0);
             l.Start();
@@ -84,7 +93,7 @@ namespace TestSupport
             return puerto;
         }
 
-        private static string RaizRepositorio()
+        internal static string RaizRepositorio()
         {
             var dir = new DirectoryInfo(Path.GetDirectoryName(typeof(ServidorSqlPrueba).Assembly.Location));
             while (dir != null && !File.Exists(Path.Combine(dir.FullName, "stubs", "SqlServer", "start.sh")))

@@ -3,8 +3,6 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
 
 namespace TestSupport
 {
@@ -39,35 +37,11 @@ namespace TestSupport
 
         public static ServidorWebPrueba Iniciar(ServidorSqlPrueba sql)
         {
-            var raiz = new DirectoryInfo(Path.GetDirectoryName(typeof(ServidorWebPrueba).Assembly.Location));
-            while (raiz != null && !File.Exists(Path.Combine(raiz.FullName, "stubs", "WebApis", "start.sh")))
-                raiz = raiz.Parent;
-            if (raiz == null) throw new InvalidOperationException("No se encontró stubs/WebApis/start.sh");
-
-            var l = new TcpListener(IPAddress.Loopback, 0);
-            l.Start();
-            var puerto = ((IPEndPoint)l.LocalEndpoint).Port;
-            l.Stop();
-
+            var puerto = ServidorSqlPrueba.PuertoLibre();
             var log = Path.Combine(sql.CarpetaDatos, "webapis.log");
-            var psi = new ProcessStartInfo("bash", "\"" + Path.Combine(raiz.FullName, "stubs", "WebApis", "start.sh") + "\" " + puerto + " " +
-                                                   sql.Servidor + " \"" + log + "\" --clave prueba")
-            {
-                UseShellExecute = false,
-                RedirectStandardOutput = true,
-                RedirectStandardError = true,
-                WorkingDirectory = raiz.FullName
-            };
-            using (var p = Process.Start(psi))
-            {
-                var salida = p.StandardOutput.ReadToEnd();
-                var errores = p.StandardError.ReadToEnd();
-                p.WaitForExit();
-                var lineas = salida.Trim().Split('\n');
-                if (p.ExitCode != 0 || !int.TryParse(lineas[lineas.Length - 1].Trim(), out var pid))
-                    throw new InvalidOperationException("No arrancó WebApis: " + salida + errores);
-                return new ServidorWebPrueba { Puerto = puerto, Pid = pid };
-            }
+            var pid = ServidorSqlPrueba.Arrancar(ServidorSqlPrueba.RaizRepositorio(), Path.Combine("stubs", "WebApis", "start.sh"),
+                                                 puerto + " " + sql.Servidor + " \"" + log + "\" --clave prueba", "WebApis");
+            return new ServidorWebPrueba { Puerto = puerto, Pid = pid };
         }
 
         public void Dispose()
