@@ -218,7 +218,7 @@ sealed partial class Engine
     {
         var name = Translator.Br(cd.ColumnIdentifier.Value);
         if (cd.ComputedColumnExpression != null) return name + " GENERATED ALWAYS AS (" + t.E(cd.ComputedColumnExpression) + ") VIRTUAL";
-        var ty = Translator.TypeText(cd.DataType);
+        var ty = Translator.TypeText(cd.DataType).Replace("(max)", ""); // SQLite takes no "(max)"; the column keeps any length
         if (rowidAlias) return name + " INTEGER PRIMARY KEY AUTOINCREMENT";
         var sb = new StringBuilder(name + " " + ty);
         foreach (var c in cd.Constraints)

@@ -185,7 +185,7 @@ sealed class Translator
         var name = f.FunctionName.Value.ToUpperInvariant();
         var ps = f.Parameters;
         string A(int i) => i < ps.Count ? E(ps[i]) : "NULL";
-        string Part() => Q(ps[0] is ColumnReferenceExpression c ? c.MultiPartIdentifier.Identifiers.Last().Value.ToLowerInvariant() : "day");
+        string Part() => Q(ps[0] is ColumnReferenceExpression c ? c.MultiPartIdentifier.Identifiers.Last().Value.ToLowerInvariant() : ps[0] is IdentifierLiteral il ? il.Value.ToLowerInvariant() : "day");
         switch (name)
         {
             case "GETDATE": case "SYSDATETIME": case "CURRENT_TIMESTAMP": return "tsql_getdate()";
@@ -268,7 +268,7 @@ sealed class Translator
             case SqlDataTypeReference s:
                 {
                     var name = s.SqlDataTypeOption.ToString().ToLowerInvariant();
-                    var nums = s.Parameters.Where(p => p is IntegerLiteral).Select(p => p.Value).ToList();
+                    var nums = s.Parameters.Where(p => p is IntegerLiteral or MaxLiteral).Select(p => p is MaxLiteral ? "max" : p.Value).ToList();
                     return nums.Count > 0 && nums.Count == s.Parameters.Count ? name + "(" + string.Join(",", nums) + ")" : name;
                 }
             case UserDataTypeReference u:

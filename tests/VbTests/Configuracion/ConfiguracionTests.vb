@@ -304,7 +304,7 @@ Public Class ConfiguracionTests
             Assert.Equal("CLIENTE DE PRUEBA", f.txtNomCliente.Text)
             f.cmbContactosCliente.SelectedValue = 7
             Assert.Equal("juana@cliente.cl", f.txtEmailCliente.Text)
-            Dim comentario = "No imprime " & Numero(1000, 9999)
+            Dim comentario = "No imprime facturas desde ayer en la sucursal " & Numero(1000, 9999)
             f.txtComentarioCaso.Text = comentario
 
             Dim textos = Mensajes(Sub() f.btnReportarCaso.PerformClick())
@@ -313,6 +313,8 @@ Public Class ConfiguracionTests
             Dim fila = f.dgvTicket.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(f.dgvTicketComentarioCaso.Index).Value) = comentario)
             Assert.Equal(folio, CStr(fila.Cells(f.dgvTicketNumTicket.Index).Value))
             Assert.Equal(a.Login, CStr(Valor("PELDAREX_00000000", "SELECT usuariocliente FROM postventaCasos WHERE numcaso = @p0", CInt(folio))))
+            Assert.Equal(comentario, CStr(Valor("PELDAREX_00000000", "SELECT comentario FROM postventaCasos WHERE numcaso = @p0", CInt(folio))))
+            Assert.StartsWith("JUANA CREA CASO N° " & folio & " - FECHA: ", CStr(Valor("PELDAREX_00000000", "SELECT comentarioGestion FROM postventaGestionCaso WHERE numeroCaso = @p0", CInt(folio))))
         Finally
             f.Dispose()
         End Try
