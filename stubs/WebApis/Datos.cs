@@ -187,4 +187,26 @@ public sealed class Datos
             ["Descripcion"] = Columna(contratos[0], "rutCliente")?.ToString() ?? idContrato.ToString()
         };
     }
+
+    /// <summary>
+    /// usuario/leer/{idUsuario}: el usuario (UsuariosAutenticacion con su ficha de Usuarios y el nombre de su tipo), con
+    /// los nombres JSON de UsuarioEntidad.
+    /// </summary>
+    public List<Dictionary<string, object>> Usuario(int idUsuario) =>
+        Consultar("SELECT ua.idUsuario, u.nombreUsuario, u.apellidoUsuario, u.direccionUsuario, u.idPais, u.fonoUsuario, " +
+                  "u.correoAlternativoUsuario AS correoAlternativo, u.grupoIndexador, ua.idTipoUsuario, t.nombreTipoUsuario, " +
+                  "ua.loginUsuario, ua.claveUsuario, u.idComuna, u.idRegion, u.identificacionNacionalUsuario, " +
+                  "u.tipoIdentificacionNacionalUsuario " +
+                  "FROM AutoServicio.dbo.UsuariosAutenticacion ua " +
+                  "LEFT JOIN AutoServicio.dbo.Usuarios u ON u.idUsuario = ua.idUsuario " +
+                  "LEFT JOIN AutoServicio.dbo.SistemaUsuarioTipo t ON t.idTipoUsuario = ua.idTipoUsuario " +
+                  "WHERE ua.idUsuario = @id",
+                  ("@id", SqlDbType.Int, idUsuario));
+
+    /// <summary>
+    /// sistema/listar_usuario_tipo: las filas de SistemaUsuarioTipo (nombres JSON de TipoUsuarioEntidad).
+    /// </summary>
+    public List<Dictionary<string, object>> TiposUsuario() =>
+        Consultar("SELECT idTipoUsuario, nombreTipoUsuario, contracturaTipoUsuario, descripcionTipoUsuario " +
+                  "FROM AutoServicio.dbo.SistemaUsuarioTipo");
 }

@@ -3,8 +3,9 @@
 //    POST /oauth2/v2/token (el shell WPF, ApiEndpoints.ObusTokenLogin) y POST /oauth2/v2/logout. Revisa usuario y clave
 //    contra AutoServicio.dbo.UsuariosAutenticacion y entrega un token JWT (HS256, clave aleatoria por proceso) cuyo payload
 //    lleva lo que leen Peldarex.ObusTokenV2 y JwtHelper: idusr, tusr, client_id, contratos, empresas (con sus módulos).
-//  - la Api1 Autoservicio (prefijo /peldarex/autoservicio): contrato/leer, empresa/leer, instancia/list1 y
-//    usuariorecuperacion/crear|editar, respondidas con los datos AutoServicio del stand-in de SQL Server.
+//  - la Api1 Autoservicio (prefijo /peldarex/autoservicio): contrato/leer, empresa/leer, usuario/leer,
+//    sistema/listar_usuario_tipo, instancia/list1 y usuariorecuperacion/crear|editar, respondidas con los datos
+//    AutoServicio del stand-in de SQL Server.
 // Un solo servidor HTTP en 127.0.0.1. Uso:
 //   dotnet WebApis.dll --puerto 18080 --sql 127.0.0.1,14330 [--usuario sa] [--clave x] [--correos archivo]
 // --correos: archivo donde se anotan los correos de recuperación (código enviado), en lugar de un servidor de correo.
@@ -121,6 +122,9 @@ public sealed class Servicio
         if (metodo != "GET" || !ruta.StartsWith(Prefijo, StringComparison.Ordinal))
             return new Respuesta(404, new { error = "Ruta no encontrada." });
 
+        if (ruta == Prefijo + "sistema/listar_usuario_tipo")
+            return _tokens.Validar(autorizacion) == null ? Respuesta.NoAutorizado : Lista(_datos.TiposUsuario());
+
         // Rutas con token: leer/{id}, leer/v2/{id}, list1/{id}.
         var partes = ruta.Substring(Prefijo.Length).Split('/');
         if (!int.TryParse(partes[^1], out var id))
@@ -136,6 +140,9 @@ public sealed class Servicio
             case "contrato/leer":
                 if (!esSuper && id != sesion.IdUsuario) return Respuesta.Prohibido;
                 return Lista(_datos.ContratosDeUsuario(id));
+            case "usuario/leer":
+                if (!esSuper && id != sesion.IdUsuario) return Respuesta.Prohibido;
+                return Lista(_datos.Usuario(id));
             case "contrato/leer/v2":
                 if (!esSuper) return Respuesta.Prohibido;
                 return Lista(_datos.Contratos(id));

@@ -1,9 +1,13 @@
 using System;
+using System.Data.SqlClient;
 using System.Net;
+using System.Net.Http;
 using System.Text;
 using System.Threading;
 using Peldarex.Api1;
 using Peldarex.Api1.Autoservicio;
+using Peldarex.ObusTokenV2.Utils;
+using TestSupport;
 using Xunit;
 
 namespace CsTests
@@ -90,6 +94,42 @@ namespace CsTests
 
             PeldarexInstancias.ObtenerInstancia("tk", out var vacia, 99);
             Assert.NotEqual("", vacia);
+        }
+
+        [Fact]
+        public void ListaUsuarioYTiposDeUsuarioDelStandIn()
+        {
+            var login = "api1_" + Guid.NewGuid().ToString("N").Substring(0, 8) + "@prueba.cl";
+            int idUsuario;
+            using (var cn = new SqlConnection(ServidorSqlPrueba.Compartido.CadenaConexion("AutoServicio")))
+            using (var cmd = new SqlCommand("INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@login, 'Clave-123', 2); " +
+                                            "INSERT INTO Usuarios (idUsuario, nombreUsuario, correoAlternativoUsuario) VALUES (SCOPE_IDENTITY(), 'Ana', 'ana@otro.cl'); " +
+                                            "SELECT idUsuario FROM UsuariosAutenticacion WHERE loginUsuario = @login", cn))
+            {
+                cmd.Parameters.AddWithValue("@login", login);
+                cn.Open();
+                idUsuario = (int)cmd.ExecuteScalar();
+            }
+            var web = ServidorWebPrueba.Compartido;
+            Settings1.Default.BaseUrlApi1 = web.Url;
+            string respuesta;
+            using (var http = new HttpClient())
+                respuesta = http.PostAsync(web.Url + "/oauth2/v2/token", new StringContent("{\"userId\":\"" + login + "\",\"userPassword\":\"Clave-123\"}", Encoding.UTF8, "application/json"))
+                                .Result.Content.ReadAsStringAsync().Result;
+            Assert.True(ObusTokenV2Converter.TryFormatRawTokenV2(respuesta, out var token));
+
+            var usuario = PeldarexUsuario.Listar(token, out var err1, idUsuario);
+            Assert.Equal("", err1);
+            Assert.Equal(idUsuario, usuario.Id);
+            Assert.Equal("Ana", usuario.Nombre);
+            Assert.Equal("ana@otro.cl", usuario.Correo);
+            Assert.Equal("Administrador", usuario.NombreTipoUsuario);
+            PeldarexUsuario.Listar(token, out var ajeno, idUsuario + 1);
+            Assert.NotEqual("", ajeno);
+
+            var tipos = PeldarexTipoUsuario.Listar(token, out var err2);
+            Assert.Equal("", err2);
+            Assert.Contains(tipos, t => t.Id == 2 && t.Contractura == "ADM");
         }
     }
 }
