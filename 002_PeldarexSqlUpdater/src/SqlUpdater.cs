@@ -2,6 +2,7 @@ using DorriRexCSharp;
 using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
+using System.Text.RegularExpressions;
 
 namespace Peldarex.SqlUpdater
 {
@@ -74,15 +75,15 @@ namespace Peldarex.SqlUpdater
             if (exists)
                 return;
 
-            // The split is on any "GO" substring, including inside words such as "GOTO" or
-            // "CATEGORY", not just on lines by themselves. Empty pieces are dropped.
-            string[] separadores = { "GO" };
-
+            // The split is on batch-separator lines only: "GO" alone on a line (any case, blanks
+            // around it), never inside words such as "GOTO" or "CATEGORIA". Blank pieces are dropped.
             bool execute = false;
             string error = null;
 
-            foreach (var item in query.GetQuery().Split(separadores, StringSplitOptions.RemoveEmptyEntries))
+            foreach (var item in Regex.Split(query.GetQuery(), @"^[ \t]*GO[ \t]*\r?$", RegexOptions.Multiline | RegexOptions.IgnoreCase))
             {
+                if (item.Trim() == "")
+                    continue;
                 // Batches run one after another with no shared transaction. A failure midway
                 // leaves earlier batches applied and no control row, so the next run repeats the
                 // batches that already ran.
