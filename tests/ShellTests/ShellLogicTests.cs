@@ -2,6 +2,7 @@ using System.Text;
 using MenuPeldarexShell.Models;
 using MenuPeldarexShell.Services;
 using NSubstitute;
+using TestSupport;
 using Xunit;
 
 // ConfigServiceTests cambia HOME del proceso: nada corre en paralelo.
@@ -183,5 +184,23 @@ public sealed class ConfigServiceTests : IDisposable
         Assert.Equal(new LoginRecordado("ana@ejemplo.cl", "clave1", true), cfg.LeerLoginRecordado());
         cfg.LimpiarLogin();
         Assert.Equal(LoginRecordado.Vacio, cfg.LeerLoginRecordado());
+    }
+}
+
+public class FactoresPersistenciaTests
+{
+    [Fact]
+    public async Task Tramo_SeGuardaYSeLeeDeVuelta()
+    {
+        var config = Substitute.For<IConfigService>();
+        // El stand-in de SQL Server no habla TLS: Encrypt=false va junto al servidor de la configuración.
+        config.LeerConexionSql().Returns(new ConexionSqlInfo(ServidorSqlPrueba.Compartido.Servidor + ";Encrypt=false", "sa", "", "0"));
+        var log = Substitute.For<ILoggerService>();
+
+        var (ok, mensaje) = await new PersistenciaService(config, log).GuardarFactorAsync(3, "TRAMO 3", 0, "MARZO", 2031, "TRAMOS", hasta: 30.5m, factor: 0.08m, rebaja: 1.74m);
+
+        Assert.True(ok, mensaje);
+        var tramo = Assert.Single(await new FactoresService(config, log).ListarAsync("MARZO", 2031, "TRAMOS"));
+        Assert.Equal((3, 30.5m, 0.08m, 1.74m), (tramo.Codigo, tramo.Hasta, tramo.Factor, tramo.Rebaja));
     }
 }

@@ -58,10 +58,12 @@ public interface IPersistenciaService
 
     /// <summary>
     /// A factor belongs to a month, given as a string, and a period number. decimal keeps the value
-    /// exact, with no binary rounding.
+    /// exact, with no binary rounding. TRAMOS and FAMILIAR also take hasta, factor and rebaja; AFP and ISAPRES
+    /// take rut and dv, with codigo as their codPrevired.
     /// </summary>
     Task<(bool ok, string mensaje)> GuardarFactorAsync(
-        int codigo, string descripcion, decimal valor, string mes, int periodo, string tipo);
+        int codigo, string descripcion, decimal valor, string mes, int periodo, string tipo,
+        decimal hasta = 0, decimal factor = 0, decimal rebaja = 0, string rut = "", string dv = "");
 
     /// <summary>Desconecta una sesión del usuario en el contrato identificado.</summary>
     Task<(bool ok, string mensaje)> DesconectarSesionAsync(int idContrato, string usuario, string host);

@@ -1034,11 +1034,20 @@ WHERE U.superADM = 1 AND U.rutcliente = @rc AND U.login <> 'ADMIN'
         _ => DateTime.Now.Month,
     };
 
-    /// <summary>Upsert simple en PELDAREX.dbo.remFactores. Solo FACTORES.</summary>
+    /// <summary>
+    /// Upsert simple en PELDAREX.dbo.remFactores (FACTORES), remTramos (TRAMOS tipo 1, FAMILIAR tipo 2), remPrevisiones
+    /// (AFP) y remIsapres (ISAPRES), con las claves y columnas de guardaFactores, guardaTramos, guardaAsignacionFamiliar,
+    /// guardaAFP y guardaIsapres del menú VB. En FAMILIAR la rebaja de la grilla va a la columna factor y rebaja queda en 0
+    /// (así la lee FactoresService). En AFP e ISAPRES el código es el codPrevired, que es también idPrevision / idIsapre
+    /// (como en el catálogo del menú VB); la fila del shell no trae régimen: una AFP nueva toma el idRegimen de su última
+    /// fila guardada, o 1.
+    /// </summary>
     public async Task<(bool ok, string mensaje)> GuardarFactorAsync(
-        int codigo, string descripcion, decimal valor, string mes, int periodo, string tipo = "FACTORES")
+        int codigo, string descripcion, decimal valor, string mes, int periodo, string tipo = "FACTORES",
+        decimal hasta = 0, decimal factor = 0, decimal rebaja = 0, string rut = "", string dv = "")
     {
-        if (!string.Equals(tipo, "FACTORES", StringComparison.OrdinalIgnoreCase))
+        var tipoN = tipo?.ToUpperInvariant();
+        if (tipoN is not ("FACTORES" or "TRAMOS" or "FAMILIAR" or "AFP" or "ISAPRES"))
             return (false, $"Guardado de '{tipo}' aún no implementado.");
 
         try
@@ -1047,7 +1056,9 @@ WHERE U.superADM = 1 AND U.rutcliente = @rc AND U.login <> 'ADMIN'
             await sql.OpenAsync();
 
             var mesN = MesANumero(mes);
-            var upsert = @"IF NOT EXISTS (SELECT codigo FROM PELDAREX.dbo.remFactores
+            var upsert = tipoN switch
+            {
+                "FACTORES" => @"IF NOT EXISTS (SELECT codigo FROM PELDAREX.dbo.remFactores
                 WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo)
   INSERT INTO PELDAREX.dbo.remFactores
     (periodo, mes, codigo, descripcion, tipodato, valor,
@@ -1057,7 +1068,43 @@ WHERE U.superADM = 1 AND U.rutcliente = @rc AND U.login <> 'ADMIN'
 ELSE
   UPDATE PELDAREX.dbo.remFactores
   SET valor=@valor, logmod=@login, fecmod=GETDATE()
-  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo";
+  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo",
+                "TRAMOS" or "FAMILIAR" => @"IF NOT EXISTS (SELECT codigo FROM PELDAREX.dbo.remTramos
+                WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo AND tipo=@tipo)
+  INSERT INTO PELDAREX.dbo.remTramos
+    (periodo, mes, tipo, codigo, descripcion, valor_hasta, factor, rebaja,
+     loging, fecing, logmod, fecmod)
+  VALUES (@periodo, @mes, @tipo, @codigo, @descripcion, @hasta, @factor, @rebaja,
+          @login, GETDATE(), @login, GETDATE())
+ELSE
+  UPDATE PELDAREX.dbo.remTramos
+  SET valor_hasta=@hasta, factor=@factor, rebaja=@rebaja, logmod=@login, fecmod=GETDATE()
+  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo AND tipo=@tipo",
+                "AFP" => @"IF NOT EXISTS (SELECT idPrevision FROM PELDAREX.dbo.remPrevisiones
+                WHERE periodo=@periodo AND mes=@mes AND idPrevision=@codigo)
+  INSERT INTO PELDAREX.dbo.remPrevisiones
+    (periodo, mes, idPrevision, idRegimen, codPrevired, descripcion, cotizacion, rut, dv, desahucio, montoDesahucio,
+     loging, fecing, logmod, fecmod)
+  VALUES (@periodo, @mes, @codigo,
+          ISNULL((SELECT TOP 1 idRegimen FROM PELDAREX.dbo.remPrevisiones WHERE idPrevision=@codigo ORDER BY periodo DESC, mes DESC), 1),
+          @codigo, @descripcion, @valor, @rut, @dv, 0, 0,
+          @login, GETDATE(), @login, GETDATE())
+ELSE
+  UPDATE PELDAREX.dbo.remPrevisiones
+  SET cotizacion=@valor, logmod=@login, fecmod=GETDATE()
+  WHERE periodo=@periodo AND mes=@mes AND idPrevision=@codigo",
+                _ => @"IF NOT EXISTS (SELECT idIsapre FROM PELDAREX.dbo.remIsapres
+                WHERE periodo=@periodo AND mes=@mes AND idIsapre=@codigo)
+  INSERT INTO PELDAREX.dbo.remIsapres
+    (periodo, mes, idIsapre, codprevired, descripcion, rut, dv,
+     loging, fecing, logmod, fecmod)
+  VALUES (@periodo, @mes, @codigo, @codigo, @descripcion, @rut, @dv,
+          @login, GETDATE(), @login, GETDATE())
+ELSE
+  UPDATE PELDAREX.dbo.remIsapres
+  SET rut=@rut, dv=@dv, logmod=@login, fecmod=GETDATE()
+  WHERE periodo=@periodo AND mes=@mes AND idIsapre=@codigo"
+            };
 
             using var cmd = new SqlCommand(upsert, sql) { CommandTimeout = 10 };
             cmd.Parameters.AddWithValue("@periodo", periodo);
@@ -1066,12 +1113,18 @@ ELSE
             cmd.Parameters.AddWithValue("@descripcion", string.IsNullOrWhiteSpace(descripcion) ? $"FACTOR {codigo}" : descripcion);
             cmd.Parameters.AddWithValue("@valor", valor);
             cmd.Parameters.AddWithValue("@login", "shell");
+            cmd.Parameters.AddWithValue("@tipo", tipoN == "FAMILIAR" ? 2 : 1);
+            cmd.Parameters.AddWithValue("@hasta", hasta);
+            cmd.Parameters.AddWithValue("@factor", tipoN == "FAMILIAR" ? rebaja : factor);
+            cmd.Parameters.AddWithValue("@rebaja", tipoN == "FAMILIAR" ? 0m : rebaja);
+            cmd.Parameters.AddWithValue("@rut", rut ?? "");
+            cmd.Parameters.AddWithValue("@dv", dv ?? "");
             await cmd.ExecuteNonQueryAsync();
             return (true, $"Factor {codigo} {mes} {periodo} guardado.");
         }
         catch (Exception ex)
         {
-            _log.Error("Persistencia.GuardarFactor", $"codigo={codigo}", ex);
+            _log.Error("Persistencia.GuardarFactor", $"tipo={tipo} codigo={codigo}", ex);
             return (false, "No se pudo guardar: " + ex.Message);
         }
     }

@@ -108,9 +108,10 @@ public sealed partial class TabFactoresViewModel : ObservableObject
             // only the last error text is kept.
             foreach (var item in Factores)
             {
-                // Only Codigo, Descripcion and Valor are sent, together with the selected month,
-                // year and type.
-                var (success, error) = await _persistencia.GuardarFactorAsync(item.Codigo, item.Descripcion, item.Valor, Mes, Periodo, Configurar);
+                // Codigo, Descripcion and Valor are sent, with Hasta, Factor and Rebaja for brackets and
+                // Rut and Dv for AFP and ISAPRES, together with the selected month, year and type.
+                var (success, error) = await _persistencia.GuardarFactorAsync(item.Codigo, item.Descripcion, item.Valor, Mes, Periodo, Configurar,
+                                                                              item.Hasta, item.Factor, item.Rebaja, item.Rut, item.Dv);
                 if (success) ok++;
                 else
                 {
