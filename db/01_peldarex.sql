@@ -414,8 +414,8 @@ INSERT INTO Comuna (idComuna, idRegion, descripcion) VALUES (14101, 14, 'VALDIVI
 INSERT INTO Comuna (idComuna, idRegion, descripcion) VALUES (15101, 15, 'ARICA')
 INSERT INTO Comuna (idComuna, idRegion, descripcion) VALUES (16101, 16, 'CHILLAN')
 GO
--- id = código telefónico del país (56 = Chile, el que la configuración toma por omisión)
-INSERT INTO Paises (id, Pais) VALUES (56, 'CHILE')
+-- id = código telefónico del país, salvo CHILE: la configuración de empresas lo muestra como 46 y lo guarda como 56
+INSERT INTO Paises (id, Pais) VALUES (46, 'CHILE')
 INSERT INTO Paises (id, Pais) VALUES (54, 'ARGENTINA')
 INSERT INTO Paises (id, Pais) VALUES (591, 'BOLIVIA')
 INSERT INTO Paises (id, Pais) VALUES (55, 'BRASIL')

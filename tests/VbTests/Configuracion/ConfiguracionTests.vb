@@ -216,6 +216,23 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
+    Public Sub Empresa_ConsultadaYGuardadaSinTocarElPais_SigueEnChile()
+        Dim a = CrearAdmin(1, 1)
+        Ejecutar("PELDAREX", "UPDATE Empresas SET giro = 'Comercio', direccion = 'Calle 1', region = 13, comuna = 13101, pais = '56' WHERE rut = @p0", a.RutEmpresa)
+        Dim f = Entrar(a)
+        Try
+            f.txtRutEmpresaConfi.Value = a.RutEmpresa
+            Evento(f.txtRutEmpresaConfi, "OnLeave", EventArgs.Empty)
+            Assert.Equal("CHILE", f.cmbPaisEmpresaConfi.Text)
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.bntGuardarEmpresaConfi.PerformClick()).Single())
+            Assert.Equal("56", CStr(Valor("PELDAREX", "SELECT pais FROM Empresas WHERE rut = @p0", a.RutEmpresa)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Perfiles_SeGrabanEnElUsuario()
         Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
         Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
