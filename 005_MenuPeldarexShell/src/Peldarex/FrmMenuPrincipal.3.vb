@@ -289,7 +289,8 @@ Partial Public Class FrmMenuPrincipal
         sSQL += " FROM  PELDAREX.DBO.Empresas INNER JOIN"
         sSQL += " sys.databases ON UPPER('PELDAREX_' + CONVERT(VARCHAR, Empresas.rut)) = UPPER(sys.databases.name) INNER JOIN"
         sSQL += " PELDAREX.DBO.EmpresasUsr ON Empresas.rut = EmpresasUsr.rut"
-        If superAdmin = False Then
+        ' Un superadministrador que no eligió empresa en AyuEmpresas (rutClienteBuscar "0") ve las del cliente de la conexión.
+        If superAdmin = False OrElse rutClienteBuscar = "0" Then
             sSQL = sSQL & " WHERE PELDAREX.DBO.Empresas.rut_cliente = @rutCliente"
             dadSQL.SelectCommand.Parameters.AddWithValue("@rutCliente", rutconexion)
         Else

@@ -181,9 +181,7 @@ Partial Public Class FrmMenuPrincipal
             ' The label shows rut and check digit joined by a dash, e.g. 76123456 and "K" give
             ' "76123456-K".
             lblRutEmpresa.Text = rutEmpresaBuscar & "-" & dvEmpresaBuscar
-            If superAdmin = True Then
-                cargaGrillaEmpresaUsuario()
-            End If
+            cargaGrillaEmpresaUsuario()
 
             PageSlider1.SelectedPage = PageModulos
         Else
@@ -194,9 +192,7 @@ Partial Public Class FrmMenuPrincipal
             lblEmpresa.Text = nomEmpresaBuscar
             lblRutEmpresa.Text = rutEmpresaBuscar & "-" & dvEmpresaBuscar
             GuardaEmpresa()
-            If superAdmin = True Then
-                cargaGrillaEmpresaUsuario()
-            End If
+            cargaGrillaEmpresaUsuario()
 
             PageSlider1.SelectedPage = PageModulos
         End If

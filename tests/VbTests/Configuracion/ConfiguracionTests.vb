@@ -232,6 +232,42 @@ Public Class ConfiguracionTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Un usuario no administrador del mismo cliente que el administrador a.
+    ''' </summary>
+    Private Shared Function CrearUsuario(a As Admin) As String
+        Dim login = "u" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM) VALUES (@p0, 'clave', @p1, 0, 0)", login, a.RutCliente)
+        Return login
+    End Function
+
+    ''' <summary>
+    ''' El administrador a en la página de empresas del usuario (pestaña USUARIOS).
+    ''' </summary>
+    Private Shared Function EntrarAEmpresasDelUsuario(a As Admin) As FrmMenuPrincipal
+        Dim f = Entrar(a)
+        f.TabControl1.SelectedTab = f.TabItemUsuarios
+        f.PageSliderUsuarios.SelectedPage = f.PageEmpresasUsuarios
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub EmpresasDelUsuario_LaMarcadaQuedaEnEmpresasUsr()
+        Dim a = CrearAdmin(1, 5)
+        Dim otro = CrearUsuario(a)
+        Dim f = EntrarAEmpresasDelUsuario(a)
+        Try
+            f.txtUsuarioEmpresa.Text = otro
+            Dim fila = f.dgvEmpresasUsuario.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells(f.ColumnRut.Index).Value) = a.RutEmpresa)
+            fila.Cells(f.ColumnCheck.Index).Value = True
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.btnGuardarUsuarioEmpresas.PerformClick()).Single())
+            Assert.Equal(1, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM EmpresasUsr WHERE rut = @p0 AND usuario = @p1", a.RutEmpresa, otro)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Perfiles_SeGrabanEnElUsuario()
         Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
