@@ -248,19 +248,22 @@ Partial Public Class FrmMenuPrincipal
     End Sub
 
     Private Sub cargaDatosUsuarioEmpresas()
-        elUsuario.loginConfi = txtUsuarioEmpresa.Text
-        Dim lectura As Boolean = elUsuario.LeerUsuarioConfi
+        ' El usuario elegido se lee aparte: elUsuario es el de la sesión (administrador, contrato, perfiles).
+        Dim usuarioConfi As New ClsUsuariosMenu(StrCon)
+        usuarioConfi.rutcliente = elUsuario.rutcliente
+        usuarioConfi.loginConfi = txtUsuarioEmpresa.Text
+        Dim lectura As Boolean = usuarioConfi.LeerUsuarioConfi
         If lectura Then
             cargaEmpresasUsuario()
 
             bntPerfiles.Enabled = True
-            chkAdministrador.Checked = elUsuario.admin = 1
-            cmbVentas.SelectedValue = elUsuario.perfilVen
-            cmbInventario.SelectedValue = elUsuario.perfilInv
-            cmbContabilidad.SelectedValue = elUsuario.perfilCon
-            cmbFinanzas.SelectedValue = elUsuario.perfilFin
-            cmbProduccion.SelectedValue = elUsuario.perfilPro
-            cmbRemuneraciones.SelectedValue = elUsuario.perfilRem
+            chkAdministrador.Checked = usuarioConfi.admin = 1
+            cmbVentas.SelectedValue = usuarioConfi.perfilVen
+            cmbInventario.SelectedValue = usuarioConfi.perfilInv
+            cmbContabilidad.SelectedValue = usuarioConfi.perfilCon
+            cmbFinanzas.SelectedValue = usuarioConfi.perfilFin
+            cmbProduccion.SelectedValue = usuarioConfi.perfilPro
+            cmbRemuneraciones.SelectedValue = usuarioConfi.perfilRem
         Else
 
             devcomp.MessageBoxEx.Show("Usuario No existe, crear nuevo", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)

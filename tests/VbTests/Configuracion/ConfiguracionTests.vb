@@ -269,6 +269,37 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
+    Public Sub ElegirUnUsuarioNoAdministrador_ElAdministradorSigueEntrandoAConfigurar()
+        Dim a = CrearAdmin(1, 5)
+        Dim otro = CrearUsuario(a)
+        Dim f = EntrarAEmpresasDelUsuario(a)
+        Dim reloj As New Timer With {.Interval = 50}
+        Dim ayuda As AyuUsuarios = Nothing
+        Try
+            ' La ayuda de usuarios: se filtra por el login y se acepta.
+            AddHandler reloj.Tick, Sub()
+                                       Dim abierta = Application.OpenForms.OfType(Of AyuUsuarios)().FirstOrDefault(Function(m) m.Modal)
+                                       If abierta Is Nothing Then Exit Sub
+                                       ayuda = abierta
+                                       ayuda.txtBuscar.Text = otro
+                                       ayuda.btnAceptar.PerformClick()
+                                   End Sub
+            reloj.Start()
+            Clic(f.txtUsuarioEmpresa.Controls.OfType(Of Button)().Single())
+            Assert.Equal(otro, f.txtUsuarioEmpresa.Text)
+            Assert.True(f.bntPerfiles.Enabled)
+
+            Clic(f.backModulos)
+            Assert.Empty(Mensajes(Sub() Clic(f.navConfigurar)))
+            Assert.Same(f.PageConfigurar, f.PageSlider1.SelectedPage)
+        Finally
+            reloj.Dispose()
+            ayuda?.Dispose()
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Perfiles_SeGrabanEnElUsuario()
         Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
         Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
