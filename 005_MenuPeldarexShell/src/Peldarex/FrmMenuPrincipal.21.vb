@@ -359,6 +359,8 @@ Partial Public Class FrmMenuPrincipal
     ''' Abre los parámetros del usuario con los valores que tiene grabados en la empresa.
     ''' </summary>
     Private Sub btnParametrosUser_Click(sender As Object, e As EventArgs) Handles btnParametrosUser.Click
+        ' Los parámetros están en la base de la empresa; otros botones de la configuración dejan StrCon en Peldarex.
+        oConexion.BDD_(bdempresa)
         lblUsuarioParametro.Text = txtUsuarioEmpresa.Text
         Dim dt As New DataTable
         Try

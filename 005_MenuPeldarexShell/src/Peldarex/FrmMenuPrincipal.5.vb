@@ -527,6 +527,8 @@ Partial Public Class FrmMenuPrincipal
     End Sub
 #Region "Volver configuracion de usuarios"
     Private Sub btnGuardarParametroUser_Click(sender As Object, e As EventArgs) Handles btnGuardarParametroUser.Click
+        ' En la base de la empresa, aunque otro botón de la configuración haya dejado StrCon en Peldarex.
+        oConexion.BDD_(bdempresa)
         unUsuario = New Usuarios(StrCon)
         unUsuario.codsuc = CmbCodSucUsuario.SelectedValue
         unUsuario.codvendedor = CmbCodvenUsuario.SelectedValue

@@ -300,10 +300,14 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
-    Public Sub Perfiles_SeGrabanEnElUsuario()
+    Public Sub PerfilesYLuegoParametros_SeGrabanLosParametrosEnLaEmpresa()
         Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
-        Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
-        Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO remPerfiles (Codigo, Nombre) VALUES (2, 'CONSULTA')")
+        Dim bd = "PELDAREX_" & a.RutEmpresa
+        Ejecutar(bd, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
+        Ejecutar(bd, "INSERT INTO remPerfiles (Codigo, Nombre) VALUES (2, 'CONSULTA')")
+        Ejecutar(bd, "INSERT INTO PriSucursales (codsuc, nomsuc) VALUES (1, 'CASA MATRIZ')")
+        Ejecutar(bd, "INSERT INTO PriSucursales (codsuc, nomsuc) VALUES (2, 'NORTE')")
+        Ejecutar(bd, "INSERT INTO priParametrosUsuario (login, sucursal) VALUES (@p0, '2')", a.Login)
         Dim f = Entrar(a)
         Try
             f.TabControl1.SelectedTab = f.TabItemUsuarios
@@ -318,6 +322,16 @@ Public Class ConfiguracionTests
             Assert.Equal(3, CInt(Valor("PELDAREX", "SELECT perfilVen FROM Usuarios WHERE login = @p0", a.Login)))
             Assert.Equal(2, CInt(Valor("PELDAREX", "SELECT perfilRem FROM Usuarios WHERE login = @p0", a.Login)))
             Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT perfilInv FROM Usuarios WHERE login = @p0", a.Login)))
+
+            ' La página de parámetros abre con lo que el usuario tiene grabado en la empresa.
+            f.btnParametrosUser.PerformClick()
+            Assert.Same(f.PageParametrosUsuarios, f.PageSliderUsuarios.SelectedPage)
+            Assert.Equal(2, f.CmbCodSucUsuario.SelectedValue)
+            f.CmbCodSucUsuario.SelectedValue = 1
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.btnGuardarParametroUser.PerformClick()).Single())
+
+            Assert.Equal("1", CStr(Valor(bd, "SELECT sucursal FROM priParametrosUsuario WHERE login = @p0", a.Login)))
         Finally
             f.Dispose()
         End Try
