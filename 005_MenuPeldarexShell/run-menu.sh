@@ -46,6 +46,8 @@ with open(ini, "w", encoding="latin-1") as f: c.write(f, space_around_delimiters
 PY
 fi
 
+# El menú cuenta con la cultura chilena (coma decimal, p. ej. en los factores): Mono la toma de LANG.
+export LANG=es_CL.UTF-8
 exe=005_MenuPeldarexShell/src/bin/Release/net48/App.exe
 cd "$(dirname "$exe")"
 if [ -n "${DISPLAY:-}" ]; then

@@ -28,7 +28,8 @@ for d in "${dlls[@]}"; do
   x="$out/$(basename "$d").xml"
   # Cuenta lo que dice el XML: Mono puede terminar con error al finalizar, en la salida, formularios que las pruebas
   # dejaron sin cerrar, después de escribir los resultados.
-  mono --debug "$RUNNER" "$d" -noshadow -nologo -parallel none -appdomains denied -xml "$x"
+  # Bajo la cultura chilena que el código supone (coma decimal), como run-menu.sh.
+  LANG=es_CL.UTF-8 mono --debug "$RUNNER" "$d" -noshadow -nologo -parallel none -appdomains denied -xml "$x"
   if [ -s "$x" ]; then
     passed=$((passed + $(sum "$x" passed))); failed=$((failed + $(sum "$x" failed) + $(sum "$x" errors))); skipped=$((skipped + $(sum "$x" skipped)))
   else

@@ -70,7 +70,8 @@ Module MdlCacheSistemas
             ' Validar TTL
             Dim tsStr As String = json.Value(Of String)("timestamp")
             Dim timestamp As DateTime
-            If Not DateTime.TryParse(tsStr, timestamp) Then
+            ' JObject.Parse lee la marca como fecha y Value(Of String) la devuelve en la cultura invariante.
+            If Not DateTime.TryParse(tsStr, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, timestamp) Then
                 Return Nothing
             End If
 

@@ -356,11 +356,12 @@ Public Class ConfiguracionTests
             Assert.Equal(filas, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM remFactores WHERE periodo = @p0 AND mes = 3", periodo)))
 
             Dim codigo = f.dgvFactores.Rows(0).Cells(0).Value
-            f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value = 4321
+            ' Un valor con decimales (UF), que se graba con coma y se relee igual.
+            f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value = 37093.52D
             Assert.Contains("Factores guardados correctamente", Mensajes(Sub() f.btnGuardarFactores.PerformClick()).Single())
             Assert.Equal(filas, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM remFactores WHERE periodo = @p0 AND mes = 3", periodo)))
-            Assert.Equal("4321", CStr(Valor("PELDAREX", "SELECT valor FROM remFactores WHERE periodo = @p0 AND mes = 3 AND codigo = @p1", periodo, codigo)))
-            Assert.Equal(4321D, CDec(f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value))
+            Assert.Equal("37093,52", CStr(Valor("PELDAREX", "SELECT valor FROM remFactores WHERE periodo = @p0 AND mes = 3 AND codigo = @p1", periodo, codigo)))
+            Assert.Equal(37093.52D, CDec(f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value))
         Finally
             f.Dispose()
         End Try
