@@ -57,6 +57,20 @@ namespace DevComponents.DotNetBar.Controls
     /// <summary>Botón dentro de una caja de texto (ButtonCustom) y etiqueta de marca de agua.</summary>
     internal sealed class BotonInterno
     {
+        /// <summary>
+        /// El botón no se queda con el foco: tras un clic lo devuelve a la caja y, si se le da de otro modo (Enter pasa al
+        /// control siguiente, que para la caja es su primer hijo), lo pasa al control que sigue a la caja.
+        /// </summary>
+        private sealed class BotonSinFoco : Button
+        {
+            protected override void OnGotFocus(EventArgs e)
+            {
+                base.OnGotFocus(e);
+                if (MouseButtons != MouseButtons.None) Parent.Focus();
+                else Parent.Parent.SelectNextControl(Parent, true, true, true, true);
+            }
+        }
+
         private readonly TextBox _caja;
         private readonly InputButtonSettings _ajustes;
         private readonly Action _alPulsar;
@@ -75,7 +89,7 @@ namespace DevComponents.DotNetBar.Controls
         {
             if (_ajustes.Visible && _boton == null)
             {
-                _boton = new Button { Dock = DockStyle.Right, Width = 20, TabStop = false, Cursor = Cursors.Default, BackColor = SystemColors.Control, UseVisualStyleBackColor = false };
+                _boton = new BotonSinFoco { Dock = DockStyle.Right, Width = 20, TabStop = false, Cursor = Cursors.Default, BackColor = SystemColors.Control, UseVisualStyleBackColor = false };
                 _boton.Click += (s, e) => Pulsar();
                 _boton.Paint += PintarPuntos;
                 _caja.Controls.Add(_boton);
