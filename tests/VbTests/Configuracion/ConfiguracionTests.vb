@@ -216,10 +216,98 @@ Public Class ConfiguracionTests
     End Sub
 
     <Fact>
-    Public Sub Perfiles_SeGrabanEnElUsuario()
+    Public Sub Empresa_ConsultadaYGuardadaSinTocarElPais_SigueEnChile()
+        Dim a = CrearAdmin(1, 1)
+        Ejecutar("PELDAREX", "UPDATE Empresas SET giro = 'Comercio', direccion = 'Calle 1', region = 13, comuna = 13101, pais = '56' WHERE rut = @p0", a.RutEmpresa)
+        Dim f = Entrar(a)
+        Try
+            f.txtRutEmpresaConfi.Value = a.RutEmpresa
+            Evento(f.txtRutEmpresaConfi, "OnLeave", EventArgs.Empty)
+            Assert.Equal("CHILE", f.cmbPaisEmpresaConfi.Text)
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.bntGuardarEmpresaConfi.PerformClick()).Single())
+            Assert.Equal("56", CStr(Valor("PELDAREX", "SELECT pais FROM Empresas WHERE rut = @p0", a.RutEmpresa)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Un usuario no administrador del mismo cliente que el administrador a.
+    ''' </summary>
+    Private Shared Function CrearUsuario(a As Admin) As String
+        Dim login = "u" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM) VALUES (@p0, 'clave', @p1, 0, 0)", login, a.RutCliente)
+        Return login
+    End Function
+
+    ''' <summary>
+    ''' El administrador a en la página de empresas del usuario (pestaña USUARIOS).
+    ''' </summary>
+    Private Shared Function EntrarAEmpresasDelUsuario(a As Admin) As FrmMenuPrincipal
+        Dim f = Entrar(a)
+        f.TabControl1.SelectedTab = f.TabItemUsuarios
+        f.PageSliderUsuarios.SelectedPage = f.PageEmpresasUsuarios
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub EmpresasDelUsuario_LaMarcadaQuedaEnEmpresasUsr()
+        Dim a = CrearAdmin(1, 5)
+        Dim otro = CrearUsuario(a)
+        Dim f = EntrarAEmpresasDelUsuario(a)
+        Try
+            f.txtUsuarioEmpresa.Text = otro
+            Dim fila = f.dgvEmpresasUsuario.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells(f.ColumnRut.Index).Value) = a.RutEmpresa)
+            fila.Cells(f.ColumnCheck.Index).Value = True
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.btnGuardarUsuarioEmpresas.PerformClick()).Single())
+            Assert.Equal(1, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM EmpresasUsr WHERE rut = @p0 AND usuario = @p1", a.RutEmpresa, otro)))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ElegirUnUsuarioNoAdministrador_ElAdministradorSigueEntrandoAConfigurar()
+        Dim a = CrearAdmin(1, 5)
+        Dim otro = CrearUsuario(a)
+        Dim f = EntrarAEmpresasDelUsuario(a)
+        Dim reloj As New Timer With {.Interval = 50}
+        Dim ayuda As AyuUsuarios = Nothing
+        Try
+            ' La ayuda de usuarios: se filtra por el login y se acepta.
+            AddHandler reloj.Tick, Sub()
+                                       Dim abierta = Application.OpenForms.OfType(Of AyuUsuarios)().FirstOrDefault(Function(m) m.Modal)
+                                       If abierta Is Nothing Then Exit Sub
+                                       ayuda = abierta
+                                       ayuda.txtBuscar.Text = otro
+                                       ayuda.btnAceptar.PerformClick()
+                                   End Sub
+            reloj.Start()
+            Clic(f.txtUsuarioEmpresa.Controls.OfType(Of Button)().Single())
+            Assert.Equal(otro, f.txtUsuarioEmpresa.Text)
+            Assert.True(f.bntPerfiles.Enabled)
+
+            Clic(f.backModulos)
+            Assert.Empty(Mensajes(Sub() Clic(f.navConfigurar)))
+            Assert.Same(f.PageConfigurar, f.PageSlider1.SelectedPage)
+        Finally
+            reloj.Dispose()
+            ayuda?.Dispose()
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PerfilesYLuegoParametros_SeGrabanLosParametrosEnLaEmpresa()
         Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
-        Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
-        Ejecutar("PELDAREX_" & a.RutEmpresa, "INSERT INTO remPerfiles (Codigo, Nombre) VALUES (2, 'CONSULTA')")
+        Dim bd = "PELDAREX_" & a.RutEmpresa
+        Ejecutar(bd, "INSERT INTO venPerfiles (Codigo, Nombre) VALUES (3, 'VENDEDOR')")
+        Ejecutar(bd, "INSERT INTO remPerfiles (Codigo, Nombre) VALUES (2, 'CONSULTA')")
+        Ejecutar(bd, "INSERT INTO PriSucursales (codsuc, nomsuc) VALUES (1, 'CASA MATRIZ')")
+        Ejecutar(bd, "INSERT INTO PriSucursales (codsuc, nomsuc) VALUES (2, 'NORTE')")
+        Ejecutar(bd, "INSERT INTO priParametrosUsuario (login, sucursal) VALUES (@p0, '2')", a.Login)
         Dim f = Entrar(a)
         Try
             f.TabControl1.SelectedTab = f.TabItemUsuarios
@@ -234,6 +322,16 @@ Public Class ConfiguracionTests
             Assert.Equal(3, CInt(Valor("PELDAREX", "SELECT perfilVen FROM Usuarios WHERE login = @p0", a.Login)))
             Assert.Equal(2, CInt(Valor("PELDAREX", "SELECT perfilRem FROM Usuarios WHERE login = @p0", a.Login)))
             Assert.Equal(0, CInt(Valor("PELDAREX", "SELECT perfilInv FROM Usuarios WHERE login = @p0", a.Login)))
+
+            ' La página de parámetros abre con lo que el usuario tiene grabado en la empresa.
+            f.btnParametrosUser.PerformClick()
+            Assert.Same(f.PageParametrosUsuarios, f.PageSliderUsuarios.SelectedPage)
+            Assert.Equal(2, f.CmbCodSucUsuario.SelectedValue)
+            f.CmbCodSucUsuario.SelectedValue = 1
+
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.btnGuardarParametroUser.PerformClick()).Single())
+
+            Assert.Equal("1", CStr(Valor(bd, "SELECT sucursal FROM priParametrosUsuario WHERE login = @p0", a.Login)))
         Finally
             f.Dispose()
         End Try
@@ -258,11 +356,12 @@ Public Class ConfiguracionTests
             Assert.Equal(filas, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM remFactores WHERE periodo = @p0 AND mes = 3", periodo)))
 
             Dim codigo = f.dgvFactores.Rows(0).Cells(0).Value
-            f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value = 4321
+            ' Un valor con decimales (UF), que se graba con coma y se relee igual.
+            f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value = 37093.52D
             Assert.Contains("Factores guardados correctamente", Mensajes(Sub() f.btnGuardarFactores.PerformClick()).Single())
             Assert.Equal(filas, CInt(Valor("PELDAREX", "SELECT COUNT(*) FROM remFactores WHERE periodo = @p0 AND mes = 3", periodo)))
-            Assert.Equal("4321", CStr(Valor("PELDAREX", "SELECT valor FROM remFactores WHERE periodo = @p0 AND mes = 3 AND codigo = @p1", periodo, codigo)))
-            Assert.Equal(4321D, CDec(f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value))
+            Assert.Equal("37093,52", CStr(Valor("PELDAREX", "SELECT valor FROM remFactores WHERE periodo = @p0 AND mes = 3 AND codigo = @p1", periodo, codigo)))
+            Assert.Equal(37093.52D, CDec(f.dgvFactores.Rows(0).Cells(f.columnFactorValor.Index).Value))
         Finally
             f.Dispose()
         End Try
