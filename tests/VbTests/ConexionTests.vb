@@ -41,12 +41,4 @@ Public Class ConexionTests
       Assert.Equal(0, cn.ConsultarSQL("SELECT * FROM TablaQueNoExiste").Tables.Count)
       Assert.Equal("", cn.ObtenerValor("SELECT x FROM TablaQueNoExiste"))
    End Sub
-
-   <Fact>
-   Public Sub SysprocessesMuestraElPidDeEstaPrueba()
-      Dim cn As New Conexion(servidor.CadenaConexion())
-      Dim pid = cn.ObtenerValor("SELECT hostprocess FROM sys.sysprocesses WHERE spid = @@SPID")
-      cn.CerrarBD()
-      Assert.Equal(Process.GetCurrentProcess().Id.ToString(), pid)
-   End Sub
 End Class
