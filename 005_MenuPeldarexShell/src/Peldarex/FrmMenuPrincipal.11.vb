@@ -89,7 +89,8 @@ Partial Public Class FrmMenuPrincipal
         contratoRecordado = Val(Ini.LeeIni("LOGIN", "ContratoRecordado", "0"))
         empresaRecordada = Val(Ini.LeeIni("LOGIN", "EmpresaRecordada", "0"))
         nomEmpresaRecordada = Ini.LeeIni("LOGIN", "NombreEmpresaRecordada", "")
-        ' La librería Api1 toma su dirección de [API1] URL.
+        ' [ADMIN], [TICKET], [OBUS] y [API1]; la librería Api1 toma su dirección de [API1] URL.
+        LeeHosts()
         Api1.Settings1.Default.BaseUrlApi1 = UrlApi1
     End Sub
 

@@ -530,6 +530,16 @@ Module MdlVariables
         Return New DorriRex.ConfigIni(dirini).LeeIni(seccion, llave, porDefecto)
     End Function
 
+    ''' <summary>
+    ''' StrConTicket, StrConAdmin, UrlObus y UrlApi1 del config.ini de dirini; el menú los lee al iniciar (LeerConfiguracion).
+    ''' </summary>
+    Public Sub LeeHosts()
+        StrConTicket = "Data Source=" & LeeHost("TICKET", "SERVIDOR", "tickets.example,49680") & ";Initial Catalog=PELDAREX_00000000;Persist Security Info=False;User ID=" & LeeHost("TICKET", "USER", "sa") & ";Password=" & LeeHost("TICKET", "PASS", "<password>") & ";Connect Timeout=40"
+        StrConAdmin = "Data Source=" & LeeHost("ADMIN", "SERVIDOR", "admin.example,57209") & ";Initial Catalog=AutoServicio;Persist Security Info=False;User ID=" & LeeHost("ADMIN", "USER", "sa") & ";Password=" & LeeHost("ADMIN", "PASS", "<password>") & ";Connect Timeout=40"
+        UrlObus = LeeHost("OBUS", "URL", "https://auth.example")
+        UrlApi1 = LeeHost("API1", "URL", "https://api1.example")
+    End Sub
+
     Private log_activo As Boolean
     Public tablatemp As String
     Public passencryp, passencrypGuardada As String
@@ -546,16 +556,16 @@ Module MdlVariables
     Public sErrorTime As String
     Public sLogFormat As String
     Public logfile As String
-    Public StrConTicket As String = "Data Source=" & LeeHost("TICKET", "SERVIDOR", "tickets.example,49680") & ";Initial Catalog=PELDAREX_00000000;Persist Security Info=False;User ID=" & LeeHost("TICKET", "USER", "sa") & ";Password=" & LeeHost("TICKET", "PASS", "<password>") & ";Connect Timeout=40"
+    Public StrConTicket As String
     ''' <summary>
     ''' Field initializers run once, when the module is first used. This string and
     ''' StrConNewArchivos keep the values mi_Servidor, bd_new, bd_new_archivos, user and pass had at
     ''' that moment; later assignments do not change them.
     ''' </summary>
     Public StrConNew = "Data Source=" + mi_Servidor + ";Initial Catalog=" & bd_new & ";Persist Security Info=False;User ID=" & user & ";Password=" & pass & ";Connect Timeout=30"
-    Public StrConAdmin = "Data Source=" & LeeHost("ADMIN", "SERVIDOR", "admin.example,57209") & ";Initial Catalog=AutoServicio;Persist Security Info=False;User ID=" & LeeHost("ADMIN", "USER", "sa") & ";Password=" & LeeHost("ADMIN", "PASS", "<password>") & ";Connect Timeout=40"
-    Public UrlObus As String = LeeHost("OBUS", "URL", "https://auth.example")
-    Public UrlApi1 As String = LeeHost("API1", "URL", "https://api1.example")
+    Public StrConAdmin
+    Public UrlObus As String
+    Public UrlApi1 As String
     Public StrConNewArchivos = "Data Source=" + mi_Servidor + ";Initial Catalog=" & bd_new_archivos & ";Persist Security Info=False;User ID=" & user & ";Password=" & pass & ";Connect Timeout=30"
     ''' <summary>
     ''' An upper bound of -1 gives zero rows of 6 columns. ReDim Preserve can only change the last

@@ -55,8 +55,6 @@ Public Class ConfiguracionTests
     Private Shared Function Entrar(a As Admin, Optional configurar As Boolean = True, Optional iniExtra As String = "") As FrmMenuPrincipal
         PrepararConfig(0, a.RutCliente)
         If iniExtra <> "" Then IO.File.AppendAllText(dirini, iniExtra)
-        StrConAdmin = Sql.CadenaConexion("AutoServicio")
-        StrConTicket = Sql.CadenaConexion("PELDAREX_00000000")
         Dim f = NuevoMenu()
         f.LoginTxtUser.Text = a.Login
         f.LoginTxtPassword.Text = a.Clave

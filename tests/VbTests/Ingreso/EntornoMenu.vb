@@ -18,7 +18,8 @@ Friend Module EntornoMenu
     End Property
 
     ''' <summary>
-    ''' Carpeta temporal con un config.ini que apunta al sustituto; el menú lee y escribe ahí.
+    ''' Carpeta temporal con un config.ini que apunta a los sustitutos ([CONEXION], y [ADMIN], [TICKET], [OBUS] y [API1]
+    ''' que el menú lee al iniciar); el menú lee y escribe ahí.
     ''' </summary>
     Friend Function PrepararConfig(Optional tipo As Integer = 0, Optional rutCliente As String = "") As String
         Dim carpeta As String = Path.Combine(Path.GetTempPath(), "menuprueba-" & Guid.NewGuid().ToString("N"))
@@ -30,7 +31,11 @@ Friend Module EntornoMenu
             "SERVIDOR=" & Sql.Servidor & vbLf &
             "USER=sa" & vbLf &
             "PASS=" & Encriptar("prueba") & vbLf &
-            "RUTCLIENTE=" & rutCliente & vbLf)
+            "RUTCLIENTE=" & rutCliente & vbLf &
+            "[ADMIN]" & vbLf & "SERVIDOR=" & Sql.Servidor & vbLf & "USER=sa" & vbLf & "PASS=prueba" & vbLf &
+            "[TICKET]" & vbLf & "SERVIDOR=" & Sql.Servidor & vbLf & "USER=sa" & vbLf & "PASS=prueba" & vbLf &
+            "[OBUS]" & vbLf & "URL=" & ServidorWebPrueba.Compartido.Url & vbLf &
+            "[API1]" & vbLf & "URL=" & ServidorWebPrueba.Compartido.Url & vbLf)
         Return carpeta
     End Function
 

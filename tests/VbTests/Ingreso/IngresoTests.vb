@@ -88,9 +88,6 @@ Public Class IngresoTests
         Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
         Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
         Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
-        MdlVariables.StrConAdmin = Sql.CadenaConexion("AutoServicio")
-        MdlVariables.UrlObus = ServidorWebPrueba.Compartido.Url
-        MdlVariables.UrlApi1 = ServidorWebPrueba.Compartido.Url
         Return login
     End Function
 
