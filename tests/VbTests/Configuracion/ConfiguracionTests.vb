@@ -9,65 +9,6 @@ Imports Peldarex
 ''' </summary>
 Public Class ConfiguracionTests
 
-    Private Shared ReadOnly azar As New Random()
-
-    Private Shared Function Numero(minimo As Integer, maximo As Integer) As Integer
-        SyncLock azar
-            Return azar.Next(minimo, maximo)
-        End SyncLock
-    End Function
-
-    ''' <summary>
-    ''' Un administrador con contrato (cupos dados), clave en la plataforma y una empresa asignada.
-    ''' </summary>
-    Private Class Admin
-        Public Login As String = "a" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
-        Public Clave As String = "claveAdm"
-        Public RutCliente As String = Numero(1000000, 9999999).ToString
-        Public IdContrato As Integer = Numero(100000, 999999)
-        Public RutEmpresa As Integer = Numero(10000000, 99999999)
-    End Class
-
-    Private Shared Function CrearAdmin(maxEmpresas As Integer, maxUsuarios As Integer, Optional desdePlantilla As Boolean = False) As Admin
-        Dim a As New Admin
-        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, @p1, 1, 0)", a.IdContrato, a.RutCliente)
-        Ejecutar("AutoServicio", "INSERT INTO ContratosDetallesErp (idContrato, maxEmpresas, maxUsuarios) VALUES (@p0, @p1, @p2)", a.IdContrato, maxEmpresas, maxUsuarios)
-        Ejecutar("AutoServicio", "INSERT INTO UsuariosAutenticacion (idTipoUsuario, loginUsuario, claveUsuario) VALUES (2, @p0, @p1)", a.Login, a.Clave)
-        Dim idUsuario As Integer = CInt(Valor("AutoServicio", "SELECT idUsuario FROM UsuariosAutenticacion WHERE loginUsuario = @p0", a.Login))
-        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 2, 1)", idUsuario, a.IdContrato)
-        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM, idUsuario, idContrato) VALUES (@p0, @p1, @p2, 1, 0, @p3, @p4)",
-                 a.Login, a.Clave, a.RutCliente, idUsuario, a.IdContrato)
-        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, @p3, @p4)",
-                 a.RutEmpresa, dv(a.RutEmpresa.ToString), "Empresa " & a.RutEmpresa, a.RutCliente, a.IdContrato)
-        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", a.RutEmpresa, a.Login)
-        If desdePlantilla Then
-            Ejecutar("PELDAREX", "EXEC nueva_empresa 'PLANTILLA', @p0", a.RutEmpresa.ToString)
-            Ejecutar("PELDAREX", "EXEC nueva_empresa_archivo 'PLANTILLA', @p0", a.RutEmpresa.ToString)
-        Else
-            Ejecutar("master", "CREATE DATABASE PELDAREX_" & a.RutEmpresa)
-        End If
-        Return a
-    End Function
-
-    ''' <summary>
-    ''' El menú con su config.ini; ingreso tradicional, empresa y, si se pide, la configuración.
-    ''' </summary>
-    Private Shared Function Entrar(a As Admin, Optional configurar As Boolean = True, Optional iniExtra As String = "") As FrmMenuPrincipal
-        PrepararConfig(0, a.RutCliente)
-        If iniExtra <> "" Then IO.File.AppendAllText(dirini, iniExtra)
-        Dim f = NuevoMenu()
-        f.LoginTxtUser.Text = a.Login
-        f.LoginTxtPassword.Text = a.Clave
-        Assert.Empty(Mensajes(Sub() f.LoginBtnIngresar.PerformClick()))
-        Assert.Empty(Mensajes(Sub() f.btnIngresarCliente.PerformClick()))
-        Assert.Same(f.PageModulos, f.PageSlider1.SelectedPage)
-        If configurar Then
-            Assert.Empty(Mensajes(Sub() Clic(f.navConfigurar)))
-            Assert.Same(f.PageConfigurar, f.PageSlider1.SelectedPage)
-        End If
-        Return f
-    End Function
-
     Private Shared Sub Evento(c As Object, metodo As String, args As EventArgs)
         Dim t As Type = c.GetType()
         Dim m As MethodInfo = Nothing

@@ -125,4 +125,104 @@ Friend Module EntornoMenu
         item.GetType().GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, Nothing)
     End Sub
 
+    Private ReadOnly azar As New Random()
+
+    Friend Function Numero(minimo As Integer, maximo As Integer) As Integer
+        SyncLock azar
+            Return azar.Next(minimo, maximo)
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Un administrador con contrato (cupos dados), clave en la plataforma y una empresa asignada.
+    ''' </summary>
+    Friend Class Admin
+        Public Login As String = "a" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        Public Clave As String = "claveAdm"
+        Public RutCliente As String = Numero(1000000, 9999999).ToString
+        Public IdContrato As Integer = Numero(100000, 999999)
+        Public RutEmpresa As Integer = Numero(10000000, 99999999)
+    End Class
+
+    Friend Function CrearAdmin(maxEmpresas As Integer, maxUsuarios As Integer, Optional desdePlantilla As Boolean = False) As Admin
+        Dim a As New Admin
+        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, @p1, 1, 0)", a.IdContrato, a.RutCliente)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosDetallesErp (idContrato, maxEmpresas, maxUsuarios) VALUES (@p0, @p1, @p2)", a.IdContrato, maxEmpresas, maxUsuarios)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosAutenticacion (idTipoUsuario, loginUsuario, claveUsuario) VALUES (2, @p0, @p1)", a.Login, a.Clave)
+        Dim idUsuario As Integer = CInt(Valor("AutoServicio", "SELECT idUsuario FROM UsuariosAutenticacion WHERE loginUsuario = @p0", a.Login))
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 2, 1)", idUsuario, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM, idUsuario, idContrato) VALUES (@p0, @p1, @p2, 1, 0, @p3, @p4)",
+                 a.Login, a.Clave, a.RutCliente, idUsuario, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, @p3, @p4)",
+                 a.RutEmpresa, dv(a.RutEmpresa.ToString), "Empresa " & a.RutEmpresa, a.RutCliente, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", a.RutEmpresa, a.Login)
+        If desdePlantilla Then
+            Ejecutar("PELDAREX", "EXEC nueva_empresa 'PLANTILLA', @p0", a.RutEmpresa.ToString)
+            Ejecutar("PELDAREX", "EXEC nueva_empresa_archivo 'PLANTILLA', @p0", a.RutEmpresa.ToString)
+        Else
+            Ejecutar("master", "CREATE DATABASE PELDAREX_" & a.RutEmpresa)
+        End If
+        Return a
+    End Function
+
+    ''' <summary>
+    ''' El menú con su config.ini; ingreso tradicional, empresa y, si se pide, la configuración.
+    ''' </summary>
+    Friend Function Entrar(a As Admin, Optional configurar As Boolean = True, Optional iniExtra As String = "") As FrmMenuPrincipal
+        PrepararConfig(0, a.RutCliente)
+        If iniExtra <> "" Then IO.File.AppendAllText(dirini, iniExtra)
+        Dim f = NuevoMenu()
+        Assert.Empty(Ingresar(f, a.Login, a.Clave))
+        Assert.Empty(Mensajes(Sub() f.btnIngresarCliente.PerformClick()))
+        Assert.Same(f.PageModulos, f.PageSlider1.SelectedPage)
+        If configurar Then
+            Assert.Empty(Mensajes(Sub() Clic(f.navConfigurar)))
+            Assert.Same(f.PageConfigurar, f.PageSlider1.SelectedPage)
+        End If
+        Return f
+    End Function
+
+    Friend Function Ingresar(f As FrmMenuPrincipal, login As String, clave As String) As List(Of String)
+        f.LoginTxtUser.Text = login
+        f.LoginTxtPassword.Text = clave
+        Return Mensajes(Sub() f.LoginBtnIngresar.PerformClick())
+    End Function
+
+    ''' <summary>
+    ''' Contrato propio en AutoServicio con una empresa, el módulo Ventas (1) contratado y activo para un
+    ''' usuario Obus (empleado, o del tipo dado: 1 SUPER), la empresa en PELDAREX y su base PELDAREX_rut.
+    ''' </summary>
+    Friend Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer, Optional tipoUsuario As Integer = 3) As String
+        Dim login As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        idContrato = Numero(10000000, 99999999)
+        rutEmpresa = Numero(10000000, 99999999)
+        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, 7700, 1, @p1)", idContrato, If(bloqueado, 1, 0))
+        Dim idEmpresa As Integer = Valor("AutoServicio", "INSERT INTO ContratosEmpresas (idContrato, numeroLegal, dv, razonSocial, activo) VALUES (@p0, @p1, @p2, @p3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
+                                         idContrato, rutEmpresa.ToString, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, 1)", idContrato)
+        ' La Api1 entrega como instancia del contrato el servidor cuyo PELDAREX guarda sus empresas.
+        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, 7700, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa, idContrato)
+        Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'Clave-123', @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", login, tipoUsuario)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
+        Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
+        Return login
+    End Function
+
+    ''' <summary>
+    ''' Ingreso Obus hasta la página de contrato y empresa; elige la empresa del contrato (el primero, o el dado) y pulsa
+    ''' Ingresar.
+    ''' </summary>
+    Friend Function IngresarObus(f As FrmMenuPrincipal, login As String, Optional idContrato As Integer = 0) As List(Of String)
+        Dim textos = Ingresar(f, login, "Clave-123")
+        Assert.Empty(textos)
+        Assert.Same(f.PageSliderContratoEmpresa, f.PageSlider1.SelectedPage)
+        If idContrato <> 0 Then f.contratoEmpresaCmbNumeroContrato.SelectedValue = idContrato
+        textos.AddRange(Mensajes(Sub() f.txtContratoEmpresaBuscar.Controls.OfType(Of Button).First().PerformClick()))
+        f.contratoEmpresaCmbEmpresas.DroppedDown = False
+        f.contratoEmpresaCmbEmpresas.SelectedIndex = 0
+        textos.AddRange(Mensajes(Sub() f.contratoEmpresaBtnIngresar.PerformClick()))
+        Return textos
+    End Function
+
 End Module

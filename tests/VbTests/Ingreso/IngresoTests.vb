@@ -30,12 +30,6 @@ Public Class IngresoTests
         Return login
     End Function
 
-    Private Shared Function Ingresar(f As FrmMenuPrincipal, login As String, clave As String) As List(Of String)
-        f.LoginTxtUser.Text = login
-        f.LoginTxtPassword.Text = clave
-        Return Mensajes(Sub() f.LoginBtnIngresar.PerformClick())
-    End Function
-
     <Fact>
     Public Sub Tradicional_ClaveCorrecta_ListaLasEmpresasDelUsuario()
         PrepararConfig(0, "7700")
@@ -69,41 +63,6 @@ Public Class IngresoTests
             f.Dispose()
         End Try
     End Sub
-
-    ''' <summary>
-    ''' Contrato propio en AutoServicio con una empresa, el módulo Ventas (1) contratado y activo para un
-    ''' usuario Obus (empleado), la empresa en PELDAREX y su base PELDAREX_rut.
-    ''' </summary>
-    Private Shared Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer) As String
-        Dim login As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
-        idContrato = NuevoRut()
-        rutEmpresa = NuevoRut()
-        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, 7700, 1, @p1)", idContrato, If(bloqueado, 1, 0))
-        Dim idEmpresa As Integer = Valor("AutoServicio", "INSERT INTO ContratosEmpresas (idContrato, numeroLegal, dv, razonSocial, activo) VALUES (@p0, @p1, @p2, @p3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
-                                         idContrato, rutEmpresa.ToString, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa)
-        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, 1)", idContrato)
-        ' La Api1 entrega como instancia del contrato el servidor cuyo PELDAREX guarda sus empresas.
-        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, 7700, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa, idContrato)
-        Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'Clave-123', 3); SELECT CAST(SCOPE_IDENTITY() AS int)", login)
-        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
-        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
-        Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
-        Return login
-    End Function
-
-    ''' <summary>
-    ''' Ingreso Obus hasta la página de contrato y empresa; elige la empresa del contrato y pulsa Ingresar.
-    ''' </summary>
-    Private Shared Function IngresarObus(f As FrmMenuPrincipal, login As String) As List(Of String)
-        Dim textos = Ingresar(f, login, "Clave-123")
-        Assert.Empty(textos)
-        Assert.Same(f.PageSliderContratoEmpresa, f.PageSlider1.SelectedPage)
-        textos.AddRange(Mensajes(Sub() f.txtContratoEmpresaBuscar.Controls.OfType(Of Button).First().PerformClick()))
-        f.contratoEmpresaCmbEmpresas.DroppedDown = False
-        f.contratoEmpresaCmbEmpresas.SelectedIndex = 0
-        textos.AddRange(Mensajes(Sub() f.contratoEmpresaBtnIngresar.PerformClick()))
-        Return textos
-    End Function
 
     <Fact>
     Public Sub Obus_ContratoYEmpresa_AbreModulosYRegistraLaSesion()
