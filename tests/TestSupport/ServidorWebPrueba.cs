@@ -17,6 +17,9 @@ namespace TestSupport
         /// <summary>"http://127.0.0.1:PUERTO", la URL base para [OBUS] URL y [API1] URL.</summary>
         public string Url => "http://127.0.0.1:" + Puerto;
 
+        /// <summary>El archivo donde el stand-in anota los correos de recuperación de clave que "envía".</summary>
+        public string Correos { get; private set; }
+
         /// <summary>Un servidor para toda la corrida (se detiene al terminar el proceso).</summary>
         public static ServidorWebPrueba Compartido
         {
@@ -39,9 +42,10 @@ namespace TestSupport
         {
             var puerto = ServidorSqlPrueba.PuertoLibre();
             var log = Path.Combine(sql.CarpetaDatos, "webapis.log");
+            var correos = Path.Combine(sql.CarpetaDatos, "correos.txt");
             var pid = ServidorSqlPrueba.Arrancar(ServidorSqlPrueba.RaizRepositorio(), Path.Combine("stubs", "WebApis", "start.sh"),
-                                                 puerto + " " + sql.Servidor + " \"" + log + "\" --clave prueba", "WebApis");
-            return new ServidorWebPrueba { Puerto = puerto, Pid = pid };
+                                                 puerto + " " + sql.Servidor + " \"" + log + "\" --clave prueba --correos \"" + correos + "\"", "WebApis");
+            return new ServidorWebPrueba { Puerto = puerto, Pid = pid, Correos = correos };
         }
 
         public void Dispose()
