@@ -169,38 +169,33 @@ Partial Public Class FrmMenuPrincipal
         End If
 
         bdempresa = "Peldarex_" & cmbEmpresas.SelectedValue
-        ' With a remembered company, GuardaEmpresa is not called. Only a fresh choice is
-        ' persisted.
-        If empresaRecordada <> 0 Then
-            cmbEmpresas.SelectedValue = empresaRecordada
-            rutempresaUsuario = empresaRecordada
-            oConexion.BDD_(bdempresa)
-            unUsuario = New Usuarios(StrCon)
+        ' The company picked is the one entered and persisted, also when another one was
+        ' remembered.
+        rutempresaUsuario = cmbEmpresas.SelectedValue
+        oConexion.BDD_(bdempresa)
+        unUsuario = New Usuarios(StrCon)
 
-            lblEmpresa.Text = nomEmpresaBuscar
-            ' The label shows rut and check digit joined by a dash, e.g. 76123456 and "K" give
-            ' "76123456-K".
-            lblRutEmpresa.Text = rutEmpresaBuscar & "-" & dvEmpresaBuscar
-            If superAdmin = True Then
-                cargaGrillaEmpresaUsuario()
-            End If
-
-            PageSlider1.SelectedPage = PageModulos
-        Else
-            rutempresaUsuario = cmbEmpresas.SelectedValue
-            oConexion.BDD_(bdempresa)
-            unUsuario = New Usuarios(StrCon)
-
-            lblEmpresa.Text = nomEmpresaBuscar
-            lblRutEmpresa.Text = rutEmpresaBuscar & "-" & dvEmpresaBuscar
-            GuardaEmpresa()
-            If superAdmin = True Then
-                cargaGrillaEmpresaUsuario()
-            End If
-
-            PageSlider1.SelectedPage = PageModulos
+        lblEmpresa.Text = nomEmpresaBuscar
+        ' The label shows rut and check digit joined by a dash, e.g. 76123456 and "K" give
+        ' "76123456-K".
+        lblRutEmpresa.Text = rutEmpresaBuscar & "-" & dvEmpresaBuscar
+        GuardaEmpresa()
+        If superAdmin = True Then
+            cargaGrillaEmpresaUsuario()
         End If
 
+        PageSlider1.SelectedPage = PageModulos
+
+    End Sub
+
+    ''' <summary>
+    ''' Enter on the company field enters with the chosen company, as btnIngresarCliente does.
+    ''' </summary>
+    Private Sub txtEmpresaUsuario_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtEmpresaUsuario.KeyPress
+        If e.KeyChar = Chr(Keys.Enter) Then
+            e.Handled = True
+            btnIngresarCliente.PerformClick()
+        End If
     End Sub
 
     Private Sub actualizaAvatarPropio()
