@@ -365,7 +365,7 @@ Partial Class FrmMenuPrincipal
         contratoEmpresaCmbEmpresas.Name = "contratoEmpresaCmbEmpresas"
         contratoEmpresaCmbEmpresas.Size = New System.Drawing.Size(327, 23)
         contratoEmpresaCmbEmpresas.Style = DevComponents.DotNetBar.eDotNetBarStyle.StyleManagerControlled
-        contratoEmpresaCmbEmpresas.TabIndex = 9010
+        contratoEmpresaCmbEmpresas.TabIndex = 9014
         contratoEmpresaCmbEmpresas.Visible = False
         '
         'PageLogin
