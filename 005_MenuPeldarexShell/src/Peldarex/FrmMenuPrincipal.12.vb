@@ -6,8 +6,8 @@ Partial Public Class FrmMenuPrincipal
 
     ''' <summary>
     ''' El gemelo de entradaSistema para el ingreso Obus: antes de abrir el módulo revisa el
-    ''' contrato elegido (activo, sin bloqueo comercial, con la empresa activa, el usuario activo en
-    ''' él, el módulo contratado y activo para el usuario en esa empresa) y el perfil del módulo que
+    ''' contrato elegido (activo, sin bloqueo comercial, el usuario activo en él, con la empresa
+    ''' activa, el módulo contratado y activo para el usuario en esa empresa) y el perfil del módulo que
     ''' trae el token (0 = sin acceso). Luego, como entradaSistema: versión de la base, instalador si
     ''' falta el ejecutable, registro de la sesión y arranque del módulo.
     ''' </summary>
@@ -26,15 +26,10 @@ Partial Public Class FrmMenuPrincipal
 
         Dim motivo As String = ""
         Try
-            contrato = New ClsContrato(StrConAdmin)
-            If Not contrato.ValidarContrato(idContrato) Then
-                motivo = "Contrato no activo, contacte administrador"
-            ElseIf contrato.ValidarBloqueoComercial(idContrato) Then
-                motivo = "Contrato con bloqueo comercial, contacte administrador"
-            ElseIf Not contrato.ValidarActivoEmpresa(idContrato, idEmpresa) Then
+            motivo = MotivoContrato(idUsuario, idContrato)
+            If motivo <> "" Then Exit Try
+            If Not contrato.ValidarActivoEmpresa(idContrato, idEmpresa) Then
                 motivo = "Empresa no activa en el contrato, contacte administrador"
-            ElseIf Not contrato.ValidarActivoUsuarioContrato(idUsuario, idContrato) Then
-                motivo = "Usuario no activo en el contrato, contacte administrador"
             ElseIf Not contrato.ValidarModuloContrato(idContrato, idModulo) Then
                 motivo = "Módulo no contratado, contacte administrador"
             ElseIf Not contrato.ValidarActivoModuloUsuario(idUsuario, idContrato, idEmpresa, idModulo) Then
@@ -83,6 +78,23 @@ Partial Public Class FrmMenuPrincipal
             WindowState = FormWindowState.Minimized
         End If
     End Sub
+
+    ''' <summary>
+    ''' Las revisiones del contrato mismo y del usuario en él (activo, sin bloqueo comercial, usuario
+    ''' activo), con sus mensajes; "" si pasa. Deja en contrato el ClsContrato de AutoServicio. El
+    ''' ingreso tradicional las corre sobre el contrato del usuario (ClsUsuariosMenu.idContrato).
+    ''' </summary>
+    Private Function MotivoContrato(idUsuario As Integer, idContrato As Integer) As String
+        Try
+            contrato = New ClsContrato(StrConAdmin)
+            If Not contrato.ValidarContrato(idContrato) Then Return "Contrato no activo, contacte administrador"
+            If contrato.ValidarBloqueoComercial(idContrato) Then Return "Contrato con bloqueo comercial, contacte administrador"
+            If Not contrato.ValidarActivoUsuarioContrato(idUsuario, idContrato) Then Return "Usuario no activo en el contrato, contacte administrador"
+            Return ""
+        Catch ex As Exception
+            Return "No fue posible validar el contrato: " & ex.Message
+        End Try
+    End Function
 
 End Class
 End Namespace

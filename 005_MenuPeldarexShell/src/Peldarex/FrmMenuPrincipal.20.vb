@@ -232,11 +232,17 @@ Partial Public Class FrmMenuPrincipal
             Log(dirdellog, String.Format("ERROR – ‘{0}’", "Error Loging " & ex.Message), ex.StackTrace, True, MessageBoxIcon.Information, "Cuadro de Mensaje", False)
             Exit Sub
         End Try
-        ' Leer trae la clave grabada; se compara con la escrita.
-        If Not leido OrElse elUsuario.clave <> LoginTxtPassword.Text Then
+        ' Leer solo encuentra al usuario con la clave escrita.
+        If Not leido Then
             MessageBoxEx.Show("Usuario o Contraseña Incorrecta", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             LoginTxtPassword.SelectAll()
             LoginTxtPassword.Focus()
+            Exit Sub
+        End If
+        ' Las revisiones de contrato del ingreso Obus, sobre el contrato del usuario.
+        Dim motivo As String = MotivoContrato(elUsuario.idUsuario, elUsuario.idContrato)
+        If motivo <> "" Then
+            MessageBoxEx.Show(motivo, "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
 

@@ -15,8 +15,8 @@ Partial Public Class FrmMenuPrincipal
     Inherits DevComponents.DotNetBar.Metro.MetroAppForm
 
     ''' <summary>
-    ''' This opens an installed module for the selected company. It checks the user's profile for
-    ''' the module, reads the module's database version, offers the updater if the executable is
+    ''' This opens an installed module for the selected company. It checks the user's contract and
+    ''' the user's profile for the module, reads the module's database version, offers the updater if the executable is
     ''' missing, then prepares the user's table and starts the executable with the login arguments.
     ''' </summary>
     Private Sub entradaSistema(nomSistema As String, sistema As String, ByRef ubicacion As String)
@@ -34,6 +34,12 @@ Partial Public Class FrmMenuPrincipal
             'Colocamos el perfil anual y verificamos si posee o no acceso --
             '----------------------------------------------------------------
             If elUsuario.Leer() Then
+                ' The contract checks of the Obus entry, on the user's own contract.
+                Dim motivo As String = MotivoContrato(elUsuario.idUsuario, elUsuario.idContrato)
+                If motivo <> "" Then
+                    MessageBoxEx.Show(motivo, "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
                 ' Each module has its own parameters table for its version and its own profile
                 ' field. A profile of 0 stops the entry before the company or the executable is
                 ' touched.
