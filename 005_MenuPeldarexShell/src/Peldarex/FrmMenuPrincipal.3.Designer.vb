@@ -180,7 +180,6 @@ Partial Class FrmMenuPrincipal
         '
         'MetroTileItemServicios
         '
-        Me.MetroTileItemServicios.Enabled = False
         Me.MetroTileItemServicios.Image = My.Resources.Resources.ICONOS_CUADRADOS_PELDAREX_SOFTWARE_Mesa_de_trabajo_1_copia_2
         Me.MetroTileItemServicios.ImageIndent = New System.Drawing.Point(0, 0)
         Me.MetroTileItemServicios.ImageTextAlignment = System.Drawing.ContentAlignment.MiddleCenter
@@ -197,7 +196,6 @@ Partial Class FrmMenuPrincipal
         '
         'MetroTileItemAprobaciones
         '
-        Me.MetroTileItemAprobaciones.Enabled = False
         Me.MetroTileItemAprobaciones.Image = My.Resources.Resources.ICONOS_CUADRADOS_PELDAREX_SOFTWARE_Mesa_de_trabajo_1_copia_5
         Me.MetroTileItemAprobaciones.ImageIndent = New System.Drawing.Point(0, 0)
         Me.MetroTileItemAprobaciones.ImageTextAlignment = System.Drawing.ContentAlignment.MiddleCenter

@@ -411,12 +411,12 @@ Partial Public Class FrmMenuPrincipal
                             entradaCache.Remuneraciones = rutaRemuneraciones
 
                         Case "Servicios"
-                            btnServicios.Enabled = True
+                            MetroTileItemServicios.Enabled = True
                             rutaServicios = sbk.GetValue("TargetDir").ToString()
                             entradaCache.Servicios = rutaServicios
 
                         Case "Aprobaciones"
-                            btnAprobaciones.Enabled = True
+                            MetroTileItemAprobaciones.Enabled = True
                             rutaAprobaciones = sbk.GetValue("TargetDir").ToString()
                             entradaCache.Aprobaciones = rutaAprobaciones
 
@@ -464,11 +464,11 @@ Partial Public Class FrmMenuPrincipal
         End If
         If Not String.IsNullOrEmpty(cache.Servicios) Then
             rutaServicios = cache.Servicios
-            btnServicios.Enabled = True
+            MetroTileItemServicios.Enabled = True
         End If
         If Not String.IsNullOrEmpty(cache.Aprobaciones) Then
             rutaAprobaciones = cache.Aprobaciones
-            btnAprobaciones.Enabled = True
+            MetroTileItemAprobaciones.Enabled = True
         End If
         If Not String.IsNullOrEmpty(cache.Dashboard) Then
             rutaDashboard = cache.Dashboard
