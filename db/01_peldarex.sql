@@ -362,7 +362,7 @@ GO
 CREATE PROCEDURE Inicializacion_Empresa_nueva @empresaori varchar(128), @empresanew varchar(128), @periodo int
 AS
 BEGIN
-    DECLARE @tablas varchar(500) = 'conParametros,venParametros,invParametros,proParametros,remParametros,cobParametros,serParametros,aproParametros,pvtParametros,conPerfiles,cobPerfiles,invPerfiles,venPerfiles,remPerfiles,proPerfiles'
+    DECLARE @tablas varchar(500) = 'conParametros,venParametros,invParametros,proParametros,remParametros,cobParametros,serParametros,aproParametros,dashParametros,pvtParametros,conPerfiles,cobPerfiles,invPerfiles,venPerfiles,remPerfiles,proPerfiles'
     DECLARE @tabla varchar(50)
     DECLARE @pos int
     WHILE LEN(@tablas) > 0

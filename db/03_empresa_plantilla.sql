@@ -21,6 +21,8 @@ CREATE TABLE serParametros (version varchar(50) NULL)
 GO
 CREATE TABLE aproParametros (version varchar(50) NULL)
 GO
+CREATE TABLE dashParametros (version varchar(50) NULL)
+GO
 CREATE TABLE pvtParametros (version varchar(50) NULL)
 GO
 
@@ -97,6 +99,7 @@ BEGIN
     DELETE FROM cobParametros
     DELETE FROM serParametros
     DELETE FROM aproParametros
+    DELETE FROM dashParametros
     DELETE FROM pvtParametros
     DELETE FROM conPerfiles
     DELETE FROM cobPerfiles

@@ -9,10 +9,11 @@ public sealed record UsuarioAut(int IdUsuario, string Login, string Clave, strin
 
 public sealed class Datos
 {
-    // Siglas de los módulos por código (idModulo / codModulo), las mismas del shell (ModulosViewModel.CodigoModuloPorSigla).
+    // Siglas de los módulos por código (idModulo / codModulo): las del shell (ModulosViewModel.CodigoModuloPorSigla) y las
+    // que el menú VB pide además (EntradaSistemaPorObus: Aprobaciones 9, Servicios 11, Dashboard 12).
     private static readonly Dictionary<int, string> SiglaPorCodigo = new()
     {
-        [1] = "ven", [2] = "inv", [3] = "fin", [4] = "pro", [5] = "rem", [6] = "con"
+        [1] = "ven", [2] = "inv", [3] = "fin", [4] = "pro", [5] = "rem", [6] = "con", [9] = "apro", [11] = "ser", [12] = "dash"
     };
 
     private readonly string _conexion;

@@ -1,5 +1,5 @@
 #!/bin/bash
-# Instala el stand-in de módulos (Modulo.exe) como los 8 módulos del ERP y los registra en el registro de Mono, como lo
+# Instala el stand-in de módulos (Modulo.exe) como los 9 módulos del ERP y los registra en el registro de Mono, como lo
 # haría su instalador en Windows: HKLM\SOFTWARE\[Wow6432Node\]Microsoft\Windows\CurrentVersion\Uninstall\<clave> con
 # DisplayName, Publisher "Alremex Ltda." y TargetDir (carpeta con separador final). El menú (SistemasInstalados) lee
 # esas claves e inicia "<TargetDir><DisplayName>.exe"; Mono corre el .exe administrado con mono.
@@ -12,7 +12,7 @@ aqui=$(dirname "$(realpath "$0")")
 exe=$(ls -t "$aqui"/bin/*/net48/Modulo.exe 2>/dev/null | head -1)
 [ -n "$exe" ] || { echo "Falta Modulo.exe: dotnet build $aqui/Modulo.csproj" >&2; exit 1; }
 mkdir -p "$destino"
-modulos=("Contabilidad" "Finanzas" "Ventas y Distribucion" "Abastecimiento e Inventario" "Produccion" "Recursos Humanos" "Servicios" "Aprobaciones")
+modulos=("Contabilidad" "Finanzas" "Ventas y Distribucion" "Abastecimiento e Inventario" "Produccion" "Recursos Humanos" "Servicios" "Aprobaciones" "Dashboard")
 codigo=""
 for m in "${modulos[@]}"; do
   cp "$exe" "$destino/$m.exe"

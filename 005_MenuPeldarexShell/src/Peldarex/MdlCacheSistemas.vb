@@ -97,7 +97,8 @@ Module MdlCacheSistemas
                 .Produccion = rutasObj.Value(Of String)("Produccion"),
                 .Remuneraciones = rutasObj.Value(Of String)("Remuneraciones"),
                 .Servicios = rutasObj.Value(Of String)("Servicios"),
-                .Aprobaciones = rutasObj.Value(Of String)("Aprobaciones")
+                .Aprobaciones = rutasObj.Value(Of String)("Aprobaciones"),
+                .Dashboard = rutasObj.Value(Of String)("Dashboard")
             }
 
             Return entry
@@ -124,7 +125,8 @@ Module MdlCacheSistemas
                     {"Produccion", entrada.Produccion},
                     {"Remuneraciones", entrada.Remuneraciones},
                     {"Servicios", entrada.Servicios},
-                    {"Aprobaciones", entrada.Aprobaciones}
+                    {"Aprobaciones", entrada.Aprobaciones},
+                    {"Dashboard", entrada.Dashboard}
                 }}
             }
 
