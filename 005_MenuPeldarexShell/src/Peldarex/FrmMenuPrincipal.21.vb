@@ -471,10 +471,12 @@ Partial Public Class FrmMenuPrincipal
     End Sub
 
     ''' <summary>
-    ''' El sensor de sesión corre mientras el menú esté abierto.
+    ''' Con [SENSORBD] ESTADO 1 el sensor de sesión corre mientras el menú esté abierto; con [DEFAULT]
+    ''' SHOW_TRAY 1 el menú se muestra en la bandeja.
     ''' </summary>
     Private Sub FrmMenuPrincipal_ShownSensor(sender As Object, e As EventArgs) Handles Me.Shown
-        If Not BackgroundWorkerSensorUsuario.IsBusy Then
+        NotifyIcon1.Visible = show_tray = 1
+        If carga_sensor = 1 AndAlso Not BackgroundWorkerSensorUsuario.IsBusy Then
             BackgroundWorkerSensorUsuario.RunWorkerAsync()
         End If
     End Sub
@@ -491,7 +493,8 @@ Partial Public Class FrmMenuPrincipal
 
     ''' <summary>
     ''' Cada time_sensor segundos (30 si no está) ConexionOK revisa la fila [Log] de este proceso: estado
-    ''' 1, puesto por "Finalizar Sesion Remota" en otro equipo, deja terminarapp y el menú se cierra.
+    ''' 1, puesto por "Finalizar Sesion Remota" en otro equipo, deja terminarapp y el menú se cierra;
+    ''' estado 2 deja su mensaje en msgusr, que se muestra y se limpia.
     ''' </summary>
     Private Sub BackgroundWorkerSensorUsuario_DoWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorkerSensorUsuario.DoWork
         Dim espera As Integer = If(time_sensor > 0, time_sensor, 30) * 1000
@@ -499,6 +502,10 @@ Partial Public Class FrmMenuPrincipal
             If mi_Servidor <> "" AndAlso login_id <> "" AndAlso Not cancelarBackgroundWorker Then
                 ConexionOK(False)
                 If terminarapp Then Exit Do
+                If msgusr <> "" Then
+                    BackgroundWorkerSensorUsuario.ReportProgress(0, msgusr)
+                    msgusr = ""
+                End If
             End If
             Dim transcurrido As Integer = 0
             Do While transcurrido < espera AndAlso Not BackgroundWorkerSensorUsuario.CancellationPending
@@ -506,6 +513,13 @@ Partial Public Class FrmMenuPrincipal
                 transcurrido += 100
             Loop
         Loop
+    End Sub
+
+    ''' <summary>
+    ''' El mensaje de otro equipo se muestra en el hilo del menú, como aviso.
+    ''' </summary>
+    Private Sub BackgroundWorkerSensorUsuario_ProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles BackgroundWorkerSensorUsuario.ProgressChanged
+        Mensaje_Balloom(Me, "Mensaje del Administrador", e.UserState, 10)
     End Sub
 
     Private Sub BackgroundWorkerSensorUsuario_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BackgroundWorkerSensorUsuario.RunWorkerCompleted

@@ -634,7 +634,7 @@ Module MdlVariables
     ''' before Insertar_Log or ConexionOK run.
     ''' </summary>
     Public Miproceso As Process ' proceso donde corre la aplicación
-    Private msgusr As String
+    Public msgusr As String
     Public proxydefault As Boolean = False
 
     Public numerocaso As String

@@ -321,7 +321,7 @@ Public Class ConfiguracionTests
     <Fact>
     Public Sub FinalizarSesionRemota_CierraElMenu()
         Dim a = CrearAdmin(1, 1)
-        Dim f = Entrar(a, configurar:=False, iniExtra:="[SENSORBD]" & vbLf & "TIEMPO=1" & vbLf)
+        Dim f = Entrar(a, configurar:=False, iniExtra:="[SENSORBD]" & vbLf & "ESTADO=1" & vbLf & "TIEMPO=1" & vbLf)
         ' La sesión del módulo abierto: su fila [Log] y su conexión a la base de la empresa.
         Insertar_Log(True)
         Using cn As New SqlConnection(Sql.CadenaConexion("PELDAREX_" & a.RutEmpresa))
