@@ -114,6 +114,26 @@ Friend Module EntornoMenu
     End Sub
 
     ''' <summary>
+    ''' Atiende los eventos del menú hasta que se cumpla la condición o pasen los segundos; devuelve si se cumplió.
+    ''' </summary>
+    Friend Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
+        Dim limite = Date.Now.AddSeconds(segundos)
+        Do Until condicion()
+            If Date.Now > limite Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Una tecla escrita en un control pasa por su evento KeyPress, como la del teclado.
+    ''' </summary>
+    Friend Sub Tecla(c As Control, tecla As Char)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(tecla)})
+    End Sub
+
+    ''' <summary>
     ''' Un clic en un ítem (mosaico) pasa por su evento Click, como el clic del mouse.
     ''' </summary>
     Friend Sub ClicItem(item As Object)

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports DevComponents.DotNetBar
 Imports DevComponents.DotNetBar.Controls
@@ -18,16 +19,31 @@ Public Class IngresoTests
     End Function
 
     ''' <summary>
-    ''' Usuario tradicional con una empresa asignada y su base PELDAREX_rut.
+    ''' Usuario tradicional con su contrato en AutoServicio (activo en él; el contrato con bloqueo comercial si se
+    ''' pide), perfil de Ventas y una empresa asignada.
     ''' </summary>
-    Private Shared Function CrearUsuarioTradicional(rutCliente As String, clave As String, ByRef rutEmpresa As Integer) As String
+    Private Shared Function CrearUsuarioTradicional(rutCliente As String, clave As String, ByRef rutEmpresa As Integer, Optional bloqueado As Boolean = False) As String
         Dim login As String = "u" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
-        rutEmpresa = NuevoRut()
-        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM, perfilVen) VALUES (@p0, @p1, @p2, 0, 0, 1)", login, clave, rutCliente)
+        Dim idContrato As Integer = NuevoRut()
+        Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, @p1, 1, @p2)", idContrato, rutCliente, If(bloqueado, 1, 0))
+        Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, @p1, 3); SELECT CAST(SCOPE_IDENTITY() AS int)", login, clave)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
+        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, rutcliente, admin, superADM, perfilVen, idUsuario, idContrato) VALUES (@p0, @p1, @p2, 0, 0, 1, @p3, @p4)",
+                 login, clave, rutCliente, idUsuario, idContrato)
+        rutEmpresa = AsignarEmpresa(login, rutCliente)
+        MdlVariables.StrConAdmin = Sql.CadenaConexion("AutoServicio")
+        Return login
+    End Function
+
+    ''' <summary>
+    ''' Una empresa nueva del cliente, asignada al usuario, con su base PELDAREX_rut; devuelve su rut.
+    ''' </summary>
+    Private Shared Function AsignarEmpresa(login As String, rutCliente As String) As Integer
+        Dim rutEmpresa As Integer = NuevoRut()
         Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente) VALUES (@p0, @p1, @p2, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa " & rutEmpresa, rutCliente)
         Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", rutEmpresa, login)
         Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
-        Return login
+        Return rutEmpresa
     End Function
 
     Private Shared Function Ingresar(f As FrmMenuPrincipal, login As String, clave As String) As List(Of String)
@@ -54,16 +70,22 @@ Public Class IngresoTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Tradicional_ClaveErrada_SeRechazaYQuedaEnIngreso()
+    ''' <summary>
+    ''' Una clave errada, o un contrato con bloqueo comercial (las revisiones de contrato del ingreso Obus sobre el
+    ''' contrato del usuario), se rechazan con su mensaje.
+    ''' </summary>
+    <Theory>
+    <InlineData("otra", False, "Usuario o Contraseña Incorrecta")>
+    <InlineData("clave1", True, "Contrato con bloqueo comercial")>
+    Public Sub Tradicional_ClaveErradaOContratoBloqueado_SeRechazaYQuedaEnIngreso(clave As String, bloqueado As Boolean, mensaje As String)
         PrepararConfig(0, "7700")
         Dim rutEmpresa As Integer
-        Dim login = CrearUsuarioTradicional("7700", "clave1", rutEmpresa)
+        Dim login = CrearUsuarioTradicional("7700", "clave1", rutEmpresa, bloqueado)
         Dim f = NuevoMenu()
         Try
-            Dim textos = Ingresar(f, login, "otra")
+            Dim textos = Ingresar(f, login, clave)
 
-            Assert.Contains(textos, Function(t) t.Contains("Usuario o Contraseña Incorrecta"))
+            Assert.Contains(textos, Function(t) t.Contains(mensaje))
             Assert.Same(f.PageLogin, f.PageSlider1.SelectedPage)
         Finally
             f.Dispose()
@@ -71,22 +93,22 @@ Public Class IngresoTests
     End Sub
 
     ''' <summary>
-    ''' Contrato propio en AutoServicio con una empresa, el módulo Ventas (1) contratado y activo para un
-    ''' usuario Obus (empleado), la empresa en PELDAREX y su base PELDAREX_rut.
+    ''' Contrato propio en AutoServicio con una empresa, el módulo dado (Ventas, 1, si no) contratado y activo para
+    ''' un usuario Obus (empleado), la empresa en PELDAREX y su base PELDAREX_rut.
     ''' </summary>
-    Private Shared Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer) As String
+    Private Shared Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer, Optional modulo As Integer = 1) As String
         Dim login As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
         idContrato = NuevoRut()
         rutEmpresa = NuevoRut()
         Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, 7700, 1, @p1)", idContrato, If(bloqueado, 1, 0))
         Dim idEmpresa As Integer = Valor("AutoServicio", "INSERT INTO ContratosEmpresas (idContrato, numeroLegal, dv, razonSocial, activo) VALUES (@p0, @p1, @p2, @p3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
                                          idContrato, rutEmpresa.ToString, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa)
-        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, 1)", idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, @p1)", idContrato, modulo)
         ' La Api1 entrega como instancia del contrato el servidor cuyo PELDAREX guarda sus empresas.
         Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, 7700, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa, idContrato)
         Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'Clave-123', 3); SELECT CAST(SCOPE_IDENTITY() AS int)", login)
         Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
-        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, @p2, @p3, 1, 1)", idUsuario, idEmpresa, modulo, idContrato)
         Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
         MdlVariables.StrConAdmin = Sql.CadenaConexion("AutoServicio")
         MdlVariables.UrlObus = ServidorWebPrueba.Compartido.Url
@@ -143,36 +165,133 @@ Public Class IngresoTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Obus_MosaicoVentas_ElModuloRecibeLosArgumentos()
-        PrepararConfig(1)
-        Dim idContrato, rutEmpresa As Integer
-        Dim login = CrearContratoObus(False, idContrato, rutEmpresa)
-        ' El módulo instalado: el sustituto con el nombre de Ventas, en la caché de sistemas instalados.
+    ''' <summary>
+    ''' El módulo instalado: el sustituto con el nombre del módulo en una carpeta propia, que anota sus argumentos en
+    ''' args.txt. Devuelve la carpeta, con separador final, para la caché de sistemas instalados.
+    ''' </summary>
+    Private Shared Function InstalarModulo(nombre As String) As String
         Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "modulos-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(carpeta)
-        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(IngresoTests).Assembly.Location), "Modulo.exe"), IO.Path.Combine(carpeta, "Ventas y Distribucion.exe"))
-        Dim anotados As String = IO.Path.Combine(carpeta, "args.txt")
-        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", anotados)
-        MdlCacheSistemas.GuardarCache(New MdlCacheSistemas.CacheEntry With {.Ventas = carpeta & IO.Path.DirectorySeparatorChar})
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(IngresoTests).Assembly.Location), "Modulo.exe"), IO.Path.Combine(carpeta, nombre & ".exe"))
+        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", IO.Path.Combine(carpeta, "args.txt"))
+        Return carpeta & IO.Path.DirectorySeparatorChar
+    End Function
+
+    ''' <summary>
+    ''' La línea que anotó el módulo iniciado: su nombre y sus argumentos.
+    ''' </summary>
+    Private Shared Function ArgumentosDelModulo() As String
+        Dim anotados As String = Environment.GetEnvironmentVariable("PELDAREX_MODULO_ARGS")
+        Assert.True(Esperar(Function() IO.File.Exists(anotados), 10))
+        Return IO.File.ReadAllText(anotados).Trim
+    End Function
+
+    Private Shared Sub DesinstalarModulos()
+        MdlCacheSistemas.InvalidarCache()
+        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' El mosaico de un módulo instalado (Ventas; Servicios, que el diseñador dejaba deshabilitado) inicia el
+    ''' módulo con los argumentos del ingreso.
+    ''' </summary>
+    <Theory>
+    <InlineData("Ventas", "Ventas y Distribucion", 1, "ven")>
+    <InlineData("Servicios", "Servicios", 11, "ser")>
+    Public Sub Obus_Mosaico_ElModuloRecibeLosArgumentos(mosaico As String, nombre As String, modulo As Integer, sigla As String)
+        PrepararConfig(1)
+        Dim idContrato, rutEmpresa As Integer
+        Dim login = CrearContratoObus(False, idContrato, rutEmpresa, modulo)
+        Dim instalados As New MdlCacheSistemas.CacheEntry
+        CallByName(instalados, mosaico, CallType.Set, InstalarModulo(nombre))
+        MdlCacheSistemas.GuardarCache(instalados)
         Dim f = NuevoMenu()
         Try
             Assert.Empty(IngresarObus(f, login))
 
-            Dim textos = Mensajes(Sub() ClicItem(f.MetroTileItemVentas))
+            Dim textos = Mensajes(Sub() ClicItem(Campo(f, "_MetroTileItem" & mosaico)))
 
             Assert.Empty(textos)
-            For i As Integer = 1 To 100
-                If IO.File.Exists(anotados) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Dim linea As String = IO.File.ReadAllText(anotados).Trim
-            Assert.Equal("Ventas y Distribucion.exe" & vbTab & "ven" & login & "&&&" & Sql.Servidor & "&&&sa&&&" & DorriRexCSharp.CifraSol.EncryptText("prueba"), linea)
+            Assert.Equal(nombre & ".exe" & vbTab & sigla & login & "&&&" & Sql.Servidor & "&&&sa&&&" & DorriRexCSharp.CifraSol.EncryptText("prueba"), ArgumentosDelModulo())
         Finally
             f.Dispose()
-            MdlCacheSistemas.InvalidarCache()
-            Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", Nothing)
+            DesinstalarModulos()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Tradicional_EnterEnLaEmpresa_Entra()
+        PrepararConfig(0, "7700")
+        Dim rutEmpresa As Integer
+        Dim login = CrearUsuarioTradicional("7700", "clave1", rutEmpresa)
+        Dim f = NuevoMenu()
+        Try
+            Assert.Empty(Ingresar(f, login, "clave1"))
+
+            Assert.Empty(Mensajes(Sub() Tecla(f.txtEmpresaUsuario, ChrW(Keys.Enter))))
+
+            Assert.Same(f.PageModulos, f.PageSlider1.SelectedPage)
+            Assert.Equal(rutEmpresa.ToString, rutempresaUsuario)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Tradicional_OtraEmpresaQueLaRecordada_SeRegistraLaElegida()
+        PrepararConfig(0, "7700")
+        Dim recordada As Integer
+        Dim login = CrearUsuarioTradicional("7700", "clave1", recordada)
+        Dim elegida As Integer = AsignarEmpresa(login, "7700")
+        IO.File.AppendAllText(dirini, "[LOGIN]" & vbLf & "EmpresaRecordada=" & recordada & vbLf)
+        MdlCacheSistemas.GuardarCache(New MdlCacheSistemas.CacheEntry With {.Ventas = InstalarModulo("Ventas y Distribucion")})
+        Dim f = NuevoMenu()
+        Try
+            Assert.Empty(Ingresar(f, login, "clave1"))
+            Assert.Equal(recordada, CInt(f.cmbEmpresas.SelectedValue))
+            ' Lo que deja la búsqueda de empresas (txtEmpresaUsuario_ButtonCustomClick) al elegir la otra.
+            f.cmbEmpresas.SelectedValue = elegida
+            f.txtEmpresaUsuario.Text = "Empresa " & elegida
+
+            Assert.Empty(Mensajes(Sub() f.btnIngresarCliente.PerformClick()))
+            Assert.Empty(Mensajes(Sub() ClicItem(f.MetroTileItemVentas)))
+
+            Assert.Equal(elegida, CInt(Valor("PELDAREX", "SELECT rutempresa FROM AutSistemas WHERE login = @p0", login)))
+            Assert.Equal(elegida.ToString, New DorriRex.ConfigIni(dirini).LeeIni("LOGIN", "EmpresaRecordada", ""))
+        Finally
+            f.Dispose()
+            DesinstalarModulos()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sensor_MensajeRemoto_SeMuestraUnaVez()
+        PrepararConfig(0, "7700")
+        IO.File.AppendAllText(dirini, "[SENSORBD]" & vbLf & "ESTADO=1" & vbLf & "TIEMPO=1" & vbLf)
+        Dim rutEmpresa As Integer
+        Dim login = CrearUsuarioTradicional("7700", "clave1", rutEmpresa)
+        Dim f = NuevoMenu()
+        ' La sesión del módulo abierto: su fila [Log] y su conexión a la base de la empresa.
+        Using cn As New SqlConnection(Sql.CadenaConexion("PELDAREX_" & rutEmpresa))
+            cn.Open()
+            Try
+                Assert.Empty(Ingresar(f, login, "clave1"))
+                Assert.Empty(Mensajes(Sub() f.btnIngresarCliente.PerformClick()))
+                Insertar_Log(True)
+
+                ' Otro equipo deja un mensaje.
+                Ejecutar("PELDAREX", "UPDATE [Log] SET estado = 2, msg = 'Reinicie a las 18:00' WHERE login_id = @p0 AND hostprocess = @p1", login, Process.GetCurrentProcess().Id)
+
+                Assert.True(Esperar(Function() Application.OpenForms.OfType(Of BalloonInfo).Any()))
+                Assert.Contains("Reinicie a las 18:00", Application.OpenForms.OfType(Of BalloonInfo).Single().LabelX2.Text)
+                Assert.False(Esperar(Function() Application.OpenForms.OfType(Of BalloonInfo).Count() > 1, 3))
+            Finally
+                For Each aviso In Application.OpenForms.OfType(Of BalloonInfo).ToList()
+                    aviso.Dispose()
+                Next
+                f.Dispose()
+            End Try
+        End Using
     End Sub
 
     <Fact>
