@@ -7,9 +7,9 @@ Partial Public Class FrmMenuPrincipal
     ''' <summary>
     ''' El gemelo de entradaSistema para el ingreso Obus: antes de abrir el módulo revisa el
     ''' contrato elegido (activo, sin bloqueo comercial, el usuario activo en él, con la empresa
-    ''' activa, el módulo contratado y activo para el usuario en esa empresa) y el perfil del módulo que
-    ''' trae el token (0 = sin acceso). Luego, como entradaSistema: versión de la base, instalador si
-    ''' falta el ejecutable, registro de la sesión y arranque del módulo.
+    ''' activa, el módulo contratado y activo para el usuario en esa empresa) y el perfil del módulo
+    ''' que trae el token (0 = sin acceso). Luego, como entradaSistema: versión de la base, instalador
+    ''' si falta el ejecutable, registro de la sesión y arranque del módulo.
     ''' </summary>
     Private Sub EntradaSistemaPorObus(obus As ClsObusAuthentication, nomSistema As String, sistema As String, ByRef ubicacion As String,
                                       strCon As String, idModulo As Integer)

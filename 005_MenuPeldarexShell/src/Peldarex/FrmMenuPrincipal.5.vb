@@ -16,8 +16,9 @@ Partial Public Class FrmMenuPrincipal
 
     ''' <summary>
     ''' This opens an installed module for the selected company. It checks the user's contract and
-    ''' the user's profile for the module, reads the module's database version, offers the updater if the executable is
-    ''' missing, then prepares the user's table and starts the executable with the login arguments.
+    ''' the user's profile for the module, reads the module's database version, offers the updater
+    ''' if the executable is missing, then prepares the user's table and starts the executable with
+    ''' the login arguments.
     ''' </summary>
     Private Sub entradaSistema(nomSistema As String, sistema As String, ByRef ubicacion As String)
         Dim verBD As String = Nothing
