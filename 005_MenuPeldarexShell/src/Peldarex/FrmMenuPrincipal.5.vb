@@ -15,9 +15,10 @@ Partial Public Class FrmMenuPrincipal
     Inherits DevComponents.DotNetBar.Metro.MetroAppForm
 
     ''' <summary>
-    ''' This opens an installed module for the selected company. It checks the user's profile for
-    ''' the module, reads the module's database version, offers the updater if the executable is
-    ''' missing, then prepares the user's table and starts the executable with the login arguments.
+    ''' This opens an installed module for the selected company. It checks the user's contract and
+    ''' the user's profile for the module, reads the module's database version, offers the updater
+    ''' if the executable is missing, then prepares the user's table and starts the executable with
+    ''' the login arguments.
     ''' </summary>
     Private Sub entradaSistema(nomSistema As String, sistema As String, ByRef ubicacion As String)
         Dim verBD As String = Nothing
@@ -34,6 +35,12 @@ Partial Public Class FrmMenuPrincipal
             'Colocamos el perfil anual y verificamos si posee o no acceso --
             '----------------------------------------------------------------
             If elUsuario.Leer() Then
+                ' The contract checks of the Obus entry, on the user's own contract.
+                Dim motivo As String = MotivoContrato(elUsuario.idUsuario, elUsuario.idContrato)
+                If motivo <> "" Then
+                    MessageBoxEx.Show(motivo, "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
                 ' Each module has its own parameters table for its version and its own profile
                 ' field. A profile of 0 stops the entry before the company or the executable is
                 ' touched.
@@ -405,12 +412,12 @@ Partial Public Class FrmMenuPrincipal
                             entradaCache.Remuneraciones = rutaRemuneraciones
 
                         Case "Servicios"
-                            btnServicios.Enabled = True
+                            MetroTileItemServicios.Enabled = True
                             rutaServicios = sbk.GetValue("TargetDir").ToString()
                             entradaCache.Servicios = rutaServicios
 
                         Case "Aprobaciones"
-                            btnAprobaciones.Enabled = True
+                            MetroTileItemAprobaciones.Enabled = True
                             rutaAprobaciones = sbk.GetValue("TargetDir").ToString()
                             entradaCache.Aprobaciones = rutaAprobaciones
 
@@ -458,11 +465,11 @@ Partial Public Class FrmMenuPrincipal
         End If
         If Not String.IsNullOrEmpty(cache.Servicios) Then
             rutaServicios = cache.Servicios
-            btnServicios.Enabled = True
+            MetroTileItemServicios.Enabled = True
         End If
         If Not String.IsNullOrEmpty(cache.Aprobaciones) Then
             rutaAprobaciones = cache.Aprobaciones
-            btnAprobaciones.Enabled = True
+            MetroTileItemAprobaciones.Enabled = True
         End If
         If Not String.IsNullOrEmpty(cache.Dashboard) Then
             rutaDashboard = cache.Dashboard

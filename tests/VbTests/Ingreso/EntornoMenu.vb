@@ -119,6 +119,26 @@ Friend Module EntornoMenu
     End Sub
 
     ''' <summary>
+    ''' Atiende los eventos del menú hasta que se cumpla la condición o pasen los segundos; devuelve si se cumplió.
+    ''' </summary>
+    Friend Function Esperar(condicion As Func(Of Boolean), Optional segundos As Integer = 20) As Boolean
+        Dim limite = Date.Now.AddSeconds(segundos)
+        Do Until condicion()
+            If Date.Now > limite Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Una tecla escrita en un control pasa por su evento KeyPress, como la del teclado.
+    ''' </summary>
+    Friend Sub Tecla(c As Control, tecla As Char)
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(tecla)})
+    End Sub
+
+    ''' <summary>
     ''' Un clic en un ítem (mosaico) pasa por su evento Click, como el clic del mouse.
     ''' </summary>
     Friend Sub ClicItem(item As Object)
@@ -189,22 +209,22 @@ Friend Module EntornoMenu
     End Function
 
     ''' <summary>
-    ''' Contrato propio en AutoServicio con una empresa, el módulo Ventas (1) contratado y activo para un
+    ''' Contrato propio en AutoServicio con una empresa, el módulo dado (Ventas, 1, si no) contratado y activo para un
     ''' usuario Obus (empleado, o del tipo dado: 1 SUPER), la empresa en PELDAREX y su base PELDAREX_rut.
     ''' </summary>
-    Friend Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer, Optional tipoUsuario As Integer = 3) As String
+    Friend Function CrearContratoObus(bloqueado As Boolean, ByRef idContrato As Integer, ByRef rutEmpresa As Integer, Optional tipoUsuario As Integer = 3, Optional modulo As Integer = 1) As String
         Dim login As String = "o" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
         idContrato = Numero(10000000, 99999999)
         rutEmpresa = Numero(10000000, 99999999)
         Ejecutar("AutoServicio", "INSERT INTO Contratos (idContrato, rutCliente, activoContrato, bloqueoComercial) VALUES (@p0, 7700, 1, @p1)", idContrato, If(bloqueado, 1, 0))
         Dim idEmpresa As Integer = Valor("AutoServicio", "INSERT INTO ContratosEmpresas (idContrato, numeroLegal, dv, razonSocial, activo) VALUES (@p0, @p1, @p2, @p3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)",
                                          idContrato, rutEmpresa.ToString, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa)
-        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, 1)", idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO ContratosModulos (idContrato, codModulo) VALUES (@p0, @p1)", idContrato, modulo)
         ' La Api1 entrega como instancia del contrato el servidor cuyo PELDAREX guarda sus empresas.
         Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, 7700, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa Obus " & rutEmpresa, idContrato)
         Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'Clave-123', @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", login, tipoUsuario)
         Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 3, 1)", idUsuario, idContrato)
-        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, 1, @p2, 1, 1)", idUsuario, idEmpresa, idContrato)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosEmpresas (idUsuario, idEmpresa, idModulo, idContrato, activoModulo, idPerfil) VALUES (@p0, @p1, @p2, @p3, 1, 1)", idUsuario, idEmpresa, modulo, idContrato)
         Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
         Return login
     End Function
