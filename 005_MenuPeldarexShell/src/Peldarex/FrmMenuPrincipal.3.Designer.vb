@@ -185,7 +185,7 @@ Partial Class FrmMenuPrincipal
         Me.MetroTileItemServicios.ImageTextAlignment = System.Drawing.ContentAlignment.MiddleCenter
         Me.MetroTileItemServicios.Name = "MetroTileItemServicios"
         Me.MetroTileItemServicios.SymbolColor = System.Drawing.Color.Empty
-        Me.MetroTileItemServicios.Text = "<font size=""+4""><br/>Producción</font>"
+        Me.MetroTileItemServicios.Text = "<font size=""+4""><br/>Servicios</font>"
         Me.MetroTileItemServicios.TileColor = DevComponents.DotNetBar.Metro.eMetroTileColor.[Default]
         Me.MetroTileItemServicios.TileSize = New System.Drawing.Size(150, 90)
         Me.MetroTileItemServicios.TileStyle.BackColor = System.Drawing.Color.OrangeRed
@@ -201,7 +201,7 @@ Partial Class FrmMenuPrincipal
         Me.MetroTileItemAprobaciones.ImageTextAlignment = System.Drawing.ContentAlignment.MiddleCenter
         Me.MetroTileItemAprobaciones.Name = "MetroTileItemAprobaciones"
         Me.MetroTileItemAprobaciones.SymbolColor = System.Drawing.Color.Empty
-        Me.MetroTileItemAprobaciones.Text = "<font size=""+4""><br/>Producción</font>"
+        Me.MetroTileItemAprobaciones.Text = "<font size=""+4""><br/>Aprobaciones</font>"
         Me.MetroTileItemAprobaciones.TileColor = DevComponents.DotNetBar.Metro.eMetroTileColor.[Default]
         Me.MetroTileItemAprobaciones.TileSize = New System.Drawing.Size(150, 90)
         Me.MetroTileItemAprobaciones.TileStyle.BackColor = System.Drawing.Color.OrangeRed
