@@ -18,10 +18,7 @@ Public Class CmdCommandsTests
         CmdCommands.ExecuteCommand("echo hola > " & archivo)
 
         ' ExecuteCommand no espera al comando.
-        Dim limite = DateTime.Now.AddSeconds(10)
-        Do While (Not IO.File.Exists(archivo) OrElse New IO.FileInfo(archivo).Length = 0) AndAlso DateTime.Now < limite
-            Threading.Thread.Sleep(50)
-        Loop
+        Esperar(Function() IO.File.Exists(archivo) AndAlso New IO.FileInfo(archivo).Length > 0, 10)
         Assert.Equal("hola", IO.File.ReadAllText(archivo).Trim())
         IO.File.Delete(archivo)
     End Sub

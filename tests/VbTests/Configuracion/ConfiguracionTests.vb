@@ -369,11 +369,7 @@ Public Class ConfiguracionTests
             Try
                 ' Otro equipo finaliza la sesión.
                 Ejecutar("PELDAREX", "UPDATE [Log] SET estado = 1 WHERE login_id = @p0 AND hostprocess = @p1", a.Login, Process.GetCurrentProcess().Id)
-                Dim limite = Date.Now.AddSeconds(20)
-                While Not f.IsDisposed AndAlso Date.Now < limite
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(50)
-                End While
+                Esperar(Function() f.IsDisposed)
                 Assert.True(terminarapp)
                 Assert.True(f.IsDisposed)
             Finally

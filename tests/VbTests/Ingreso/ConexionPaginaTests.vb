@@ -3,7 +3,7 @@ Imports DorriRex
 Imports Peldarex
 
 ''' <summary>
-''' La página de conexión (CONECTAR): Comprobar, Conectar y Olvidar, contra el sustituto de SQL Server.
+''' La página de conexión (CONECTAR): Guardar, Comprobar, Conectar y Olvidar, contra el sustituto de SQL Server.
 ''' </summary>
 Public Class ConexionPaginaTests
 
@@ -19,6 +19,27 @@ Public Class ConexionPaginaTests
         f.ConexionTxtPass.Text = "prueba"
         Return f
     End Function
+
+    <Fact>
+    Public Sub Guardar_QuedaEnConfigIni()
+        PrepararConfig()
+        Dim f = AbrirConexion()
+        Try
+            f.ConexionTxtPass.Text = "secreta"
+            f.ConexionCmbRutConex.Text = "7611"
+
+            Mensajes(Sub() f.ConexionBtnGuardar.PerformClick())
+
+            Dim ini As New ConfigIni(dirini)
+            Assert.Equal(Sql.Servidor, ini.LeeIni("CONEXION", "SERVIDOR", ""))
+            Assert.Equal("sa", ini.LeeIni("CONEXION", "USER", ""))
+            Assert.NotEqual("secreta", ini.LeeIni("CONEXION", "PASS", ""))
+            Assert.Equal("secreta", Desencriptar(ini.LeeIni("CONEXION", "PASS", "")))
+            Assert.Equal("7611", ini.LeeIni("CONEXION", "RUTCLIENTE", ""))
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
 
     <Fact>
     Public Sub Comprobar_LlenaLosRutDeCliente()

@@ -241,29 +241,4 @@ Public Class IngresoTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub Conexion_Guardar_QuedaEnConfigIni()
-        PrepararConfig()
-        Dim f = NuevoMenu()
-        Try
-            Clic(f.navConectar)
-            Assert.Same(f.PageConexion, f.PageSlider1.SelectedPage)
-            f.ConexionCmbServidores.Text = Sql.Servidor
-            f.ConexionTxtUsuario.Text = "sa"
-            f.ConexionTxtPass.Text = "secreta"
-            f.ConexionCmbRutConex.Text = "7611"
-
-            Mensajes(Sub() f.ConexionBtnGuardar.PerformClick())
-
-            Dim ini As New DorriRex.ConfigIni(dirini)
-            Assert.Equal(Sql.Servidor, ini.LeeIni("CONEXION", "SERVIDOR", ""))
-            Assert.Equal("sa", ini.LeeIni("CONEXION", "USER", ""))
-            Assert.NotEqual("secreta", ini.LeeIni("CONEXION", "PASS", ""))
-            Assert.Equal("secreta", Desencriptar(ini.LeeIni("CONEXION", "PASS", "")))
-            Assert.Equal("7611", ini.LeeIni("CONEXION", "RUTCLIENTE", ""))
-        Finally
-            f.Dispose()
-        End Try
-    End Sub
-
 End Class
