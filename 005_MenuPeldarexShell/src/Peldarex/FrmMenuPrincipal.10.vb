@@ -286,7 +286,8 @@ Partial Public Class FrmMenuPrincipal
                         ' another company.
                         chkNuevaEmpresa.Checked = False
                         Call CargarCmbEmpresasPorUsuario()
-                        cmbEmpresas.SelectedValue = rutEmpresaBuscar
+                        ' The entered company stays selected; rutEmpresaBuscar is the template.
+                        cmbEmpresas.SelectedValue = CInt(Val(rutempresaUsuario))
                     Else
                         ' An id of 0 means the company has no admin record to edit. In that case
                         ' only laEmpresa.Grabar stores the changes.

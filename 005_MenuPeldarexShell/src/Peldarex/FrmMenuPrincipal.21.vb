@@ -96,6 +96,13 @@ Partial Public Class FrmMenuPrincipal
             Dim existe = cmdExiste.ExecuteScalar()
             If Not IsNothing(existe) AndAlso Not IsDBNull(existe) Then
                 idUsuarioNuevo = CInt(existe)
+                ' Se une a este contrato con el rol y Activo elegidos, como lo hace sp_userAuthCreate con un login nuevo.
+                Dim cmdContrato As New SqlCommand("INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@idUsuario, @idContrato, @idRol, @activoContrato)", cn)
+                cmdContrato.Parameters.AddWithValue("@idUsuario", idUsuarioNuevo)
+                cmdContrato.Parameters.AddWithValue("@idContrato", idContrato)
+                cmdContrato.Parameters.AddWithValue("@idRol", If(rolUsuarioNuevo() = 1, 2, 1))
+                cmdContrato.Parameters.AddWithValue("@activoContrato", If(chkUsuarioActivo.Checked, 1, 0))
+                cmdContrato.ExecuteNonQuery()
             Else
                 Dim cmd As New SqlCommand("sp_userAuthCreate", cn)
                 cmd.CommandType = CommandType.StoredProcedure
@@ -153,6 +160,17 @@ Partial Public Class FrmMenuPrincipal
             Dim cmd As New SqlCommand(sSQL, cn)
             parametrosUsuario(cmd)
             cmd.Parameters.Add(New SqlParameter("@clave", SqlDbType.VarChar, 50)).Value = txtContraseñaUsuarioNuevo.Text
+            cn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+
+        ' Activo es el del usuario en el contrato del administrador, el que revisa el ingreso (MotivoContrato).
+        Using cn As New SqlConnection(StrConAdmin)
+            Dim cmd As New SqlCommand("UPDATE uc SET uc.activoContrato = @activo FROM UsuariosContratos uc INNER JOIN UsuariosAutenticacion ua ON uc.idUsuario = ua.idUsuario" &
+                                      " WHERE ua.loginUsuario = @login AND uc.idContrato = @idContrato", cn)
+            cmd.Parameters.AddWithValue("@activo", If(chkUsuarioActivo.Checked, 1, 0))
+            cmd.Parameters.AddWithValue("@login", txtUsuarioNuevo.Text)
+            cmd.Parameters.AddWithValue("@idContrato", elUsuario.idContrato)
             cn.Open()
             cmd.ExecuteNonQuery()
         End Using

@@ -143,13 +143,18 @@ Partial Public Class FrmMenuPrincipal
 
     Private Sub txtEmpresaUsuario_ButtonCustomClick(sender As Object, e As EventArgs) Handles txtEmpresaUsuario.ButtonCustomClick
         ' The shared search results are reset first, so a dialog that leaves rutEmpresaBuscar at 0
-        ' changes nothing.
+        ' is told apart; closed without a choice, the company is left as it was.
+        Dim rutAnterior As Integer = rutEmpresaBuscar
+        Dim nomAnterior As String = nomEmpresaBuscar
         rutEmpresaBuscar = 0
         nomEmpresaBuscar = ""
         AyuEmpresas.ShowDialog()
         If rutEmpresaBuscar > 0 Then
             Me.txtEmpresaUsuario.Text = nomEmpresaBuscar
             cmbEmpresas.SelectedValue = rutEmpresaBuscar
+        Else
+            rutEmpresaBuscar = rutAnterior
+            nomEmpresaBuscar = nomAnterior
         End If
     End Sub
 

@@ -271,8 +271,9 @@ Partial Public Class FrmMenuPrincipal
 
         laEmpresa.rut = txtRutEmpresaConfi.Value
         ' Non-superadmins only look up companies under their own client RUT. A superadmin searches
-        ' under the client chosen in rutClienteBuscar.
-        If Not superAdmin Then
+        ' under the client chosen in rutClienteBuscar, or under the connection's client while that is
+        ' still "0" (no company chosen in AyuEmpresas), as cargaGrillaEmpresaUsuario does.
+        If Not superAdmin OrElse rutClienteBuscar = "0" Then
 
             laEmpresa.rut_cliente = rutconexion
         Else

@@ -88,6 +88,36 @@ Public Class ConfiguracionTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UsuarioDesactivado_SeRechazaAlIngresar()
+        Dim a = CrearAdmin(1, 5)
+        Dim login = "n" & Guid.NewGuid().ToString("N").Substring(0, 10) & "@prueba.cl"
+        Dim idUsuario As Integer = Valor("AutoServicio", "INSERT INTO UsuariosAutenticacion (loginUsuario, claveUsuario, idTipoUsuario) VALUES (@p0, 'clave1', 2); SELECT CAST(SCOPE_IDENTITY() AS int)", login)
+        Ejecutar("AutoServicio", "INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@p0, @p1, 1, 1)", idUsuario, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO Usuarios (login, clave, nombre, rut, cargo, email, activo, rutcliente, admin, superADM, idUsuario, idContrato) " &
+                 "VALUES (@p0, 'clave1', 'Rosa', 12345678, 'Contadora', 'rosa@otra.cl', 1, @p1, 0, 0, @p2, @p3)", login, a.RutCliente, idUsuario, a.IdContrato)
+        Dim f = Entrar(a)
+        Try
+            f.TabControl1.SelectedTab = f.TabItemUsuarios
+            f.txtUsuarioNuevo.Text = login
+            Evento(f.txtUsuarioNuevo, "OnLeave", EventArgs.Empty)
+            Assert.True(f.chkUsuarioActivo.Checked)
+            f.chkUsuarioActivo.Checked = False
+            f.txtContraseñaUsuarioAdmin.Text = a.Clave
+            Assert.Contains("Datos Guardados Correctamente", Mensajes(Sub() f.btnGuardarUsuarioNuevo.PerformClick()).Single())
+        Finally
+            f.Dispose()
+        End Try
+
+        Dim g = NuevoMenu()
+        Try
+            Assert.Contains(Ingresar(g, login, "clave1"), Function(t) t.Contains("Usuario no activo en el contrato"))
+            Assert.Same(g.PageLogin, g.PageSlider1.SelectedPage)
+        Finally
+            g.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Crea la empresa rut copiando la del administrador, elegida en AyuEmpresas; devuelve los mensajes.
     ''' </summary>
@@ -168,6 +198,53 @@ Public Class ConfiguracionTests
             Assert.Equal("56", CStr(Valor("PELDAREX", "SELECT pais FROM Empresas WHERE rut = @p0", a.RutEmpresa)))
         Finally
             f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SuperAdministrador_ElRutEscritoCargaLaEmpresa()
+        Dim a = CrearAdmin(1, 1)
+        Ejecutar("PELDAREX", "UPDATE Usuarios SET superADM = 1 WHERE login = @p0", a.Login)
+        ' Como al iniciar el programa: sin empresa elegida en AyuEmpresas.
+        rutClienteBuscar = "0"
+        Dim f = Entrar(a)
+        Try
+            f.txtRutEmpresaConfi.Value = a.RutEmpresa
+            Evento(f.txtRutEmpresaConfi, "OnLeave", EventArgs.Empty)
+
+            Assert.False(f.chkNuevaEmpresa.Checked)
+            Assert.Equal("Empresa " & a.RutEmpresa, f.txtRazonSocialEmpresaConfi.Text)
+        Finally
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub EmpresaCreada_ElMosaicoRegistraLaEmpresaIngresada()
+        Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
+        Ejecutar("PELDAREX", "UPDATE Usuarios SET perfilVen = 1 WHERE login = @p0", a.Login)
+        ' La empresa ingresada, que en AyuEmpresas va después de la plantilla (la del administrador).
+        Dim ingresada As Integer = Numero(10000000, 99999999)
+        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, @p3, @p4)",
+                 ingresada, dv(ingresada.ToString), "Z " & ingresada, a.RutCliente, a.IdContrato)
+        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", ingresada, a.Login)
+        Ejecutar("master", "CREATE DATABASE PELDAREX_" & ingresada)
+        PrepararConfig(0, a.RutCliente)
+        MdlCacheSistemas.GuardarCache(New MdlCacheSistemas.CacheEntry With {.Ventas = InstalarModulo("Ventas y Distribucion")})
+        Dim f = NuevoMenu()
+        Try
+            Assert.Empty(Ingresar(f, a.Login, a.Clave))
+            f.cmbEmpresas.SelectedValue = ingresada
+            Assert.Empty(Mensajes(Sub() f.btnIngresarCliente.PerformClick()))
+            Assert.Empty(Mensajes(Sub() Clic(f.navConfigurar)))
+            Assert.Contains(CrearEmpresa(f, Numero(10000000, 99999999)), Function(t) t.Contains("Empresa Creada Correctamente"))
+
+            Assert.Empty(Mensajes(Sub() ClicItem(f.MetroTileItemVentas)))
+
+            Assert.Equal(ingresada, CInt(Valor("PELDAREX", "SELECT rutempresa FROM AutSistemas WHERE login = @p0", a.Login)))
+        Finally
+            f.Dispose()
+            DesinstalarModulos()
         End Try
     End Sub
 

@@ -145,6 +145,23 @@ Friend Module EntornoMenu
         item.GetType().GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, Nothing)
     End Sub
 
+    ''' <summary>
+    ''' El módulo instalado: el sustituto con el nombre del módulo en una carpeta propia, que anota sus argumentos en
+    ''' args.txt. Devuelve la carpeta, con separador final, para la caché de sistemas instalados.
+    ''' </summary>
+    Friend Function InstalarModulo(nombre As String) As String
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "modulos-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(carpeta)
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(EntornoMenu).Assembly.Location), "Modulo.exe"), IO.Path.Combine(carpeta, nombre & ".exe"))
+        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", IO.Path.Combine(carpeta, "args.txt"))
+        Return carpeta & IO.Path.DirectorySeparatorChar
+    End Function
+
+    Friend Sub DesinstalarModulos()
+        MdlCacheSistemas.InvalidarCache()
+        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", Nothing)
+    End Sub
+
     Private ReadOnly azar As New Random()
 
     Friend Function Numero(minimo As Integer, maximo As Integer) As Integer

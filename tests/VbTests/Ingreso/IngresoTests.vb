@@ -113,18 +113,6 @@ Public Class IngresoTests
     End Sub
 
     ''' <summary>
-    ''' El módulo instalado: el sustituto con el nombre del módulo en una carpeta propia, que anota sus argumentos en
-    ''' args.txt. Devuelve la carpeta, con separador final, para la caché de sistemas instalados.
-    ''' </summary>
-    Private Shared Function InstalarModulo(nombre As String) As String
-        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "modulos-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(carpeta)
-        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(IngresoTests).Assembly.Location), "Modulo.exe"), IO.Path.Combine(carpeta, nombre & ".exe"))
-        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", IO.Path.Combine(carpeta, "args.txt"))
-        Return carpeta & IO.Path.DirectorySeparatorChar
-    End Function
-
-    ''' <summary>
     ''' La línea que anotó el módulo iniciado: su nombre y sus argumentos.
     ''' </summary>
     Private Shared Function ArgumentosDelModulo() As String
@@ -132,11 +120,6 @@ Public Class IngresoTests
         Assert.True(Esperar(Function() IO.File.Exists(anotados), 10))
         Return IO.File.ReadAllText(anotados).Trim
     End Function
-
-    Private Shared Sub DesinstalarModulos()
-        MdlCacheSistemas.InvalidarCache()
-        Environment.SetEnvironmentVariable("PELDAREX_MODULO_ARGS", Nothing)
-    End Sub
 
     ''' <summary>
     ''' El mosaico de un módulo instalado (Ventas; Servicios, que el diseñador dejaba deshabilitado) inicia el
