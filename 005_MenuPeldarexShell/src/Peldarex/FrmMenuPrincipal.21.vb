@@ -71,6 +71,9 @@ Partial Public Class FrmMenuPrincipal
         End If
 
         Dim idUsuarioNuevo As Integer = 0
+        ' Rol (2 administrador, 1 usuario) y Activo del usuario en el contrato, con login nuevo o ya existente.
+        Dim idRol As Integer = If(rolUsuarioNuevo() = 1, 2, 1)
+        Dim activoContrato As Integer = If(chkUsuarioActivo.Checked, 1, 0)
         Using cn As New SqlConnection(StrConAdmin)
             cn.Open()
             ' Cupo de usuarios del contrato: los que tienen rol sobre 1 contra ContratosDetallesErp.maxUsuarios.
@@ -100,8 +103,8 @@ Partial Public Class FrmMenuPrincipal
                 Dim cmdContrato As New SqlCommand("INSERT INTO UsuariosContratos (idUsuario, idContrato, idRol, activoContrato) VALUES (@idUsuario, @idContrato, @idRol, @activoContrato)", cn)
                 cmdContrato.Parameters.AddWithValue("@idUsuario", idUsuarioNuevo)
                 cmdContrato.Parameters.AddWithValue("@idContrato", idContrato)
-                cmdContrato.Parameters.AddWithValue("@idRol", If(rolUsuarioNuevo() = 1, 2, 1))
-                cmdContrato.Parameters.AddWithValue("@activoContrato", If(chkUsuarioActivo.Checked, 1, 0))
+                cmdContrato.Parameters.AddWithValue("@idRol", idRol)
+                cmdContrato.Parameters.AddWithValue("@activoContrato", activoContrato)
                 cmdContrato.ExecuteNonQuery()
             Else
                 Dim cmd As New SqlCommand("sp_userAuthCreate", cn)
@@ -122,8 +125,8 @@ Partial Public Class FrmMenuPrincipal
                 cmd.Parameters.AddWithValue("@idcomuna", 0)
                 cmd.Parameters.AddWithValue("@idregion", 0)
                 cmd.Parameters.AddWithValue("@idContrato", idContrato)
-                cmd.Parameters.AddWithValue("@idRol", If(rolUsuarioNuevo() = 1, 2, 1))
-                cmd.Parameters.AddWithValue("@activoContrato", If(chkUsuarioActivo.Checked, 1, 0))
+                cmd.Parameters.AddWithValue("@idRol", idRol)
+                cmd.Parameters.AddWithValue("@activoContrato", activoContrato)
                 cmd.Parameters.AddWithValue("@cargo", txtCargoUsuarioNuevo.Text)
                 Dim resultado = cmd.ExecuteScalar()
                 If IsNothing(resultado) OrElse Not IsNumeric(resultado) Then

@@ -224,11 +224,8 @@ Public Class ConfiguracionTests
         Dim a = CrearAdmin(1, 1, desdePlantilla:=True)
         Ejecutar("PELDAREX", "UPDATE Usuarios SET perfilVen = 1 WHERE login = @p0", a.Login)
         ' La empresa ingresada, que en AyuEmpresas va después de la plantilla (la del administrador).
-        Dim ingresada As Integer = Numero(10000000, 99999999)
-        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente, id_contrato) VALUES (@p0, @p1, @p2, @p3, @p4)",
-                 ingresada, dv(ingresada.ToString), "Z " & ingresada, a.RutCliente, a.IdContrato)
-        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", ingresada, a.Login)
-        Ejecutar("master", "CREATE DATABASE PELDAREX_" & ingresada)
+        Dim ingresada As Integer = AsignarEmpresa(a.Login, a.RutCliente)
+        Ejecutar("PELDAREX", "UPDATE Empresas SET empresa = @p1 WHERE rut = @p0", ingresada, "Z " & ingresada)
         PrepararConfig(0, a.RutCliente)
         MdlCacheSistemas.GuardarCache(New MdlCacheSistemas.CacheEntry With {.Ventas = InstalarModulo("Ventas y Distribucion")})
         Dim f = NuevoMenu()

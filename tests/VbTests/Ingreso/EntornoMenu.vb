@@ -203,6 +203,17 @@ Friend Module EntornoMenu
     End Function
 
     ''' <summary>
+    ''' Una empresa nueva del cliente, asignada al usuario, con su base PELDAREX_rut; devuelve su rut.
+    ''' </summary>
+    Friend Function AsignarEmpresa(login As String, rutCliente As String) As Integer
+        Dim rutEmpresa As Integer = Numero(10000000, 99999999)
+        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente) VALUES (@p0, @p1, @p2, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa " & rutEmpresa, rutCliente)
+        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", rutEmpresa, login)
+        Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
+        Return rutEmpresa
+    End Function
+
+    ''' <summary>
     ''' El menú con su config.ini; ingreso tradicional, empresa y, si se pide, la configuración.
     ''' </summary>
     Friend Function Entrar(a As Admin, Optional configurar As Boolean = True, Optional iniExtra As String = "") As FrmMenuPrincipal

@@ -26,17 +26,6 @@ Public Class IngresoTests
         Return login
     End Function
 
-    ''' <summary>
-    ''' Una empresa nueva del cliente, asignada al usuario, con su base PELDAREX_rut; devuelve su rut.
-    ''' </summary>
-    Private Shared Function AsignarEmpresa(login As String, rutCliente As String) As Integer
-        Dim rutEmpresa As Integer = Numero(10000000, 99999999)
-        Ejecutar("PELDAREX", "INSERT INTO Empresas (rut, dv, empresa, rut_cliente) VALUES (@p0, @p1, @p2, @p3)", rutEmpresa, dv(rutEmpresa.ToString), "Empresa " & rutEmpresa, rutCliente)
-        Ejecutar("PELDAREX", "INSERT INTO EmpresasUsr (rut, usuario) VALUES (@p0, @p1)", rutEmpresa, login)
-        Ejecutar("master", "CREATE DATABASE PELDAREX_" & rutEmpresa)
-        Return rutEmpresa
-    End Function
-
     <Fact>
     Public Sub Tradicional_ClaveCorrecta_ListaLasEmpresasDelUsuario()
         PrepararConfig(0, "7700")
