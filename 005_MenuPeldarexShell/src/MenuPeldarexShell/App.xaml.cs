@@ -1,3 +1,4 @@
+using System.Diagnostics;
 using System.Globalization;
 using System.IO;
 using System.IO.Pipes;
@@ -20,6 +21,8 @@ public partial class App : Application
     /// </summary>
     private const string SingleInstanceMutexName = @"Local\MenuPeldarexShell_SingleInstance";
     private const string SingleInstancePipeName = "MenuPeldarexShell_SingleInstance_Pipe";
+    private static string NombrePipeSesion() =>
+        $"{SingleInstancePipeName}_{Process.GetCurrentProcess().SessionId}";
     private const string ActivateSignal = "ACTIVATE";
     private static Mutex? _singleInstanceMutex;
     private static CancellationTokenSource? _pipeListenerCts;
@@ -174,7 +177,7 @@ public partial class App : Application
     {
         try
         {
-            using var cliente = new NamedPipeClientStream(".", SingleInstancePipeName, PipeDirection.Out);
+            using var cliente = new NamedPipeClientStream(".", NombrePipeSesion(), PipeDirection.Out);
             // This waits up to 2000 ms for the first instance's server. A timeout throws and is
             // swallowed below, so the second launch still exits.
             cliente.Connect(timeout: 2000);
@@ -215,7 +218,7 @@ public partial class App : Application
                     // each pass and disposed at the end of it. maxNumberOfServerInstances 1 allows
                     // only one to listen at a time.
                     using var pipeServer = new NamedPipeServerStream(
-                        SingleInstancePipeName,
+                        NombrePipeSesion(),
                         PipeDirection.In,
                         maxNumberOfServerInstances: 1,
                         PipeTransmissionMode.Byte,
