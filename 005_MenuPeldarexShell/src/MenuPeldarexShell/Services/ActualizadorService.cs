@@ -442,21 +442,13 @@ public sealed class ActualizadorService : IActualizadorService
     {
         if (info is not null && !string.IsNullOrEmpty(info.DownloadUrl))
         {
-            var (okS3, failS3) = await DescargarDesdeUrlAsync(info.DownloadUrl, info.Filename, reportarProgreso);
-            if (okS3) return (true, null);
+            var (okS3, rutaS3, failS3) = await DescargarMsiSinInstalarDesdeUrlAsync(info.DownloadUrl, info.Filename, reportarProgreso);
+            if (okS3 && rutaS3 is not null) return await InstalarMsiAsync(rutaS3, Path.GetFileNameWithoutExtension(rutaS3));
             _log?.Warn("VersionBackend", $"S3 falló ({failS3}); fallback a FTP sigla={siglaFallback}");
         }
         if (info is not null && !string.IsNullOrEmpty(siglaFallback) && !string.IsNullOrEmpty(info.Version))
             return await DescargarEInstalarModuloAsync(siglaFallback!, info.Version, reportarProgreso);
         return (false, "No se pudo descargar desde S3 ni hay fallback FTP disponible.");
-    }
-
-    private async Task<(bool ok, string? msg)> DescargarDesdeUrlAsync(string url, string nombreArchivo, Action<long, long>? reportarProgreso)
-    {
-        var (okDescarga, rutaLocal, fail) =
-            await DescargarMsiSinInstalarDesdeUrlAsync(url, nombreArchivo, reportarProgreso);
-        if (!okDescarga || rutaLocal is null) return (false, fail);
-        return await InstalarMsiAsync(rutaLocal, Path.GetFileNameWithoutExtension(rutaLocal));
     }
 
     /// <summary>
