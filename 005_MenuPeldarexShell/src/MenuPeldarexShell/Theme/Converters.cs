@@ -56,7 +56,7 @@ public sealed class DecimalFlexibleConverter : IValueConverter
                     var entero = partes[0];
                     var dec    = partes[1];
                     if (dec.Length == 3 && entero.Length > 0 &&
-                        entero.All(char.IsDigit) && dec.All(char.IsDigit))
+                        entero.TrimStart('-').All(char.IsDigit) && dec.All(char.IsDigit))
                     {
                         // 850.000 -> separador de miles chileno.
                         return decimal.Parse(entero + dec, CultureInfo.InvariantCulture);
