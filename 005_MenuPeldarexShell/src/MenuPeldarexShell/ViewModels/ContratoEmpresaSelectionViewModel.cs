@@ -198,6 +198,7 @@ public sealed partial class ContratoEmpresaSelectionViewModel : ObservableObject
             {
                 if (Contratos.Count == 0)
                     Diagnostico = "No se pudo conectar con el servidor. Verifica tu conexión a internet y reintenta.";
+                Cargando = false; EstadoCarga = "";
             });
             return;
         }
@@ -207,12 +208,12 @@ public sealed partial class ContratoEmpresaSelectionViewModel : ObservableObject
         _log?.Info("Contratos", $"Cache disco guardado ({listaApi.Count} items). Marshall a UI thread para refresh ComboBox...");
 
         // No re-bindear si no hay cambios (evita parpadeo del popup y reset de selección).
-        var sameCount = Contratos.Count == listaApi.Count;
+        var sameCount = Contratos.Count == listaApi.Count
+            && Contratos.Select(c => c.IdContrato).SequenceEqual(listaApi.Select(c => c.IdContrato));
         _log?.Info("Contratos", $"Comparando cache.Count={Contratos.Count} vs api.Count={listaApi.Count}. SameCount={sameCount}");
 
-        // Only the counts are compared. If the API returns the same non-zero number of contracts,
-        // the cached items stay in the ComboBox and in _sesion.Contratos, even though the disk
-        // cache now holds the API list.
+        // Counts and contract ids are compared. If the API returns the same non-zero list of
+        // contracts, the cached items stay in the ComboBox and in _sesion.Contratos.
         if (sameCount && listaApi.Count > 0)
         {
             _log?.Info("Contratos", "[skip-refresh] Cache y API coinciden en count — no reasignamos collection.");
