@@ -414,7 +414,7 @@ public sealed partial class LoginViewModel : ObservableObject
                     if (pregunta != MessageBoxResult.Yes)
                     {
                         _log.Info("Bypass", "[ABORT 6] Usuario rechazó el takeover — quedándose en login.");
-                        return false;
+                        return true;
                     }
                     await _sesionSql.LiberarSesionAsync(loginSesion, rec.IdContrato);
                 }
