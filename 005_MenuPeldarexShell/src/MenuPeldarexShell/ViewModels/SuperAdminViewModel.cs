@@ -27,6 +27,7 @@ namespace MenuPeldarexShell.ViewModels
         [ObservableProperty]
         [NotifyCanExecuteChangedFor(nameof(EliminarCommand))]
         [NotifyCanExecuteChangedFor(nameof(ComprobarCommand))]
+        [NotifyCanExecuteChangedFor(nameof(GuardarCommand))]
         private Instancia? _instanciaSeleccionada;
         [ObservableProperty] private string _mensaje = string.Empty;
         [ObservableProperty] private bool _cargando;
