@@ -112,6 +112,7 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
     [ObservableProperty] private bool   _cargandoLista = false;
 
     private bool _suprimirAutoRut;
+    private int _versionComunas;
 
     partial void OnRutChanged(string value)
     {
@@ -526,7 +527,10 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
     {
         try
         {
+            var version = ++_versionComunas;
             var comunas = await _ubicacion.ListarComunasPorRegionAsync(idRegion);
+            // Only the most recently started reload applies its result.
+            if (version != _versionComunas) return;
             Comunas.Clear();
             foreach (var c in comunas) Comunas.Add(c);
             // Every reload selects the first comuna. Callers that need another one must set it
