@@ -42,6 +42,7 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
     [ObservableProperty] private bool _cargandoLista;
     private int _idUsuarioActual;
     private int _idContratoActual;
+    private string _loginActual = "";
 
     public ObservableCollection<UsuarioItem> Usuarios { get; } = new();
 
@@ -111,6 +112,7 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
         SuperAdm = usuario.SuperAdm == 1;
         _idUsuarioActual = usuario.IdUsuario;
         _idContratoActual = usuario.IdContrato;
+        _loginActual = usuario.Login;
         Mensaje = $"Editando usuario {usuario.Login}";
     }
 
@@ -161,9 +163,10 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
         }
 
         // Antes de crear (login nuevo): chequear cupo en priContratoEcosistema.
-        bool esNuevo = !Usuarios.Any(u => string.Equals(u.Login, Login, StringComparison.OrdinalIgnoreCase));
-        // A login counts as new when no loaded row matches it, ignoring case. If the list is empty
-        // or failed to load, every save goes through the quota check.
+        bool esNuevo = !Usuarios.Any(u => string.Equals(u.Login, Login, StringComparison.OrdinalIgnoreCase))
+            && !(_idUsuarioActual > 0 && string.Equals(_loginActual, Login, StringComparison.OrdinalIgnoreCase));
+        // A login counts as new when no loaded row matches it, ignoring case, and it is not the
+        // login of the user last loaded from the list or the search dialog.
         if (esNuevo)
         {
             // With no contract selected, the quota check receives 0.
@@ -269,6 +272,7 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
         SuperAdm = vm.Seleccionado.SuperAdm == 1;
         _idUsuarioActual = vm.Seleccionado.IdUsuario;
         _idContratoActual = vm.Seleccionado.IdContrato;
+        _loginActual = vm.Seleccionado.Login;
         await Task.CompletedTask;
     }
 
