@@ -102,6 +102,7 @@ namespace IxmeRex
                 con.Open();
                 var adapta = new SqlDataAdapter(sql, con);
                 adapta.Fill(table);                                                                            
+                con.Close();
                 return table;
             }
             catch (SqlException ex)
