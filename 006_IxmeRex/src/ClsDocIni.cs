@@ -49,8 +49,13 @@ namespace IxmeRex
         /// <returns></returns>
         public string LeerIni(string Seccion, string Llave, string PorDefault = "")
         {
-            System.Text.StringBuilder miStringBuilder = new System.Text.StringBuilder(32);
-            GetPrivateProfileString(Seccion, Llave, PorDefault, miStringBuilder, 32, ruta);
+            int capacidad = 32;
+            System.Text.StringBuilder miStringBuilder = new System.Text.StringBuilder(capacidad);
+            while (GetPrivateProfileString(Seccion, Llave, PorDefault, miStringBuilder, capacidad, ruta) >= capacidad - 1)
+            {
+                capacidad *= 2;
+                miStringBuilder = new System.Text.StringBuilder(capacidad);
+            }
             return miStringBuilder.ToString();
         }
 
