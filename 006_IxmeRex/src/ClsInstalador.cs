@@ -58,6 +58,7 @@ namespace IxmeRex
             {
                 try
                 {
+                    if (urlFTP.ToLower().StartsWith("www.")) { urlFTP = "http://" + urlFTP; }
                     if (UrlValido(urlFTP))
                     {
                         DescagarArchivo(urlFTP);
