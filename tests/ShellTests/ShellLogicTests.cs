@@ -1,6 +1,7 @@
 using System.Text;
 using MenuPeldarexShell.Models;
 using MenuPeldarexShell.Services;
+using Microsoft.Data.SqlClient;
 using NSubstitute;
 using TestSupport;
 using Xunit;
@@ -202,5 +203,28 @@ public class FactoresPersistenciaTests
         Assert.True(ok, mensaje);
         var tramo = Assert.Single(await new FactoresService(config, log).ListarAsync("MARZO", 2031, "TRAMOS"));
         Assert.Equal((3, 30.5m, 0.08m, 1.74m), (tramo.Codigo, tramo.Hasta, tramo.Factor, tramo.Rebaja));
+    }
+}
+
+public class EmpresaPersistenciaTests
+{
+    [Fact]
+    public async Task EmpresaEditada_ElEspejoGuardaElCodigoDelPaisElegido()
+    {
+        // PELDAREX.dbo.Empresas guarda el país como código (el menú VB lo lee como número): Argentina es 54 en
+        // SistemaPaises. Con el nombre sin resolver, toda empresa quedaba con 56.
+        var servidor = ServidorSqlPrueba.Compartido.Servidor + ";Encrypt=false";
+        var config = Substitute.For<IConfigService>();
+        config.LeerConexionSql().Returns(new ConexionSqlInfo(servidor, "sa", "", "0"));
+        config.LeerConexionAdmin().Returns(new ConexionSqlInfo(servidor, "sa", "", ""));
+        using var sql = new SqlConnection(ServidorSqlPrueba.Compartido.CadenaConexion("AutoServicio") + ";Encrypt=false");
+        await sql.OpenAsync();
+        await new SqlCommand("INSERT INTO ContratosEmpresas (idContrato, numeroLegal, activo) VALUES (931, '76444444', 1)", sql).ExecuteNonQueryAsync();
+
+        var (ok, mensaje, _) = await new PersistenciaService(config, Substitute.For<ILoggerService>()).GuardarEmpresaCompletaAsync(
+            931, 1, "76444444", "4", "PAMPA SA", "PAMPA", "COMERCIO", "CALLE 1", "SANTIAGO", "13", "1", "Argentina", "a@pampa.cl", esNuevo: false);
+
+        Assert.True(ok, mensaje);
+        Assert.Equal("54", await new SqlCommand("SELECT pais FROM PELDAREX.dbo.Empresas WHERE rut = 76444444", sql).ExecuteScalarAsync());
     }
 }

@@ -272,7 +272,7 @@ public sealed class PersistenciaService : IPersistenciaService
                 if (esNuevo)
                 {
                     var espejoCompleto = await EspejarEmpresaNuevaCompletaAsync(
-                        rutInt, dv, razonSocial, nombreFantasia, giro, direccion, ciudad, region, comuna, pais, email,
+                        rutInt, dv, razonSocial, nombreFantasia, giro, direccion, ciudad, region, comuna, idPaisRes?.ToString() ?? pais, email,
                         idContrato, idEmpresaResult ?? 0, rutOrigen);
                     espejoOk = espejoCompleto.ok;
                     rutClienteEspejo = espejoCompleto.rutCliente;
@@ -281,7 +281,7 @@ public sealed class PersistenciaService : IPersistenciaService
                 {
                     // Edición: refrescar el espejo con el guardado heredado.
                     espejoOk = (await GuardarEmpresaAsync(rut, dv, razonSocial, nombreFantasia, giro,
-                        direccion, ciudad, region, comuna, pais, email, esNuevo)).ok;
+                        direccion, ciudad, region, comuna, idPaisRes?.ToString() ?? pais, email, esNuevo)).ok;
                 }
                 if (!espejoOk)
                     _log.Warn("Persistencia.GuardarCompleta", $"Espejo PELDAREX.dbo.Empresas falló pero admin OK. rut={rutInt}");
