@@ -84,15 +84,15 @@ public partial class App : Application
         serviceCollection.AddSingleton<IParametrosUsuarioService, ParametrosUsuarioService>();
         serviceCollection.AddSingleton<IUbicacionService, UbicacionService>();
         serviceCollection.AddSingleton<IPermisosService, PermisosService>();
-        serviceCollection.AddSingleton<IPersistenciaService, PersistenciaService>();   // REQ-PUF-Shell-004: persiste sesion local
-        serviceCollection.AddSingleton<IBalloonService, BalloonService>();             // REQ-PUF-Shell-002: notificaciones
-        serviceCollection.AddSingleton<ILoggerService, LoggerService>();               // REQ-PUF-Shell-003: log con rotacion
-        serviceCollection.AddSingleton<INotifyIconService, NotifyIconService>();       // REQ-PUF-Shell-002: oculta a tray
-        serviceCollection.AddSingleton<IChallengeService, ChallengeService>();         // REQ-PUF-Login-Fixes-001 refinado: cambio de contraseña desde el login
-        serviceCollection.AddSingleton<ICrearEmpresaService, CrearEmpresaService>();   // B-ShellFix-014: renombrar empresa
-        serviceCollection.AddSingleton<IValidacionContratoService, ValidacionContratoService>(); // REQ-PUF-Shell-001: validacion plazo contrato
-        serviceCollection.AddSingleton<IPerfilUsuarioService, PerfilUsuarioService>();   // REQ-PUF-Login-Fixes-009: perfil + capacidades
-        serviceCollection.AddSingleton<IAvatarPersistenceService, AvatarPersistenceService>(); // REQ-PUF-Login-Fixes-010: avatar servidor + local
+        serviceCollection.AddSingleton<IPersistenciaService, PersistenciaService>();   // persiste sesion local
+        serviceCollection.AddSingleton<IBalloonService, BalloonService>();             // notificaciones
+        serviceCollection.AddSingleton<ILoggerService, LoggerService>();               // log con rotacion
+        serviceCollection.AddSingleton<INotifyIconService, NotifyIconService>();       // oculta a tray
+        serviceCollection.AddSingleton<IChallengeService, ChallengeService>();         // cambio de contraseña desde el login
+        serviceCollection.AddSingleton<ICrearEmpresaService, CrearEmpresaService>();   // renombrar empresa
+        serviceCollection.AddSingleton<IValidacionContratoService, ValidacionContratoService>(); // validacion plazo contrato
+        serviceCollection.AddSingleton<IPerfilUsuarioService, PerfilUsuarioService>();   // perfil + capacidades
+        serviceCollection.AddSingleton<IAvatarPersistenceService, AvatarPersistenceService>(); // avatar servidor + local
         serviceCollection.AddSingleton<IEmpresasUsuarioService, EmpresasUsuarioService>();
         serviceCollection.AddSingleton<IEmpresasSesionService, EmpresasSesionService>();
         serviceCollection.AddSingleton<SesionUsuario>();
@@ -111,14 +111,14 @@ public partial class App : Application
         serviceCollection.AddTransient<AyuEmpresasAdminViewModel>();
         serviceCollection.AddTransient<AyuUsuariosViewModel>();
         serviceCollection.AddTransient<AyuCredencialesViewModel>();
-        serviceCollection.AddTransient<AyuAvatarViewModel>();   // REQ-PUF-Login-Fixes-010: ViewModel del picker de avatar
-        serviceCollection.AddTransient<RecuperarPasswordViewModel>(); // REQ-PUF-Login-Fixes-006: ViewModel de recuperar contrasena
-        serviceCollection.AddTransient<ChallengeViewModel>();    // REQ-PUF-Login-Fixes-001 refinado: ViewModel del challenge
-        serviceCollection.AddTransient<NotificadorRecaudoViewModel>(); // REQ-MOD-NotificadorRecaudo-003: ViewModel del botón superior
-        serviceCollection.AddTransient<AyuParametrosUsuarioViewModel>(); // REQ-MOD-NotificadorRecaudo-006: ViewModel de ayutab Parámetros
-        serviceCollection.AddTransient<AyuPermisosViewModel>();          // REQ-MOD-Permisos-005..012: ViewModel de ayutab Permisos
-        serviceCollection.AddTransient<AyuEmpresasUsuarioViewModel>();   // REQ-MOD-Empresas-AutoAsign-013..015: ViewModel de ayutab Empresas
-        serviceCollection.AddTransient<CrearEmpresaViewModel>();         // REQ-MOD-Login-Empresas-CrearEmpresa: ViewModel de dialog Crear nueva empresa
+        serviceCollection.AddTransient<AyuAvatarViewModel>();   // ViewModel del picker de avatar
+        serviceCollection.AddTransient<RecuperarPasswordViewModel>(); // ViewModel de recuperar contrasena
+        serviceCollection.AddTransient<ChallengeViewModel>();    // ViewModel del challenge
+        serviceCollection.AddTransient<NotificadorRecaudoViewModel>(); // ViewModel del botón superior
+        serviceCollection.AddTransient<AyuParametrosUsuarioViewModel>(); // ViewModel de ayutab Parámetros
+        serviceCollection.AddTransient<AyuPermisosViewModel>();          // ViewModel de ayutab Permisos
+        serviceCollection.AddTransient<AyuEmpresasUsuarioViewModel>();   // ViewModel de ayutab Empresas
+        serviceCollection.AddTransient<CrearEmpresaViewModel>();         // ViewModel de dialog Crear nueva empresa
         serviceCollection.AddTransient<LoginView>();
         serviceCollection.AddTransient<EmpresaSelectionView>();
         serviceCollection.AddTransient<ContratoEmpresaSelectionView>();
@@ -129,13 +129,13 @@ public partial class App : Application
         serviceCollection.AddTransient<AyuEmpresasAdminWindow>();
         serviceCollection.AddTransient<AyuUsuariosWindow>();
         serviceCollection.AddTransient<AyuCredencialesWindow>();
-        serviceCollection.AddTransient<AyuAvatarWindow>();       // REQ-PUF-Login-Fixes-010: Window del picker de avatar
-        serviceCollection.AddTransient<RecuperarPasswordWindow>(); // REQ-PUF-Login-Fixes-006
-        serviceCollection.AddTransient<NotificadorRecaudoWindow>(); // REQ-MOD-NotificadorRecaudo-003
-        serviceCollection.AddTransient<CrearEmpresaWindow>();    // REQ-MOD-Login-Empresas-CrearEmpresa: dialog crear empresa
-        serviceCollection.AddTransient<AyuEmpresasWindow>();     // REQ-MOD-Empresas-AutoAsign-012: dialog para autoasignación múltiple
-        serviceCollection.AddTransient<AyuEmpresasUsuarioWindow>(); // REQ-MOD-Empresas-AutoAsign-013: Window del ayutab Empresas
-        serviceCollection.AddTransient<ChallengeWindow>();       // REQ-PUF-Login-Fixes-001 refinado
+        serviceCollection.AddTransient<AyuAvatarWindow>();       // Window del picker de avatar
+        serviceCollection.AddTransient<RecuperarPasswordWindow>();
+        serviceCollection.AddTransient<NotificadorRecaudoWindow>();
+        serviceCollection.AddTransient<CrearEmpresaWindow>();    // dialog crear empresa
+        serviceCollection.AddTransient<AyuEmpresasWindow>();     // dialog para autoasignación múltiple
+        serviceCollection.AddTransient<AyuEmpresasUsuarioWindow>(); // Window del ayutab Empresas
+        serviceCollection.AddTransient<ChallengeWindow>();
         // This is a singleton, so every resolve of MainWindow returns the one window shown below.
         serviceCollection.AddSingleton<MenuPeldarexShell.Views.MainWindow>();
         Services = serviceCollection.BuildServiceProvider();

@@ -257,7 +257,7 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
         _balloons.Info("Formulario limpio. Ingresa los datos de la nueva empresa.", 3500);
     }
 
-    /// <summary>Qa 0.5: validación de campos obligatorios antes de llamar al backend.</summary>
+    /// <summary>Validación de campos obligatorios antes de llamar al backend.</summary>
     private string? ValidarFormulario()
     {
         if (string.IsNullOrWhiteSpace(Rut)) return "El RUT es obligatorio.";
@@ -312,7 +312,7 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
         var comunaId  = ComunaSel!.Id.ToString();
         var paisNombre= PaisSel!.Descripcion;
 
-        // Empresa NUEVA → Saga (Qa.2): SQL (crear BD) antes que BD Admin; si falla, no se registra nada.
+        // Empresa NUEVA → Saga: SQL (crear BD) antes que BD Admin; si falla, no se registra nada.
         if (EsNuevo)
         {
             await GuardarEmpresaNuevaSagaAsync(idContrato, idUsuario, regionId, comunaId, paisNombre);
@@ -469,7 +469,7 @@ public sealed partial class TabEmpresasViewModel : ObservableObject
                 _balloons.Exito(msg, 3500);
                 _log.Info("TabEmpresas.Saga", $"Empresa {rutEmp} creada OK (idEmp={id}).");
                 // Clearing the launcher cache lets the new company appear there without an update.
-                _launcher.InvalidarCache(); // Qa.12 sin update: empresa nueva => lista fresca
+                _launcher.InvalidarCache();
                 // After a successful create, the form is in edit mode, so a second save updates
                 // the company instead of creating another database.
                 EsNuevo = false;

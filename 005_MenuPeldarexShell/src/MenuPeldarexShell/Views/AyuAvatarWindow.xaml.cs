@@ -7,7 +7,7 @@ using MenuPeldarexShell.Models;
 namespace MenuPeldarexShell.Views;
 
 /// <summary>
-/// REQ-PUF-Login-Fixes-010 — Code-behind del picker de avatares predefinidos.
+/// Code-behind del picker de avatares predefinidos.
 /// El click sobre un tile lee el AvatarPredefinido del Tag y retorna OK
 /// al caller vía DialogResult.
 /// </summary>
