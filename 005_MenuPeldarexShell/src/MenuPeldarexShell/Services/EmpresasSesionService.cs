@@ -40,10 +40,10 @@ public sealed class EmpresasSesionService : IEmpresasSesionService
 
         try
         {
-            var (esAdmin, esMaster) = await _sql.ResolverRolesAsync(login, idContrato);
+            var (esAdmin, esSuper) = await _sql.ResolverRolesAsync(login, idContrato);
             var verTodas = VisibilidadEmpresas.VerTodas(
                 esAdmin,
-                esMaster,
+                esSuper,
                 _sesion.EsSuperPeldarex,
                 _config.VisibilidadEmpresasPorUsuarioHabilitada());
 

@@ -222,12 +222,12 @@ public sealed partial class EmpresaSelectionViewModel : ObservableObject
     }
 
     /// <summary>
-    /// Recalcula los roles (cliente / administrador) del usuario para el contrato elegido.
+    /// Recalcula los roles (administrador / super) del usuario para el contrato elegido.
     /// </summary>
     internal async Task RecomputarRolesAsync(int idContrato)
     {
-        var (esCliente, esAdmin) = await _sql.ResolverRolesAsync(_sesion.Login ?? "", idContrato);
-        _sesion.AplicarRolesContrato(esCliente, esAdmin);
+        var (esAdmin, esSuper) = await _sql.ResolverRolesAsync(_sesion.Login ?? "", idContrato);
+        _sesion.AplicarRolesContrato(esAdmin, esSuper);
     }
 
     [RelayCommand]

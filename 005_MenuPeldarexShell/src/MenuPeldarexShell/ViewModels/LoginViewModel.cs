@@ -178,8 +178,8 @@ public sealed partial class LoginViewModel : ObservableObject
                         var cli = _sesion.Contratos.FirstOrDefault()?.RutCliente ?? "";
                         if (idContratoCli > 0 && await CargarConexionSqlDelContratoAsync(idContratoCli, cli))
                         {
-                            var (ador, rrhhador) = await _sesionSql.ResolverRolesAsync(Usuario, idContratoCli);
-                            var verTodas = VisibilidadEmpresas.VerTodas(ador, rrhhador, _sesion.EsSuperPeldarex,
+                            var (esAdmin, esSuper) = await _sesionSql.ResolverRolesAsync(Usuario, idContratoCli);
+                            var verTodas = VisibilidadEmpresas.VerTodas(esAdmin, esSuper, _sesion.EsSuperPeldarex,
                                 _config.VisibilidadEmpresasPorUsuarioHabilitada());
                             // Empresas del usuario en el contrato del cliente (desde DataSource cliente, no Api1).
                             var listaCli = await _sesionSql.ListarEmpresasUsuarioAsync(Usuario, verTodas, idUsuario, idContratoCli);
@@ -318,8 +318,8 @@ public sealed partial class LoginViewModel : ObservableObject
             if (_sesion.EsSuperPeldarex || _sesion.Contratos.Count > 1)
             {
                 var loginBp = _sesion.Login ?? "";
-                var (ador2, rrhhador2) = await _sesionSql.ResolverRolesAsync(loginBp, rec.IdContrato);
-                var verTodas2 = VisibilidadEmpresas.VerTodas(ador2, rrhhador2, _sesion.EsSuperPeldarex,
+                var (esAdmin2, esSuper2) = await _sesionSql.ResolverRolesAsync(loginBp, rec.IdContrato);
+                var verTodas2 = VisibilidadEmpresas.VerTodas(esAdmin2, esSuper2, _sesion.EsSuperPeldarex,
                     _config.VisibilidadEmpresasPorUsuarioHabilitada());
                 var idUsrBP = !string.IsNullOrEmpty(_sesion.Token)
                     ? (JwtHelper.ObtenerIdUsuario(_sesion.Token) ?? 0) : 0;
@@ -374,8 +374,8 @@ public sealed partial class LoginViewModel : ObservableObject
             }
 
             // Roles canónicos se resuelven sobre la conn del contrato actual, no la inicial.
-            var (ador, rrhhador) = await _sesionSql.ResolverRolesAsync(_sesion.Login ?? "", rec.IdContrato);
-            _sesion.AplicarRolesContrato(ador, rrhhador);
+            var (esAdmin, esSuper) = await _sesionSql.ResolverRolesAsync(_sesion.Login ?? "", rec.IdContrato);
+            _sesion.AplicarRolesContrato(esAdmin, esSuper);
 
             // Contrato completo desde la caché si se resolvió ahí.
             // Si no, fabricamos uno con IdContrato + RutCliente de la INI.
