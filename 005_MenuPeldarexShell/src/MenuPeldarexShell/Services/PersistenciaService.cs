@@ -185,27 +185,27 @@ public sealed class PersistenciaService : IPersistenciaService
                 }
 
                 // Alta vía sp_empresaCrear (dueño de ContratosEmpresas).
-                using var cmdPais = new SqlCommand("sp_empresaCrear", sqlAdmin)
+                using var cmdCrear = new SqlCommand("sp_empresaCrear", sqlAdmin)
                 {
                     CommandType = CommandType.StoredProcedure,
                     CommandTimeout = 15,
                 };
-                cmdPais.Parameters.AddWithValue("@idContrato", idContrato);
-                cmdPais.Parameters.AddWithValue("@numeroLegal", rutInt.ToString());
-                cmdPais.Parameters.AddWithValue("@dv", dv?.Trim().ToUpperInvariant() ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@razonSocial", razonSocial ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@direccion", direccion ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idComuna", (object?)NullableShort(comuna) ?? DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idCiudad", (object?)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idRegion", (object?)NullableByte(region) ?? DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idPais", (object?)idPaisRes ?? DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@nombreFantasiaEmpresa", nombreFantasia ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@giroEmpresa", giro ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@emailEmpresa", email ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@fonoEmpresa",
+                cmdCrear.Parameters.AddWithValue("@idContrato", idContrato);
+                cmdCrear.Parameters.AddWithValue("@numeroLegal", rutInt.ToString());
+                cmdCrear.Parameters.AddWithValue("@dv", dv?.Trim().ToUpperInvariant() ?? (object)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@razonSocial", razonSocial ?? (object)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@direccion", direccion ?? (object)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@idComuna", (object?)NullableShort(comuna) ?? DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@idCiudad", (object?)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@idRegion", (object?)NullableByte(region) ?? DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@idPais", (object?)idPaisRes ?? DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@nombreFantasiaEmpresa", nombreFantasia ?? (object)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@giroEmpresa", giro ?? (object)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@emailEmpresa", email ?? (object)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@fonoEmpresa",
                     string.IsNullOrWhiteSpace(extra?.Fono) ? (object)DBNull.Value : extra!.Fono.Trim());
-                cmdPais.Parameters.AddWithValue("@activo", 1);
-                await cmdPais.ExecuteNonQueryAsync();
+                cmdCrear.Parameters.AddWithValue("@activo", 1);
+                await cmdCrear.ExecuteNonQueryAsync();
 
                 // idEmpresa: leer el IDENTITY por idContrato+numeroLegal
                 {
@@ -240,28 +240,28 @@ public sealed class PersistenciaService : IPersistenciaService
 
                 idEmpresaResult = Convert.ToInt32(idExistente);
 
-                using var cmdPais = new SqlCommand("sp_empresaEditar", sqlAdmin)
+                using var cmdEditar = new SqlCommand("sp_empresaEditar", sqlAdmin)
                 {
                     CommandType = CommandType.StoredProcedure,
                     CommandTimeout = 15,
                 };
-                cmdPais.Parameters.AddWithValue("@idContrato", idContrato);
-                cmdPais.Parameters.AddWithValue("@idEmpresa", idEmpresaResult.Value);
-                cmdPais.Parameters.AddWithValue("@numeroLegal", rutInt.ToString());
-                cmdPais.Parameters.AddWithValue("@dv", dv?.Trim().ToUpperInvariant() ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@razonSocial", razonSocial ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@direccion", direccion ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idComuna", (object?)NullableShort(comuna) ?? DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idCiudad", (object?)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idRegion", (object?)NullableByte(region) ?? DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@idPais", (object?)idPaisRes ?? DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@nombreFantasiaEmpresa", nombreFantasia ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@giroEmpresa", giro ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@emailEmpresa", email ?? (object)DBNull.Value);
-                cmdPais.Parameters.AddWithValue("@fonoEmpresa",
+                cmdEditar.Parameters.AddWithValue("@idContrato", idContrato);
+                cmdEditar.Parameters.AddWithValue("@idEmpresa", idEmpresaResult.Value);
+                cmdEditar.Parameters.AddWithValue("@numeroLegal", rutInt.ToString());
+                cmdEditar.Parameters.AddWithValue("@dv", dv?.Trim().ToUpperInvariant() ?? (object)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@razonSocial", razonSocial ?? (object)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@direccion", direccion ?? (object)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@idComuna", (object?)NullableShort(comuna) ?? DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@idCiudad", (object?)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@idRegion", (object?)NullableByte(region) ?? DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@idPais", (object?)idPaisRes ?? DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@nombreFantasiaEmpresa", nombreFantasia ?? (object)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@giroEmpresa", giro ?? (object)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@emailEmpresa", email ?? (object)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@fonoEmpresa",
                     string.IsNullOrWhiteSpace(extra?.Fono) ? (object)DBNull.Value : extra!.Fono.Trim());
-                cmdPais.Parameters.AddWithValue("@activo", -1);
-                await cmdPais.ExecuteNonQueryAsync();
+                cmdEditar.Parameters.AddWithValue("@activo", -1);
+                await cmdEditar.ExecuteNonQueryAsync();
             }
 
             // Espejo en PELDAREX.dbo.Empresas del cliente.

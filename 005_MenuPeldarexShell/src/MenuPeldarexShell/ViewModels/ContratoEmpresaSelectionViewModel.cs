@@ -208,13 +208,13 @@ public sealed partial class ContratoEmpresaSelectionViewModel : ObservableObject
         _log?.Info("Contratos", $"Cache disco guardado ({listaApi.Count} items). Marshall a UI thread para refresh ComboBox...");
 
         // No re-bindear si no hay cambios (evita parpadeo del popup y reset de selección).
-        var sameCount = Contratos.Count == listaApi.Count
+        var mismosContratos = Contratos.Count == listaApi.Count
             && Contratos.Select(c => c.IdContrato).SequenceEqual(listaApi.Select(c => c.IdContrato));
-        _log?.Info("Contratos", $"Comparando cache.Count={Contratos.Count} vs api.Count={listaApi.Count}. SameCount={sameCount}");
+        _log?.Info("Contratos", $"Comparando cache.Count={Contratos.Count} vs api.Count={listaApi.Count}. MismosContratos={mismosContratos}");
 
         // Counts and contract ids are compared. If the API returns the same non-zero list of
         // contracts, the cached items stay in the ComboBox and in _sesion.Contratos.
-        if (sameCount && listaApi.Count > 0)
+        if (mismosContratos && listaApi.Count > 0)
         {
             _log?.Info("Contratos", "[skip-refresh] Cache y API coinciden en count — no reasignamos collection.");
         }
@@ -358,8 +358,8 @@ public sealed partial class ContratoEmpresaSelectionViewModel : ObservableObject
                 _log?.Warn("AbrirEmpresas", "Conexión SQL no disponible — modal no se abre.");
                 return;
             }
-            var (esAdmin, esSub) = await _sql.ResolverRolesAsync(_sesion.Login ?? "", ContratoSeleccionado.IdContrato);
-            var verTodas = VisibilidadEmpresas.VerTodas(esAdmin, esSub, _sesion.EsSuperPeldarex, _config.VisibilidadEmpresasPorUsuarioHabilitada());
+            var (esAdmin, esSuper) = await _sql.ResolverRolesAsync(_sesion.Login ?? "", ContratoSeleccionado.IdContrato);
+            var verTodas = VisibilidadEmpresas.VerTodas(esAdmin, esSuper, _sesion.EsSuperPeldarex, _config.VisibilidadEmpresasPorUsuarioHabilitada());
             // Lista por-contrato con idUsuario; si rutCliente es 0 se usa la lista por usuario.
             var idUsr = !string.IsNullOrEmpty(_sesion.Token) ? (JwtHelper.ObtenerIdUsuario(_sesion.Token!) ?? 0) : 0;
             // An empty or non-numeric RutCliente parses to 0, which sends the query to the
@@ -442,8 +442,8 @@ public sealed partial class ContratoEmpresaSelectionViewModel : ObservableObject
 
         // Roles are resolved again here, rather than reusing the ones from the company search, so
         // the session gets the roles of the contract actually being entered.
-        var (esAdmin, esSub) = await _sql.ResolverRolesAsync(_sesion.Login ?? "", ContratoSeleccionado.IdContrato);
-        _sesion.AplicarRolesContrato(esAdmin, esSub);
+        var (esAdmin, esSuper) = await _sql.ResolverRolesAsync(_sesion.Login ?? "", ContratoSeleccionado.IdContrato);
+        _sesion.AplicarRolesContrato(esAdmin, esSuper);
         _sesion.ContratoSeleccionado = ContratoSeleccionado;
         _sesion.EmpresaSeleccionada = EmpresaSeleccionada;
 
