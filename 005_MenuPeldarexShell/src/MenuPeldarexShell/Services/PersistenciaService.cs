@@ -196,7 +196,7 @@ public sealed class PersistenciaService : IPersistenciaService
                 cmdCrear.Parameters.AddWithValue("@razonSocial", razonSocial ?? (object)DBNull.Value);
                 cmdCrear.Parameters.AddWithValue("@direccion", direccion ?? (object)DBNull.Value);
                 cmdCrear.Parameters.AddWithValue("@idComuna", (object?)NullableShort(comuna) ?? DBNull.Value);
-                cmdCrear.Parameters.AddWithValue("@idCiudad", (object?)DBNull.Value);
+                cmdCrear.Parameters.AddWithValue("@idCiudad", DBNull.Value);
                 cmdCrear.Parameters.AddWithValue("@idRegion", (object?)NullableByte(region) ?? DBNull.Value);
                 cmdCrear.Parameters.AddWithValue("@idPais", (object?)idPaisRes ?? DBNull.Value);
                 cmdCrear.Parameters.AddWithValue("@nombreFantasiaEmpresa", nombreFantasia ?? (object)DBNull.Value);
@@ -252,7 +252,7 @@ public sealed class PersistenciaService : IPersistenciaService
                 cmdEditar.Parameters.AddWithValue("@razonSocial", razonSocial ?? (object)DBNull.Value);
                 cmdEditar.Parameters.AddWithValue("@direccion", direccion ?? (object)DBNull.Value);
                 cmdEditar.Parameters.AddWithValue("@idComuna", (object?)NullableShort(comuna) ?? DBNull.Value);
-                cmdEditar.Parameters.AddWithValue("@idCiudad", (object?)DBNull.Value);
+                cmdEditar.Parameters.AddWithValue("@idCiudad", DBNull.Value);
                 cmdEditar.Parameters.AddWithValue("@idRegion", (object?)NullableByte(region) ?? DBNull.Value);
                 cmdEditar.Parameters.AddWithValue("@idPais", (object?)idPaisRes ?? DBNull.Value);
                 cmdEditar.Parameters.AddWithValue("@nombreFantasiaEmpresa", nombreFantasia ?? (object)DBNull.Value);
