@@ -79,7 +79,6 @@ namespace IxmeRex
         {
             bool resultado = false;
             HttpWebResponse response = null;
-            if (url.ToLower().StartsWith("www.")) { url = "http://" + url; }
             try
             {
                 HttpWebRequest request = (HttpWebRequest)WebRequest.Create(url);
