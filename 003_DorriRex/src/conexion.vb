@@ -25,7 +25,7 @@ Public Class Conexion
 
    ''' <summary>
    ''' Unlike EjecutarSQL, this leaves the connection open, so callers must call CerrarBD or
-   ''' Dispose. Exceptions are caught and discarded.
+   ''' Dispose. Exceptions are passed on to the caller.
    ''' </summary>
    Public Sub EjecutaQuery(ByVal sql As String) Implements IPeldarexConexion.EjecutaQuery
       Try
@@ -40,6 +40,7 @@ Public Class Conexion
             Debug.Print(sql)
          End If
       Catch ex As Exception
+         Throw
       End Try
 
    End Sub
@@ -114,7 +115,7 @@ Public Class Conexion
 
    End Function
    ''' <summary>
-   ''' Returns "" on failure. The connection is closed only on error and stays open after a success.
+   ''' Returns "" on failure. The connection is closed before returning.
    ''' </summary>
    Public Function ObtenerValor(ByVal sql As String) As String Implements IPeldarexConexion.ObtenerValor
       Dim Valor As String = ""
@@ -128,6 +129,7 @@ Public Class Conexion
          ' The first column of the first row is converted to String. No rows gives Nothing.
          Valor = cmd.ExecuteScalar
       Catch ex As Exception
+      Finally
          If conBD.State = ConnectionState.Open Then
             conBD.Close()
          End If
@@ -179,6 +181,7 @@ Public Class Conexion
 
          Valor = cmd.ExecuteScalar
       Catch ex As Exception
+         Throw
       Finally
          If conBD.State = ConnectionState.Open Then
             conBD.Close()
