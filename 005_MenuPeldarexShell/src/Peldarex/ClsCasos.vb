@@ -690,7 +690,7 @@ Public Class ClsCasos
             _bd.EjecutarSQL(comando)
             result = True
         End If
-        _isondatabase = True
+        _isondatabase = False
 
         Return result
     End Function
@@ -833,7 +833,6 @@ Public Class ClsCasos
             _bd.EjecutarSQL(comando)
             result = True
         End If
-        _isondatabase = True
 
         Return result
     End Function
@@ -956,7 +955,7 @@ Public Class ClsCasos
         SQL &= " AND coddoc = " & NumeroSQL(_coddoc)
         SQL &= " AND numinv = " & NumeroSQL(_numdoc)
 
-        If _codtipocaso <> "" Then
+        If _numdoc <> "" Then
             Dim dr As SqlClient.SqlDataReader
             dr = _bd.obtenerDatos(SQL)
             If dr.Read = True Then
