@@ -520,7 +520,7 @@ Public Class ClsClientes
 
         Dim sql As String
         sql = " SELECT * FROM conCtacte "
-        sql += " WHERE rutcte = " & _rutcte
+        sql += " WHERE rutcte = '" & Texto(_rutcte) & "'"
         sql += " AND (tipo = 1 OR tipo = 9)"
         If _rutcte <> "" Then
             Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
@@ -621,7 +621,7 @@ Public Class ClsClientes
                     If Not IsDBNull(dr("medpag")) Then
                         _medpag = dr("medpag")
                     Else
-                        _cobrador = -1
+                        _medpag = -1
                     End If
                     If Not IsDBNull(dr("ciudad")) Then
                         _ciudad = dr("ciudad")
@@ -674,7 +674,7 @@ Public Class ClsClientes
         If _isondatabase Then
             sql = " UPDATE conCtacte "
             sql += " SET    nomcte  = '" & Texto(_nomcte) & "'"
-            sql += "       ,codcte  =  " & _codcte
+            sql += "       ,codcte  =  '" & Texto(_codcte) & "'"
             sql += "       ,tipo    =  " & _tipo
             sql += "       ,digcte  = '" & Texto(_digcte) & "'"
             sql += "       ,dircte  = '" & Texto(_dircte) & "'"
@@ -709,7 +709,7 @@ Public Class ClsClientes
             sql += "       ,logmodestado = '" & Texto(Me.logmodestado) & "'"
             sql += "       ,fecmodestado= '" & Texto(Me.fecmodestado) & "'"
             sql += "       ,pais= " & _pais
-            sql += " WHERE  rutcte  =  " & _rutcte
+            sql += " WHERE  rutcte  =  '" & Texto(_rutcte) & "'"
         Else
             sql = " INSERT INTO conCtacte (rutcte "
             sql += ",codcte "
@@ -751,7 +751,7 @@ Public Class ClsClientes
             sql += ",pais "
 
             sql += ")"
-            sql += " VALUES ( " & _rutcte
+            sql += " VALUES ( '" & Texto(_rutcte) & "'"
             sql += "        ,'" & Texto(_codcte) & "'"
             sql += "        ,'" & Texto(_nomcte) & "'"
             sql += "        ,'" & Texto(_digcte) & "'"
@@ -791,7 +791,7 @@ Public Class ClsClientes
             sql += "        ," & _pais
             sql += ")"
         End If
-        _bd.EjecutarSQL(sql)
+        If Not _bd.EjecutarSQL(sql) Then Return False
         _isondatabase = True
         Return True
     End Function
@@ -800,7 +800,7 @@ Public Class ClsClientes
         Dim sql As String
 
         sql = " SELECT * FROM conCtacte "
-        sql += " WHERE codcte = " & _codcte
+        sql += " WHERE codcte = '" & Texto(_codcte) & "'"
         Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
 
         If IsNothing(dr) Then
@@ -899,7 +899,7 @@ Public Class ClsClientes
                 If Not IsDBNull(dr("medpag")) Then
                     _medpag = dr("medpag")
                 Else
-                    _cobrador = -1
+                    _medpag = -1
                 End If
                 If Not IsDBNull(dr("ciudad")) Then
                     _ciudad = dr("ciudad")
@@ -949,6 +949,7 @@ Public Class ClsClientes
     Function Grabar_Basico() As Boolean
         Dim sql As String = Nothing
         If _isondatabase Then
+            Return False
 
 
         Else
@@ -969,7 +970,7 @@ Public Class ClsClientes
             sql += ",fecmod "
 
             sql += ")"
-            sql += " VALUES ( " & _rutcte
+            sql += " VALUES ( '" & Texto(_rutcte) & "'"
             sql += "        ,'" & Texto(_codcte) & "'"
             sql += "        ,'" & Texto(_nomcte) & "'"
             sql += "        ,'" & Texto(_digcte) & "'"
@@ -995,20 +996,20 @@ Public Class ClsClientes
         If _isondatabase Then
             Dim sql As String
             sql = " DELETE conCtacte "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             _bd.EjecutarSQL(sql)
             sql = " DELETE conSucursales "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             _bd.EjecutarSQL(sql)
             sql = " DELETE conDirecciones "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             _bd.EjecutarSQL(sql)
             sql = " DELETE conContactos "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             _bd.EjecutarSQL(sql)
             resp = True
         End If
-        _isondatabase = True
+        _isondatabase = False
         Return resp
     End Function
 
@@ -1018,7 +1019,7 @@ Public Class ClsClientes
         Dim res As Boolean = False
         Dim sql As String
         sql = " SELECT * FROM ConSucursales "
-        sql += " WHERE rutcte = " & _rutcte
+        sql += " WHERE rutcte = '" & Texto(_rutcte) & "'"
         sql += " AND codsuc = " & _codsuc
         sql += " ORDER BY codsuc"
         If _rutcte <> "" Then
@@ -1068,7 +1069,7 @@ Public Class ClsClientes
         Dim res As Boolean = False
         Dim sql As String
         sql = " SELECT * FROM ConSucursales "
-        sql += " WHERE rutcte = " & _rutcte
+        sql += " WHERE rutcte = '" & Texto(_rutcte) & "'"
         sql += " AND codsuc = " & _codsuc
         If _rutcte <> "" Then
             Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
@@ -1128,7 +1129,7 @@ Public Class ClsClientes
             sql += "       ,regsuc  =  " & _regsuc
             sql += "       ,fonsuc  = '" & Texto(_fonsuc) & "'"
             sql += "       ,faxsuc  = '" & Texto(_faxsuc) & "'"
-            sql += " WHERE  rutcte  =  " & _rutcte
+            sql += " WHERE  rutcte  =  '" & Texto(_rutcte) & "'"
             sql += " AND codsuc =  " & _codsuc
         Else
             sql = " INSERT INTO ConSucursales ("
@@ -1179,7 +1180,7 @@ Public Class ClsClientes
             sql += "       ,ciudad  = '" & Texto(_ciudad) & "'"
             sql += "       ,logmod = '" & login_id & "'"
             sql += "       ,fecmod = GETDATE() "
-            sql += " WHERE  rutcte  =  " & _rutcte
+            sql += " WHERE  rutcte  =  '" & Texto(_rutcte) & "'"
             sql += " AND codsuc =  " & _codsuc
         Else
             sql = " INSERT INTO ConSucursales ("
@@ -1200,7 +1201,7 @@ Public Class ClsClientes
             sql += ",ciudad "
             sql += ")"
             sql += " VALUES ( "
-            sql += "          " & _rutcte
+            sql += "          '" & Texto(_rutcte) & "'"
             sql += "        ," & _codsuc
             sql += "        ,'" & Texto(_nomsuc) & "'"
             sql += "        ,'" & Texto(_dirdes) & "'"
@@ -1229,11 +1230,11 @@ Public Class ClsClientes
         If _isondatabase Then
             Dim sql As String
             sql = " DELETE ConSucursales "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             sql += " AND codsuc = " & _codsuc
             _bd.EjecutarSQL(sql)
             sql = " DELETE ConContactos "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             sql += " AND codsuc = " & _codsuc
             _bd.EjecutarSQL(sql)
             resp = True
@@ -1247,7 +1248,7 @@ Public Class ClsClientes
         Dim res As Boolean = False
         Dim sql As String
         sql = " SELECT * FROM condirecciones "
-        sql += " WHERE rutcte = " & _rutcte
+        sql += " WHERE rutcte = '" & Texto(_rutcte) & "'"
         sql += " AND coddes = 0" & _coddes
         If _rutcte <> "" Then
             Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
@@ -1283,7 +1284,7 @@ Public Class ClsClientes
         Dim res As Boolean = False
         Dim sql As String
         sql = " SELECT * FROM condirecciones "
-        sql += " WHERE rutcte = " & _rutcte
+        sql += " WHERE rutcte = '" & Texto(_rutcte) & "'"
         If _rutcte <> "" Then
             Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
             If dr.Read Then
@@ -1319,7 +1320,7 @@ Public Class ClsClientes
 
         sql = " select top(1) * from venVendedores join conctacte "
         sql += " on venVendedores.codven = conctacte.codven"
-        sql += " where rutcte =" & _rutcte
+        sql += " where rutcte ='" & Texto(_rutcte) & "'"
         sql += "order by conctacte.codven asc"
         If _rutcte <> "" Then
             Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
@@ -1381,7 +1382,7 @@ Public Class ClsClientes
             sql += "       ,comdes  = '" & Texto(_comdes) & "'"
             sql += "       ,ciudes  = '" & Texto(_ciudes) & "'"
             sql += "       ,regdes  = '" & Texto(_regdes) & "'"
-            sql += " WHERE  rutcte  =  " & _rutcte
+            sql += " WHERE  rutcte  =  '" & Texto(_rutcte) & "'"
             sql += " AND coddes =  " & _coddes
         Else
             sql = " INSERT INTO condirecciones ("
@@ -1429,7 +1430,7 @@ Public Class ClsClientes
         If _isondatabase Then
             Dim sql As String
             sql = " DELETE condirecciones "
-            sql += " WHERE  rutcte = " & _rutcte
+            sql += " WHERE  rutcte = '" & Texto(_rutcte) & "'"
             sql += " AND coddes = " & _coddes
             _bd.EjecutarSQL(sql)
             resp = True
@@ -1606,7 +1607,7 @@ Public Class ClsClientes
         Dim sqlI As String
         sqlI = "exec sp_SolRegion_Sel_Por_Comuna 0" & _idcomuna
         Dim dr As SqlDataReader = _bd.obtenerDatos(sqlI)
-        If IsDBNull(dr) Then
+        If IsNothing(dr) Then
         Else
             If dr.Read Then
 
@@ -1792,12 +1793,13 @@ Public Class ClsClientes
         sql = "SELECT UPPER(Descripcion) AS COMUNA FROM pricomuna WHERE IdComuna=0" & _comcte
         Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
         Me._nomcom = ""
-        If IsDBNull(dr) Then
+        If IsNothing(dr) Then
         Else
             If dr.Read Then
                 If Not IsDBNull(dr("comuna")) Then
                     Me._nomcom = dr("comuna")
                 End If
+                res = True
             End If
             dr.Close()
             _bd.CerrarBD()
@@ -1810,7 +1812,7 @@ Public Class ClsClientes
     Public Function Cliente_Uso() As String
         Dim resp As String = False
         Dim sql As String
-        sql = "exec sp_conCuentaCorriente_Uso " & _rutcte
+        sql = "exec sp_conCuentaCorriente_Uso '" & Texto(_rutcte) & "'"
         Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
         resp = ""
         If dr.HasRows Then
@@ -1833,7 +1835,7 @@ Public Class ClsClientes
     Public Function Sucursal_Uso() As String
         Dim resp As String = False
         Dim sql As String
-        sql = "exec sp_conSucursal_uso " & _rutcte
+        sql = "exec sp_conSucursal_uso '" & Texto(_rutcte) & "'"
         sql &= " ,0" & _codsuc
         Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
         resp = ""
@@ -1859,7 +1861,7 @@ Public Class ClsClientes
     Public Function Contacto_Uso(ByVal codcon As Integer) As String
         Dim resp As String = False
         Dim sql As String
-        sql = "exec sp_ConContacto_uso " & _rutcte
+        sql = "exec sp_ConContacto_uso '" & Texto(_rutcte) & "'"
         sql &= " ,0" & _codsuc
         sql &= " ,0" & codcon
         Dim dr As SqlDataReader = _bd.obtenerDatos(sql)
