@@ -350,6 +350,8 @@ Public Class ClsContactos
             strSQL += " AND rutcte = " & SqlNumero(_rutcte)
             strSQL += " AND codsuc = " & SqlNumero(_codsuc)
 
+        Else
+            Return False
         End If
 
         _bd.EjecutarSQL(strSQL)
@@ -358,7 +360,7 @@ Public Class ClsContactos
     End Function
 
     ''' <summary>
-    ''' Removes every contact of the branch, because codcon is not part of the filter. Returns True
+    ''' Removes this contact, matched by rutcte, codsuc and codcon. Returns True
     ''' once EjecutarSQL returns.
     ''' </summary>
     Public Function Borrar() As Boolean
@@ -367,6 +369,7 @@ Public Class ClsContactos
         strSQL = " DELETE ConContactos "
         strSQL += " WHERE rutcte = " & SqlNumero(_rutcte)
         strSQL += " AND   codsuc = " & SqlNumero(_codsuc)
+        strSQL += " AND   codcon = " & SqlNumero(_codcon)
         _bd.EjecutarSQL(strSQL)
         Borrar = True
     End Function
