@@ -166,7 +166,7 @@ Namespace Peldarex
                 Comando = " SELECT version, Smtp_servidor, Smtp_puerto, Smtp_usuario, Smtp_clave"
                 ' The decrypted password comes back under the alias clave, while Smtp_clave
                 ' remains the encrypted binary.
-                Comando = Comando & ",convert(VARCHAR,DECRYPTBYPASSPHRASE('PASSPHRASE_PLACEHOLDER',smtp_clave)) as clave"
+                Comando = Comando & ",convert(VARCHAR(MAX),DECRYPTBYPASSPHRASE('PASSPHRASE_PLACEHOLDER',smtp_clave)) as clave"
                 Comando = Comando & " From [PELDAREX].[dbo].[Parametros]"
                 Dr = _bd.obtenerDatos(Comando)
 
