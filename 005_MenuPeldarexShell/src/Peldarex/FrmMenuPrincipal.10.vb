@@ -6,8 +6,7 @@ Partial Public Class FrmMenuPrincipal
     Inherits DevComponents.DotNetBar.Metro.MetroAppForm
 
     Private Sub bntGuardarEmpresaConfi_Click(sender As Object, e As EventArgs) Handles bntGuardarEmpresaConfi.Click
-        ' The timer restarts only when execution reaches the last lines of this method. Each Exit
-        ' Sub below returns before that point.
+        ' The timer restarts at the last lines of this method, or before each Exit Sub below.
         Call detenerTimerUsuarios()
         Dim nuevaempresa As Boolean = False
         Dim resp As Boolean = True
@@ -83,7 +82,7 @@ Partial Public Class FrmMenuPrincipal
             datos_empresa.Add("nombre_rep", txtRepLegalEmpresaConfi.Text)
             datos_empresa.Add("rut_rep", txtRutRepLegalEmpresaConfi.Value)
             datos_empresa.Add("dv_rep", txtDvRepLegalEmpresaConfi.Text)
-            datos_empresa.Add("pais", cmbRegEmpresaConfi.SelectedValue)
+            datos_empresa.Add("pais", cmbPaisEmpresaConfi.SelectedValue)
             datos_empresa.Add("num_legal", txtRutEmpresaConfi.Text)
 
             If nuevaempresa Then
@@ -103,6 +102,7 @@ Partial Public Class FrmMenuPrincipal
                     ' zero, blank or missing client rut.
                     If laEmpresa.rutClienteEmpresaOrigen = "0" Or laEmpresa.rutClienteEmpresaOrigen = Nothing Or laEmpresa.rutClienteEmpresaOrigen = "" Then
                         MessageBoxEx.Show("Empresa seleccionada no posee Rut Cliente definido. ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Call iniciarTimerUsuarios()
                         Exit Sub
                     Else
                         laEmpresa.rut_cliente = laEmpresa.rutClienteEmpresaOrigen
@@ -115,6 +115,7 @@ Partial Public Class FrmMenuPrincipal
                     laEmpresa.LeerIdContratoEmpresaOrigen()
                     If laEmpresa.idContrato = "0" Or laEmpresa.idContrato = Nothing Or laEmpresa.idContrato = "" Then
                         MessageBoxEx.Show("Empresa seleccionada no posee id_Contrato. ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Call iniciarTimerUsuarios()
                         Exit Sub
                     Else
                         laEmpresaAdmin.IdContrato = laEmpresa.idContrato
@@ -126,10 +127,12 @@ Partial Public Class FrmMenuPrincipal
                     ' 5 exist.
                     If Not (cantidadEMpresasGrabadas < limiteEmpresas) Then
                         MessageBoxEx.Show("No puede crear empresas. Verifique limite de cantidad de empresas. ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Call iniciarTimerUsuarios()
                         Exit Sub
                     End If
                 Else
                     MessageBoxEx.Show("Para crear una empresa, debe seleccionar una, vuelva a realizar proceso. ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Call iniciarTimerUsuarios()
                     Exit Sub
                 End If
 
@@ -166,12 +169,19 @@ Partial Public Class FrmMenuPrincipal
 
                         MessageBoxEx.Show("Empresa Creada Correctamente ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         resp = True
+                    Else
+                        lblEstadoEmpresa.Text = "Error al configurar Empresa"
+                        MessageBoxEx.Show("Error al Configurar Empresa ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        resp = False
+                        Call iniciarTimerUsuarios()
+                        Exit Sub
                     End If
 
                 Else
                     lblEstadoEmpresa.Text = "Error al crear Empresa"
                     MessageBoxEx.Show("Error al Crear Empresa ", "Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     resp = False
+                    Call iniciarTimerUsuarios()
                     Exit Sub
                 End If
             End If
@@ -356,23 +366,27 @@ Partial Public Class FrmMenuPrincipal
 
         Dim dt As New DataTable
 
-        cn.Open()
-        ' The adapter is created with an empty command, and its text is filled in before Fill
-        ' runs. The exec text names the same parameters that are added below.
-        da = New SqlDataAdapter(strSQL, cn)
+        Try
+            cn.Open()
+            ' The adapter is created with an empty command, and its text is filled in before Fill
+            ' runs. The exec text names the same parameters that are added below.
+            da = New SqlDataAdapter(strSQL, cn)
 
-        strSQL = "exec PELDAREX.DBO.sp_usuariosAdmin_sel @rutcliente"
+            strSQL = "exec PELDAREX.DBO.sp_usuariosAdmin_sel @rutcliente"
 
-        strSQL = strSQL & ",@rut"
+            strSQL = strSQL & ",@rut"
 
-        strSQL = strSQL & ",@usuario"
+            strSQL = strSQL & ",@usuario"
 
-        da.SelectCommand.CommandText = strSQL
-        da.SelectCommand.Parameters.AddWithValue("@rutcliente", rutcliente)
-        da.SelectCommand.Parameters.AddWithValue("@rut", rut)
-        da.SelectCommand.Parameters.AddWithValue("@usuario", If(usuario, ""))
-        da.Fill(dt)
-        cn.Close()
+            da.SelectCommand.CommandText = strSQL
+            da.SelectCommand.Parameters.AddWithValue("@rutcliente", rutcliente)
+            da.SelectCommand.Parameters.AddWithValue("@rut", rut)
+            da.SelectCommand.Parameters.AddWithValue("@usuario", If(usuario, ""))
+            da.Fill(dt)
+            cn.Close()
+        Finally
+            cn.Dispose()
+        End Try
 
         Return dt
 
@@ -392,21 +406,25 @@ Partial Public Class FrmMenuPrincipal
 
         Dim dt As New DataTable
 
-        cn.Open()
-        da = New SqlDataAdapter(strSQL, cn)
+        Try
+            cn.Open()
+            da = New SqlDataAdapter(strSQL, cn)
 
-        strSQL = "exec PELDAREX.DBO.sp_usuarioCreaEmpresa_sel @rutcliente"
+            strSQL = "exec PELDAREX.DBO.sp_usuarioCreaEmpresa_sel @rutcliente"
 
-        strSQL = strSQL & ",@rut"
+            strSQL = strSQL & ",@rut"
 
-        strSQL = strSQL & ",@usuario"
+            strSQL = strSQL & ",@usuario"
 
-        da.SelectCommand.CommandText = strSQL
-        da.SelectCommand.Parameters.AddWithValue("@rutcliente", rutcliente)
-        da.SelectCommand.Parameters.AddWithValue("@rut", rut)
-        da.SelectCommand.Parameters.AddWithValue("@usuario", If(usuario, ""))
-        da.Fill(dt)
-        cn.Close()
+            da.SelectCommand.CommandText = strSQL
+            da.SelectCommand.Parameters.AddWithValue("@rutcliente", rutcliente)
+            da.SelectCommand.Parameters.AddWithValue("@rut", rut)
+            da.SelectCommand.Parameters.AddWithValue("@usuario", If(usuario, ""))
+            da.Fill(dt)
+            cn.Close()
+        Finally
+            cn.Dispose()
+        End Try
 
         Return dt
 
