@@ -34,6 +34,8 @@ Partial Public Class FrmMenuPrincipal
             End If
         Catch ex As Exception
             MdlVariables.Log(MdlVariables.dirdellog, String.Format("ERROR– ‘{0}’", "Problemas al Grabar archivo " & Me.ProductName), ex.StackTrace, True, MessageBoxIcon.Information, "Cuadro de Mensaje", True)
+        Finally
+            cnSQL.Dispose()
         End Try
 
     End Sub
@@ -47,14 +49,19 @@ Partial Public Class FrmMenuPrincipal
                 arch, _
                 IO.FileMode.OpenOrCreate, _
                 IO.FileAccess.ReadWrite)
-        img.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
-        fs.Position = 0
-        Dim tamanno As Integer
-        tamanno = fs.Length
-        Dim bytImagen(tamanno - 1) As Byte
-        fs.Read(bytImagen, 0, tamanno)
-        fs.Close()
-        Return bytImagen
+        Try
+            img.Save(fs, System.Drawing.Imaging.ImageFormat.Png)
+            fs.Position = 0
+            Dim tamanno As Integer
+            tamanno = fs.Length
+            Dim bytImagen(tamanno - 1) As Byte
+            fs.Read(bytImagen, 0, tamanno)
+            fs.Close()
+            Return bytImagen
+        Finally
+            fs.Dispose()
+            IO.File.Delete(arch)
+        End Try
     End Function
 
     ' administracion usuarios
@@ -100,7 +107,7 @@ Partial Public Class FrmMenuPrincipal
                 End If
                 If txtContraseñaUsuarioNuevoRep.Text = "" Then
                     devcomp.MessageBoxEx.Show("Ingrese Repetir contraseña", "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    txtContraseñaUsuarioNuevo.Select()
+                    txtContraseñaUsuarioNuevoRep.Select()
                     ok = False
                     Return ok
                 End If
@@ -125,7 +132,7 @@ Partial Public Class FrmMenuPrincipal
                 elUsuario.rutcliente = MdlVariables.rutconexion
                 Dim idUsuarioAdmin As Integer = ObtenerIdUsuario(MdlVariables.login_id, elUsuario.idContrato)
                 Dim claveAdmin As String = ObtenerClaveUsuario(idUsuarioAdmin)
-                If txtContraseñaUsuarioAdmin.Text <> claveAdmin Then
+                If idUsuarioAdmin = -1 OrElse claveAdmin = "NO_EXISTE" OrElse txtContraseñaUsuarioAdmin.Text <> claveAdmin Then
                     If logedit Then
                         devcomp.MessageBoxEx.Show(String.Format("Contraseña Usuario {0} Incorrecta", MdlVariables.login_id), "Alerta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Else
@@ -304,6 +311,7 @@ Partial Public Class FrmMenuPrincipal
 
         dadSQL.SelectCommand.CommandText = sSQL
         dadSQL.Fill(dtsSQL, "dataGrid")
+        cnSQL.Close()
 
         For Each fila In dtsSQL.Tables("dataGrid").Rows
             RowIndex = dgvEmpresasUsuario.Rows.Add()
@@ -339,6 +347,7 @@ Partial Public Class FrmMenuPrincipal
         dadSQL.SelectCommand.Parameters.AddWithValue("@usuario", txtUsuarioEmpresa.Text)
         dadSQL.SelectCommand.CommandText = ArrEmpresasPermisos
         dadSQL.Fill(dtsSQL, "dataGrid")
+        cnSQL.Close()
         For Each fila In dtsSQL.Tables("dataGrid").Rows
             For Each row As DataGridViewRow In dgvEmpresasUsuario.Rows
                 If fila.Item("rut") = row.Cells(ColumnRut.Index).Value Then
