@@ -49,8 +49,8 @@ Partial Public Class FrmMenuPrincipal
     ''' which only stores the company when one is selected.
     ''' </summary>
     Private Function GuardaEmpresa()
+        Dim key As Microsoft.Win32.RegistryKey = Nothing
         Try
-            Dim key As Microsoft.Win32.RegistryKey
             key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Peldarex One\Default")
             key.SetValue("Peldarex_Empresa", cmbEmpresas.SelectedValue)
             key.SetValue("Peldarex_Empresa_nombre", Me.txtEmpresaUsuario.Text)
@@ -64,6 +64,8 @@ Partial Public Class FrmMenuPrincipal
             End If
             My.Settings.Save()
             My.Settings.Reload()
+        Finally
+            If key IsNot Nothing Then key.Close()
         End Try
     End Function
 
@@ -138,6 +140,8 @@ Partial Public Class FrmMenuPrincipal
             CargarCmbEmpresasPorUsuario = True
         Catch ex As Exception
             MessageBox.Show("El usuario no tiene empresa asociadas. " & ex.Message)
+        Finally
+            cn.Dispose()
         End Try
     End Function
 
@@ -237,6 +241,8 @@ Partial Public Class FrmMenuPrincipal
             ' Errors are logged and not rethrown, so a failed avatar save does not stop the
             ' caller.
             Log(dirdellog, String.Format("ERROR– ‘{0}’", "Problemas al Grabar archivo " & ProductName), ex.StackTrace, True, MessageBoxIcon.Information, "Cuadro de Mensaje", True)
+        Finally
+            cn.Dispose()
         End Try
 
 
