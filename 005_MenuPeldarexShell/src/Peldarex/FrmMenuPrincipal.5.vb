@@ -105,6 +105,8 @@ Partial Public Class FrmMenuPrincipal
                         End If
 
                 End Select
+            Else
+                Exit Sub
             End If
             '-----------------------------
             Dim nomSistemaOriginal = str
@@ -363,7 +365,8 @@ Partial Public Class FrmMenuPrincipal
         End If
 
         Dim Reg = Registry.LocalMachine.OpenSubKey(Sistema)
-        Dim sr = Registry.LocalMachine.OpenSubKey("SOFTWARE").OpenSubKey("Alremex Ltda.")
+        Dim swKey = Registry.LocalMachine.OpenSubKey("SOFTWARE")
+        Dim sr = swKey.OpenSubKey("Alremex Ltda.")
 
         For Each ElemReg As String In Reg.GetSubKeyNames()
             Dim sbk As RegistryKey
@@ -429,7 +432,11 @@ Partial Public Class FrmMenuPrincipal
                     End Select
                 End If
             End If
+            sbk.Close()
         Next
+        Reg.Close()
+        sr?.Close()
+        swKey.Close()
 
         ' Guardar en cache para futuras ejecuciones
         MdlCacheSistemas.GuardarCache(entradaCache)
