@@ -24,7 +24,7 @@ Namespace Peldarex
         ''' </summary>
         Private Sub generaGrillaFactores()
             Dim strSQL As String
-            Dim cnxLocal As New SqlClient.SqlConnection(StrCon)
+            Using cnxLocal As New SqlClient.SqlConnection(StrCon)
 
             cnxLocal.Open()
             'busca los factores
@@ -65,6 +65,7 @@ Namespace Peldarex
                     End With
                 Next rowFila
             End If
+            End Using
         End Sub
 
         ''' <summary>
@@ -73,7 +74,7 @@ Namespace Peldarex
         ''' </summary>
         Private Sub generaGrillaTramos()
             Dim strSQL As String
-            Dim cnxLocal As New SqlClient.SqlConnection(StrCon)
+            Using cnxLocal As New SqlClient.SqlConnection(StrCon)
 
             cnxLocal.Open()
             strSQL = "PELDAREX.DBO.sp_remTramosCarga "
@@ -125,6 +126,7 @@ Namespace Peldarex
                 Next rowFila
             End If
             gridOK = True
+            End Using
         End Sub
 
         ''' <summary>
@@ -133,7 +135,7 @@ Namespace Peldarex
         ''' </summary>
         Private Sub generaGrillaCargaFamiliar()
             Dim strSQL As String
-            Dim cnxLocal As New SqlClient.SqlConnection(StrCon)
+            Using cnxLocal As New SqlClient.SqlConnection(StrCon)
 
             cnxLocal.Open()
             strSQL = "PELDAREX.DBO.sp_remCargaFamiliarCarga "
@@ -173,6 +175,7 @@ Namespace Peldarex
                 Next rowFila
             End If
             gridOK = True
+            End Using
         End Sub
 
         ''' <summary>
@@ -181,7 +184,7 @@ Namespace Peldarex
         ''' </summary>
         Private Sub generaGrillaPrevisiones()
             Dim strSQL As String
-            Dim cnxLocal As New SqlClient.SqlConnection(StrCon)
+            Using cnxLocal As New SqlClient.SqlConnection(StrCon)
 
             cnxLocal.Open()
             strSQL = "PELDAREX.DBO.sp_remCargaPrevisiones "
@@ -263,6 +266,7 @@ Namespace Peldarex
                     Next rowFila
                 End If
             End If
+            End Using
         End Sub
 
         ''' <summary>
@@ -271,7 +275,7 @@ Namespace Peldarex
         ''' </summary>
         Private Sub generaGrillaIsapres()
             Dim strSQL As String
-            Dim cnxLocal As New SqlClient.SqlConnection(StrCon)
+            Using cnxLocal As New SqlClient.SqlConnection(StrCon)
 
             cnxLocal.Open()
             'busca las isapres
@@ -349,6 +353,7 @@ Namespace Peldarex
                     Next rowFila
                 End If
             End If
+            End Using
         End Sub
 
         ''' <summary>
