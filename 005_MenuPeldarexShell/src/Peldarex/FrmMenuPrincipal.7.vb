@@ -30,7 +30,11 @@ Partial Public Class FrmMenuPrincipal
         ' With no login the filter becomes usuario = '', so only rows with an empty user match.
         da.SelectCommand.Parameters.AddWithValue("@usuario", If(login_id, ""))
         Dim ds As New DataSet
-        da.Fill(ds)
+        Try
+            da.Fill(ds)
+        Finally
+            cnx.Close()
+        End Try
         ' Clearing before refilling keeps each periodic refresh from appending duplicate rows.
         dgvConexiones.Rows.Clear()
 
@@ -67,9 +71,9 @@ Partial Public Class FrmMenuPrincipal
         ' Cells are looked up by column name here but by index elsewhere. The grid's column Names
         ' must stay "columnHoraConectado" and "columnTiempoConectado".
         For Each fila As DataGridViewRow In dgvConexiones.Rows
-            ' Only the stored time text is parsed, so the date becomes today's. A connection made
-            ' on an earlier day is timed as if it were made today at that hour.
-            Dim fechaHoraConectado As Date = Date.Parse(fila.Cells("columnHoraConectado").Value.ToString)
+            ' The stored date and time texts are parsed together, so a connection made on an
+            ' earlier day is timed from that day.
+            Dim fechaHoraConectado As Date = Date.Parse(fila.Cells(columnFecha.Index).Value.ToString & " " & fila.Cells("columnHoraConectado").Value.ToString)
             Dim tiempo As TimeSpan = Date.Now - fechaHoraConectado
             ' The "hh" format shows only the hours part of the span, from 0 to 23. Whole days are
             ' not shown.
@@ -278,7 +282,7 @@ Partial Public Class FrmMenuPrincipal
     Private Function guardaFactores() As Boolean
         Dim b As Boolean = False
         Try
-            Dim cnx As New SqlConnection(strCon)
+            Using cnx As New SqlConnection(strCon)
             cnx.Open()
             Dim strSql As String = ""
             Dim cmd As SqlCommand
@@ -337,6 +341,7 @@ Partial Public Class FrmMenuPrincipal
 
 
             b = True
+            End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
         End Try
@@ -346,7 +351,7 @@ Partial Public Class FrmMenuPrincipal
     Private Function guardaTramos() As Boolean
         Dim b As Boolean = False
         Try
-            Dim cnx As New SqlConnection(strCon)
+            Using cnx As New SqlConnection(strCon)
             cnx.Open()
             Dim strSql As String = ""
             Dim cmd As SqlCommand
@@ -405,6 +410,7 @@ Partial Public Class FrmMenuPrincipal
 
 
             b = True
+            End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
         End Try
@@ -414,7 +420,7 @@ Partial Public Class FrmMenuPrincipal
     Private Function guardaAsignacionFamiliar() As Boolean
         Dim b As Boolean = False
         Try
-            Dim cnx As New SqlConnection(strCon)
+            Using cnx As New SqlConnection(strCon)
             cnx.Open()
             Dim strSql As String = ""
             Dim cmd As SqlCommand
@@ -471,6 +477,7 @@ Partial Public Class FrmMenuPrincipal
 
 
             b = True
+            End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
         End Try
@@ -480,7 +487,7 @@ Partial Public Class FrmMenuPrincipal
     Private Function guardaAFP() As Boolean
         Dim b As Boolean = False
         Try
-            Dim cnx As New SqlConnection(strCon)
+            Using cnx As New SqlConnection(strCon)
             cnx.Open()
             Dim strSql As String = ""
             Dim cmd As SqlCommand
@@ -539,6 +546,7 @@ Partial Public Class FrmMenuPrincipal
 
 
             b = True
+            End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
         End Try
