@@ -12,8 +12,7 @@ Partial Public Class FrmMenuPrincipal
     Private Function guardaIsapres() As Boolean
         guardaIsapres = False
         Try
-            Dim cnn1 As SqlClient.SqlConnection
-            cnn1 = New SqlClient.SqlConnection(StrCon)
+            Using cnn1 As New SqlClient.SqlConnection(StrCon)
             cnn1.Open()
 
             Dim consulta As String
@@ -66,9 +65,7 @@ Partial Public Class FrmMenuPrincipal
                     comando.ExecuteScalar()
                 End If
             Next
-
-            comando.CommandText = consulta
-            comando.ExecuteScalar()
+            End Using
 
             guardaIsapres = True
         Catch ex As Exception
@@ -410,7 +407,7 @@ Partial Public Class FrmMenuPrincipal
         End If
     End Function
     ''' <summary>
-    ''' A phone number is shown only when it is numeric. CInt drops leading zeros, so "0221234" is
+    ''' A phone number is shown only when it is numeric. CLng drops leading zeros, so "0221234" is
     ''' shown as "221234". When the contact cannot be read, phone and email are cleared.
     ''' </summary>
     Private Sub cmbContactosCliente_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbContactosCliente.SelectedValueChanged
@@ -420,7 +417,7 @@ Partial Public Class FrmMenuPrincipal
         If unContacto.LeerUno Then
             If unContacto.foncon1 <> "" Then
                 If IsNumeric(unContacto.foncon1) Then
-                    txtTelefonoCliente.Text = CInt(unContacto.foncon1)
+                    txtTelefonoCliente.Text = CLng(unContacto.foncon1)
                 Else
                     txtTelefonoCliente.Text = Nothing
                 End If
@@ -449,7 +446,7 @@ Partial Public Class FrmMenuPrincipal
             If unContacto.LeerUno Then
                 If unContacto.foncon1 <> "" Then
                     If IsNumeric(unContacto.foncon1) Then
-                        txtTelefonoCliente.Text = CInt(unContacto.foncon1)
+                        txtTelefonoCliente.Text = CLng(unContacto.foncon1)
                     Else
                         txtTelefonoCliente.Text = Nothing
                     End If
