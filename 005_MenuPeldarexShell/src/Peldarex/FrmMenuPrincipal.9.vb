@@ -145,7 +145,7 @@ Partial Public Class FrmMenuPrincipal
     ''' after the clear.
     ''' </summary>
     Private Sub generaGrillaMisTicket()
-        Dim CnxGrilla As New System.Data.SqlClient.SqlConnection(StrConTicket)
+        Using CnxGrilla As New System.Data.SqlClient.SqlConnection(StrConTicket)
         Dim StrSQL As String
 
         Dim dr As System.Data.DataRow
@@ -188,6 +188,7 @@ Partial Public Class FrmMenuPrincipal
                 End With
             Next dr
         End If
+        End Using
     End Sub
 
 #End Region
