@@ -46,7 +46,9 @@ Module MdlCacheAvatar
                     ' or overwritten afterwards.
                     Dim datosCache() As Byte = IO.File.ReadAllBytes(rutaCache)
                     Using ms As New IO.MemoryStream(datosCache)
-                        Return Image.FromStream(ms)
+                        Using img As Image = Image.FromStream(ms)
+                            Return New Bitmap(img)
+                        End Using
                     End Using
                 Catch
                     '------------------------------
@@ -84,7 +86,9 @@ Module MdlCacheAvatar
             ' Decoding comes after the save, so bytes that are not an image are still cached. The
             ' next call fails to decode them and deletes the file.
             Using ms As New IO.MemoryStream(datos)
-                Return Image.FromStream(ms)
+                Using img As Image = Image.FromStream(ms)
+                    Return New Bitmap(img)
+                End Using
             End Using
 
         Catch
