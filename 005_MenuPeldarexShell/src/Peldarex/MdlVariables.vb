@@ -247,7 +247,7 @@ Module MdlVariables
     Public Sub Log(ByVal sPathName As String, ByVal sMsg As String, Optional ByVal sMsg2 As String = Nothing, Optional ByVal MostrarMsgBox As Boolean = False, Optional ByVal TipoDeMsgBox As MessageBoxIcon = MessageBoxIcon.Information, Optional ByVal titulo As String = "Cuadro de Mensaje", Optional ByVal info_error As Boolean = True)
         ErrorLog(sPathName, sMsg, sMsg2)
         If MostrarMsgBox = True Then
-            MessageBoxEx.Show(sMsg, titulo, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBoxEx.Show(sMsg, titulo, MessageBoxButtons.OK, TipoDeMsgBox)
         End If
         If informar_errores = True And info_error = True Then
             ' Lets pending UI messages, including the box just closed, be processed before
