@@ -670,9 +670,10 @@ Public Class Registro
             sql += " )"
         End If
 
-        _bd.EjecutarSQL(sql)
-        _isondatabase = True
-        Grabar_Sucursal = True
+        If _bd.EjecutarSQL(sql) Then
+            _isondatabase = True
+            Grabar_Sucursal = True
+        End If
 
     End Function
 
@@ -692,7 +693,7 @@ Public Class Registro
             sql += "       ,foncon = '" & EscaparComillas(_foncon) & "'"
             sql += "       ,faxcon = '" & EscaparComillas(_faxcon) & "'"
             sql += "       ,coment = '" & EscaparComillas(_coment) & "'"
-            sql += " WHERE  codcon = 1"
+            sql += " WHERE  codcon = '" & EscaparComillas(_codcon) & "'"
         Else
             sql = " INSERT INTO PriContactos ( codcon"
             sql += "       ,codsuc "
@@ -714,9 +715,10 @@ Public Class Registro
             sql += ")"
         End If
 
-        _bd.EjecutarSQL(sql)
-        _isondatabase = True
-        Grabar_Contacto = True
+        If _bd.EjecutarSQL(sql) Then
+            _isondatabase = True
+            Grabar_Contacto = True
+        End If
     End Function
 
     'SUCURSALES
@@ -734,7 +736,7 @@ Public Class Registro
 
             Borrar_Sucursal = True
         End If
-        _isondatabase = True
+        _isondatabase = False
 
     End Function
 
@@ -758,11 +760,12 @@ Public Class Registro
 
         Dim rs As SqlClient.SqlDataReader
         rs = _bd.obtenerDatos(strSQL)
-        If IsDBNull(rs) Then
+        If IsNothing(rs) Then
             Exit Function
         End If
         If rs.Read Then
             If Not IsDBNull(rs("comuna")) Then comuna = rs("comuna")
+            leer_comuna = True
         End If
         rs.Close()
     End Function
@@ -773,7 +776,7 @@ Public Class Registro
 
         Dim rs As SqlClient.SqlDataReader
         rs = _bd.obtenerDatos(strsql)
-        If IsDBNull(rs) Then
+        If IsNothing(rs) Then
             Return region
         End If
         If rs.Read Then
