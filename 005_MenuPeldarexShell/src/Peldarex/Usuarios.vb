@@ -101,7 +101,7 @@ Public Class Usuarios
             sql += " ,cobrador = '" & EscaparComillas(_codcobrador) & "'"
             sql += " WHERE   login  = '" & EscaparComillas(usuario) & "'"
         Else
-            sql = " INSERT INTO usuario(login"
+            sql = " INSERT INTO priParametrosUsuario(login"
             sql += "                     ,sucursal"
             sql += "                     ,vendedor"
             sql += "                     ,bodega"
