@@ -177,6 +177,8 @@ Public Class ConfiguracionTests
             Dim segunda As Integer = primera + 1
             textos = CrearEmpresa(f, segunda)
             Assert.Contains(textos, Function(t) t.Contains("limite de cantidad de empresas"))
+            ' El rechazo vuelve a poner en marcha el refresco de conexiones que detuvo el guardado.
+            Assert.True(DirectCast(GetType(FrmMenuPrincipal).GetField("timerRefresh", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Timer).Enabled)
             Assert.Equal(0, CInt(Valor("AutoServicio", "SELECT COUNT(*) FROM ContratosEmpresas WHERE numeroLegal = @p0", segunda.ToString)))
             Assert.Equal(0, CInt(Valor("master", "SELECT COUNT(*) FROM sys.databases WHERE name = @p0", "PELDAREX_" & segunda)))
         Finally
@@ -407,6 +409,7 @@ Public Class ConfiguracionTests
         Ejecutar("PELDAREX_00000000", "INSERT INTO conCtacte (rutcte, tipo, nomcte) VALUES (@p0, 1, 'CLIENTE DE PRUEBA')", a.RutCliente)
         Ejecutar("PELDAREX_00000000", "INSERT INTO ConSucursales (rutcte, codsuc, nomsuc) VALUES (@p0, 1, 'CASA MATRIZ')", a.RutCliente)
         Ejecutar("PELDAREX_00000000", "INSERT INTO conContactos (rutcte, codsuc, codcon, nomcon, emacon, foncon1) VALUES (@p0, 1, 7, 'JUANA', 'juana@cliente.cl', '221234')", a.RutCliente)
+        Ejecutar("PELDAREX_00000000", "INSERT INTO conContactos (rutcte, codsuc, codcon, nomcon, emacon, foncon1) VALUES (@p0, 1, 8, 'PEDRO', 'pedro@cliente.cl', '56221234567')", a.RutCliente)
         Dim f = Entrar(a, configurar:=False)
         Try
             ' Ingreso tradicional: sin token OBUS (otra prueba pudo dejar uno en la variable global).
@@ -414,6 +417,9 @@ Public Class ConfiguracionTests
             Assert.Empty(Mensajes(Sub() f.btnAyuda.PerformClick()))
             Assert.Same(f.PageTicket, f.PageSlider1.SelectedPage)
             Assert.Equal("CLIENTE DE PRUEBA", f.txtNomCliente.Text)
+            ' Un fono con prefijo de país no cabe en un Integer.
+            f.cmbContactosCliente.SelectedValue = 8
+            Assert.Equal("56221234567", f.txtTelefonoCliente.Text)
             f.cmbContactosCliente.SelectedValue = 7
             Assert.Equal("juana@cliente.cl", f.txtEmailCliente.Text)
             Dim comentario = "No imprime facturas desde ayer en la sucursal " & Numero(1000, 9999)
