@@ -283,64 +283,64 @@ Partial Public Class FrmMenuPrincipal
         Dim b As Boolean = False
         Try
             Using cnx As New SqlConnection(strCon)
-            cnx.Open()
-            Dim strSql As String = ""
-            Dim cmd As SqlCommand
-            cmd = cnx.CreateCommand
-            cmd.Connection = cnx
-            Dim linea As Long = 0
+                cnx.Open()
+                Dim strSql As String = ""
+                Dim cmd As SqlCommand
+                cmd = cnx.CreateCommand
+                cmd.Connection = cnx
+                Dim linea As Long = 0
 
-            For Each fila As DataGridViewRow In dgvFactores.Rows
-                If Not fila.IsNewRow Then
-                    ' Insert-or-update is keyed on periodo, mes and codigo. An existing row only
-                    ' gets valor and the audit fields changed, so descripcion and tipodato keep
-                    ' the values from the first insert.
-                    strSql = "   IF NOT EXISTS (SELECT codigo FROM PELDAREX.DBO.remFactores WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo)"
-                    strSql &= "  BEGIN "
-                    strSql &= "  INSERT INTO PELDAREX.DBO.remFactores"
-                    strSql &= "  (periodo,mes,codigo,descripcion,tipodato,valor,loging,fecing,logmod,fecmod)"
-                    strSql &= "   VALUES"
-                    strSql &= "  (@periodo,@mes,@codigo,@descripcion,@tipodato,@valor,@login,GETDATE(),@login,GETDATE())"
-                    strSql &= "  END"
-                    strSql &= "  ELSE"
-                    strSql &= "  BEGIN"
-                    strSql &= "  UPDATE PELDAREX.DBO.remFactores"
-                    strSql &= "  SET valor = @valor"
-                    strSql &= "  ,logmod = @login"
-                    strSql &= "  ,fecmod = GETDATE()"
-                    strSql &= "  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo"
-                    strSql &= "  END"
+                For Each fila As DataGridViewRow In dgvFactores.Rows
+                    If Not fila.IsNewRow Then
+                        ' Insert-or-update is keyed on periodo, mes and codigo. An existing row only
+                        ' gets valor and the audit fields changed, so descripcion and tipodato keep
+                        ' the values from the first insert.
+                        strSql = "   IF NOT EXISTS (SELECT codigo FROM PELDAREX.DBO.remFactores WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo)"
+                        strSql &= "  BEGIN "
+                        strSql &= "  INSERT INTO PELDAREX.DBO.remFactores"
+                        strSql &= "  (periodo,mes,codigo,descripcion,tipodato,valor,loging,fecing,logmod,fecmod)"
+                        strSql &= "   VALUES"
+                        strSql &= "  (@periodo,@mes,@codigo,@descripcion,@tipodato,@valor,@login,GETDATE(),@login,GETDATE())"
+                        strSql &= "  END"
+                        strSql &= "  ELSE"
+                        strSql &= "  BEGIN"
+                        strSql &= "  UPDATE PELDAREX.DBO.remFactores"
+                        strSql &= "  SET valor = @valor"
+                        strSql &= "  ,logmod = @login"
+                        strSql &= "  ,fecmod = GETDATE()"
+                        strSql &= "  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo"
+                        strSql &= "  END"
 
-                    cmd.CommandText = strSql
-                    ' The command is reused for every row, so the previous row's parameters must
-                    ' be cleared. Otherwise adding the same names again makes the command fail.
-                    cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
-                    ' Months are 1 to 12, taken from the combo position with January at index 0.
-                    ' No selection gives -1 + 1 = 0.
-                    cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
-                    cmd.Parameters.AddWithValue("@codigo", fila.Cells(columnFactorCodigo.Index).Value)
-                    cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnFactorDescripcion.Index).Value)
-                    ' The value is sent as text with a comma as the decimal separator, so "12.5"
-                    ' is sent as "12,5". The other saves pass CDec numbers instead.
-                    cmd.Parameters.AddWithValue("@valor", fila.Cells(columnFactorValor.Index).Value.ToString.Replace(".", ","))
-                    cmd.Parameters.AddWithValue("@tipodato", 1)
-                    cmd.Parameters.AddWithValue("@login", login_id)
+                        cmd.CommandText = strSql
+                        ' The command is reused for every row, so the previous row's parameters must
+                        ' be cleared. Otherwise adding the same names again makes the command fail.
+                        cmd.Parameters.Clear()
+                        cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
+                        ' Months are 1 to 12, taken from the combo position with January at index 0.
+                        ' No selection gives -1 + 1 = 0.
+                        cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
+                        cmd.Parameters.AddWithValue("@codigo", fila.Cells(columnFactorCodigo.Index).Value)
+                        cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnFactorDescripcion.Index).Value)
+                        ' The value is sent as text with a comma as the decimal separator, so "12.5"
+                        ' is sent as "12,5". The other saves pass CDec numbers instead.
+                        cmd.Parameters.AddWithValue("@valor", fila.Cells(columnFactorValor.Index).Value.ToString.Replace(".", ","))
+                        cmd.Parameters.AddWithValue("@tipodato", 1)
+                        cmd.Parameters.AddWithValue("@login", login_id)
 
-                    cmd.CommandText = strSql
-                    cmd.ExecuteScalar()
-
-
-
-                End If
-            Next
+                        cmd.CommandText = strSql
+                        cmd.ExecuteScalar()
 
 
-            cmd.CommandText = strSql
-            cmd.ExecuteScalar()
+
+                    End If
+                Next
 
 
-            b = True
+                cmd.CommandText = strSql
+                cmd.ExecuteScalar()
+
+
+                b = True
             End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
@@ -352,64 +352,64 @@ Partial Public Class FrmMenuPrincipal
         Dim b As Boolean = False
         Try
             Using cnx As New SqlConnection(strCon)
-            cnx.Open()
-            Dim strSql As String = ""
-            Dim cmd As SqlCommand
-            cmd = cnx.CreateCommand
-            cmd.Connection = cnx
-            Dim linea As Long = 0
+                cnx.Open()
+                Dim strSql As String = ""
+                Dim cmd As SqlCommand
+                cmd = cnx.CreateCommand
+                cmd.Connection = cnx
+                Dim linea As Long = 0
 
-            For Each fila As DataGridViewRow In dgvTramos.Rows
-                If Not fila.IsNewRow Then
-                    ' Tax brackets and family-allowance brackets share remTramos and are told
-                    ' apart by tipo. Tax brackets use tipo 1, family allowance uses tipo 2.
-                    ' valor_desde is never stored because it is rebuilt from the previous row's
-                    ' valor_hasta.
-                    strSql = "   IF NOT EXISTS (SELECT codigo FROM PELDAREX.DBO.remTramos WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo and tipo=@tipo)"
-                    strSql &= "  BEGIN "
-                    strSql &= "  INSERT INTO PELDAREX.DBO.remTramos"
-                    strSql &= "  (periodo,mes,tipo,codigo,descripcion,valor_hasta,factor,rebaja,loging,fecing,logmod,fecmod)"
-                    strSql &= "   VALUES"
-                    strSql &= "  (@periodo,@mes,@tipo,@codigo,@descripcion,@valorHasta,@factor,@rebaja,@login,GETDATE(),@login,GETDATE())"
-                    strSql &= "  END"
-                    strSql &= "  ELSE"
-                    strSql &= "  BEGIN"
-                    strSql &= "  UPDATE PELDAREX.DBO.remTramos"
-                    strSql &= "  SET valor_hasta = @valorHasta"
-                    strSql &= "  ,factor = @factor"
-                    strSql &= "  ,rebaja = @rebaja"
-                    strSql &= "  ,logmod = @login"
-                    strSql &= "  ,fecmod = GETDATE()"
-                    strSql &= "  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo AND tipo=@tipo"
-                    strSql &= "  END"
+                For Each fila As DataGridViewRow In dgvTramos.Rows
+                    If Not fila.IsNewRow Then
+                        ' Tax brackets and family-allowance brackets share remTramos and are told
+                        ' apart by tipo. Tax brackets use tipo 1, family allowance uses tipo 2.
+                        ' valor_desde is never stored because it is rebuilt from the previous row's
+                        ' valor_hasta.
+                        strSql = "   IF NOT EXISTS (SELECT codigo FROM PELDAREX.DBO.remTramos WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo and tipo=@tipo)"
+                        strSql &= "  BEGIN "
+                        strSql &= "  INSERT INTO PELDAREX.DBO.remTramos"
+                        strSql &= "  (periodo,mes,tipo,codigo,descripcion,valor_hasta,factor,rebaja,loging,fecing,logmod,fecmod)"
+                        strSql &= "   VALUES"
+                        strSql &= "  (@periodo,@mes,@tipo,@codigo,@descripcion,@valorHasta,@factor,@rebaja,@login,GETDATE(),@login,GETDATE())"
+                        strSql &= "  END"
+                        strSql &= "  ELSE"
+                        strSql &= "  BEGIN"
+                        strSql &= "  UPDATE PELDAREX.DBO.remTramos"
+                        strSql &= "  SET valor_hasta = @valorHasta"
+                        strSql &= "  ,factor = @factor"
+                        strSql &= "  ,rebaja = @rebaja"
+                        strSql &= "  ,logmod = @login"
+                        strSql &= "  ,fecmod = GETDATE()"
+                        strSql &= "  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo AND tipo=@tipo"
+                        strSql &= "  END"
 
-                    cmd.CommandText = strSql
-                    cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
-                    cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
-                    cmd.Parameters.AddWithValue("@tipo", 1)
-                    cmd.Parameters.AddWithValue("@codigo", fila.Cells(columnTramoCodigo.Index).Value)
-                    cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnTramoDescripcion.Index).Value)
-                    ' CDec throws on an empty or non-numeric cell. The catch then returns False,
-                    ' but rows saved earlier in this loop stay written.
-                    cmd.Parameters.AddWithValue("@valorHasta", CDec(fila.Cells(columnTramoHastaUtm.Index).Value))
-                    cmd.Parameters.AddWithValue("@factor", CDec(fila.Cells(columnTramofactor.Index).Value))
-                    cmd.Parameters.AddWithValue("@rebaja", CDec(fila.Cells(columnTramoRebajaUtm.Index).Value))
-                    cmd.Parameters.AddWithValue("@login", login_id)
+                        cmd.CommandText = strSql
+                        cmd.Parameters.Clear()
+                        cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
+                        cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
+                        cmd.Parameters.AddWithValue("@tipo", 1)
+                        cmd.Parameters.AddWithValue("@codigo", fila.Cells(columnTramoCodigo.Index).Value)
+                        cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnTramoDescripcion.Index).Value)
+                        ' CDec throws on an empty or non-numeric cell. The catch then returns False,
+                        ' but rows saved earlier in this loop stay written.
+                        cmd.Parameters.AddWithValue("@valorHasta", CDec(fila.Cells(columnTramoHastaUtm.Index).Value))
+                        cmd.Parameters.AddWithValue("@factor", CDec(fila.Cells(columnTramofactor.Index).Value))
+                        cmd.Parameters.AddWithValue("@rebaja", CDec(fila.Cells(columnTramoRebajaUtm.Index).Value))
+                        cmd.Parameters.AddWithValue("@login", login_id)
 
-                    cmd.CommandText = strSql
-                    cmd.ExecuteScalar()
-
-
-                End If
-            Next
+                        cmd.CommandText = strSql
+                        cmd.ExecuteScalar()
 
 
-            cmd.CommandText = strSql
-            cmd.ExecuteScalar()
+                    End If
+                Next
 
 
-            b = True
+                cmd.CommandText = strSql
+                cmd.ExecuteScalar()
+
+
+                b = True
             End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
@@ -421,62 +421,62 @@ Partial Public Class FrmMenuPrincipal
         Dim b As Boolean = False
         Try
             Using cnx As New SqlConnection(strCon)
-            cnx.Open()
-            Dim strSql As String = ""
-            Dim cmd As SqlCommand
-            cmd = cnx.CreateCommand
-            cmd.Connection = cnx
-            Dim linea As Long = 0
+                cnx.Open()
+                Dim strSql As String = ""
+                Dim cmd As SqlCommand
+                cmd = cnx.CreateCommand
+                cmd.Connection = cnx
+                Dim linea As Long = 0
 
-            For Each fila As DataGridViewRow In dgvCargaFamiliar.Rows
-                If Not fila.IsNewRow Then
-                    ' An existing row only gets valor_hasta, factor, rebaja and the audit fields
-                    ' changed. descripcion is written only on insert.
-                    strSql = "   IF NOT EXISTS (SELECT codigo FROM PELDAREX.DBO.remTramos WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo and tipo=@tipo)"
-                    strSql &= "  BEGIN "
-                    strSql &= "  INSERT INTO PELDAREX.DBO.remTramos"
-                    strSql &= "  (periodo,mes,tipo,codigo,descripcion,valor_hasta,factor,rebaja,loging,fecing,logmod,fecmod)"
-                    strSql &= "   VALUES"
-                    strSql &= "  (@periodo,@mes,@tipo,@codigo,@descripcion,@valorHasta,@factor,@rebaja,@login,GETDATE(),@login,GETDATE())"
-                    strSql &= "  END"
-                    strSql &= "  ELSE"
-                    strSql &= "  BEGIN"
-                    strSql &= "  UPDATE PELDAREX.DBO.remTramos"
-                    strSql &= "  SET valor_hasta = @valorHasta"
-                    strSql &= "  ,factor = @factor"
-                    strSql &= "  ,rebaja = @rebaja"
-                    strSql &= "  ,logmod = @login"
-                    strSql &= "  ,fecmod = GETDATE()"
-                    strSql &= "  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo AND tipo=@tipo"
-                    strSql &= "  END"
+                For Each fila As DataGridViewRow In dgvCargaFamiliar.Rows
+                    If Not fila.IsNewRow Then
+                        ' An existing row only gets valor_hasta, factor, rebaja and the audit fields
+                        ' changed. descripcion is written only on insert.
+                        strSql = "   IF NOT EXISTS (SELECT codigo FROM PELDAREX.DBO.remTramos WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo and tipo=@tipo)"
+                        strSql &= "  BEGIN "
+                        strSql &= "  INSERT INTO PELDAREX.DBO.remTramos"
+                        strSql &= "  (periodo,mes,tipo,codigo,descripcion,valor_hasta,factor,rebaja,loging,fecing,logmod,fecmod)"
+                        strSql &= "   VALUES"
+                        strSql &= "  (@periodo,@mes,@tipo,@codigo,@descripcion,@valorHasta,@factor,@rebaja,@login,GETDATE(),@login,GETDATE())"
+                        strSql &= "  END"
+                        strSql &= "  ELSE"
+                        strSql &= "  BEGIN"
+                        strSql &= "  UPDATE PELDAREX.DBO.remTramos"
+                        strSql &= "  SET valor_hasta = @valorHasta"
+                        strSql &= "  ,factor = @factor"
+                        strSql &= "  ,rebaja = @rebaja"
+                        strSql &= "  ,logmod = @login"
+                        strSql &= "  ,fecmod = GETDATE()"
+                        strSql &= "  WHERE periodo=@periodo AND mes=@mes AND codigo=@codigo AND tipo=@tipo"
+                        strSql &= "  END"
 
-                    cmd.CommandText = strSql
-                    cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
-                    cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
-                    cmd.Parameters.AddWithValue("@tipo", 2)
-                    cmd.Parameters.AddWithValue("@codigo", fila.Cells(columnCargaFamCodigo.Index).Value)
-                    cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnCargaFamDescripcion.Index).Value)
-                    cmd.Parameters.AddWithValue("@valorHasta", CDec(fila.Cells(columnCargaFamHastaUTM.Index).Value))
-                    ' For family allowance the grid's "rebaja" column is stored in the factor
-                    ' column, and rebaja is always stored as 0.
-                    cmd.Parameters.AddWithValue("@factor", CDec(fila.Cells(columnCargaFamRebajaUTM.Index).Value))
-                    cmd.Parameters.AddWithValue("@rebaja", 0)
-                    cmd.Parameters.AddWithValue("@login", login_id)
+                        cmd.CommandText = strSql
+                        cmd.Parameters.Clear()
+                        cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
+                        cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
+                        cmd.Parameters.AddWithValue("@tipo", 2)
+                        cmd.Parameters.AddWithValue("@codigo", fila.Cells(columnCargaFamCodigo.Index).Value)
+                        cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnCargaFamDescripcion.Index).Value)
+                        cmd.Parameters.AddWithValue("@valorHasta", CDec(fila.Cells(columnCargaFamHastaUTM.Index).Value))
+                        ' For family allowance the grid's "rebaja" column is stored in the factor
+                        ' column, and rebaja is always stored as 0.
+                        cmd.Parameters.AddWithValue("@factor", CDec(fila.Cells(columnCargaFamRebajaUTM.Index).Value))
+                        cmd.Parameters.AddWithValue("@rebaja", 0)
+                        cmd.Parameters.AddWithValue("@login", login_id)
 
-                    cmd.CommandText = strSql
-                    cmd.ExecuteScalar()
-
-
-                End If
-            Next
+                        cmd.CommandText = strSql
+                        cmd.ExecuteScalar()
 
 
-            cmd.CommandText = strSql
-            cmd.ExecuteScalar()
+                    End If
+                Next
 
 
-            b = True
+                cmd.CommandText = strSql
+                cmd.ExecuteScalar()
+
+
+                b = True
             End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")
@@ -488,64 +488,64 @@ Partial Public Class FrmMenuPrincipal
         Dim b As Boolean = False
         Try
             Using cnx As New SqlConnection(strCon)
-            cnx.Open()
-            Dim strSql As String = ""
-            Dim cmd As SqlCommand
-            cmd = cnx.CreateCommand
-            cmd.Connection = cnx
-            Dim linea As Long = 0
+                cnx.Open()
+                Dim strSql As String = ""
+                Dim cmd As SqlCommand
+                cmd = cnx.CreateCommand
+                cmd.Connection = cnx
+                Dim linea As Long = 0
 
-            For Each fila As DataGridViewRow In dgvAFP.Rows
-                If Not fila.IsNewRow Then
-                    ' The key is the pair idPrevision and idRegimen for the month, so the same
-                    ' idPrevision under another regimen is a separate row. An update changes only
-                    ' cotizacion. codPrevired, descripcion, rut and dv keep their first-insert
-                    ' values.
-                    strSql = "   IF NOT EXISTS (SELECT idPrevision FROM PELDAREX.DBO.remPrevisiones WHERE periodo=@periodo AND mes=@mes AND idPrevision=@idPrevision and idRegimen=@idRegimen)"
-                    strSql &= "  BEGIN "
-                    strSql &= "  INSERT INTO PELDAREX.DBO.remPrevisiones"
-                    strSql &= "  (periodo,mes,idPrevision,idRegimen,codPrevired,descripcion,cotizacion,rut,dv,desahucio,montoDesahucio,loging,fecing,logmod,fecmod)"
-                    strSql &= "   VALUES"
-                    strSql &= "  (@periodo,@mes,@idPrevision,@idRegimen,@codPrevired,@descripcion,@cotizacion,@rut,@dv,@desahucio,@montoDesahucio,@login,GETDATE(),@login,GETDATE())"
-                    strSql &= "  END"
-                    strSql &= "  ELSE"
-                    strSql &= "  BEGIN"
-                    strSql &= "  UPDATE PELDAREX.DBO.remPrevisiones"
-                    strSql &= "  SET cotizacion = @cotizacion"
-                    strSql &= "  ,logmod = @login"
-                    strSql &= "  ,fecmod = GETDATE()"
-                    strSql &= "  WHERE periodo=@periodo AND mes=@mes AND idPrevision=@idPrevision AND idRegimen=@idRegimen"
-                    strSql &= "  END"
+                For Each fila As DataGridViewRow In dgvAFP.Rows
+                    If Not fila.IsNewRow Then
+                        ' The key is the pair idPrevision and idRegimen for the month, so the same
+                        ' idPrevision under another regimen is a separate row. An update changes only
+                        ' cotizacion. codPrevired, descripcion, rut and dv keep their first-insert
+                        ' values.
+                        strSql = "   IF NOT EXISTS (SELECT idPrevision FROM PELDAREX.DBO.remPrevisiones WHERE periodo=@periodo AND mes=@mes AND idPrevision=@idPrevision and idRegimen=@idRegimen)"
+                        strSql &= "  BEGIN "
+                        strSql &= "  INSERT INTO PELDAREX.DBO.remPrevisiones"
+                        strSql &= "  (periodo,mes,idPrevision,idRegimen,codPrevired,descripcion,cotizacion,rut,dv,desahucio,montoDesahucio,loging,fecing,logmod,fecmod)"
+                        strSql &= "   VALUES"
+                        strSql &= "  (@periodo,@mes,@idPrevision,@idRegimen,@codPrevired,@descripcion,@cotizacion,@rut,@dv,@desahucio,@montoDesahucio,@login,GETDATE(),@login,GETDATE())"
+                        strSql &= "  END"
+                        strSql &= "  ELSE"
+                        strSql &= "  BEGIN"
+                        strSql &= "  UPDATE PELDAREX.DBO.remPrevisiones"
+                        strSql &= "  SET cotizacion = @cotizacion"
+                        strSql &= "  ,logmod = @login"
+                        strSql &= "  ,fecmod = GETDATE()"
+                        strSql &= "  WHERE periodo=@periodo AND mes=@mes AND idPrevision=@idPrevision AND idRegimen=@idRegimen"
+                        strSql &= "  END"
 
-                    cmd.CommandText = strSql
-                    cmd.Parameters.Clear()
-                    cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
-                    cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
-                    cmd.Parameters.AddWithValue("@idPrevision", fila.Cells(columnAFPidPrevision.Index).Value)
-                    cmd.Parameters.AddWithValue("@idRegimen", fila.Cells(columnAfpidRegimen.Index).Value)
-                    cmd.Parameters.AddWithValue("@codPrevired", fila.Cells(columnAfpCodPrevired.Index).Value)
-                    cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnAFPDescripcion.Index).Value)
-                    cmd.Parameters.AddWithValue("@cotizacion", CDec(fila.Cells(columnAFPCotizacion.Index).Value))
-                    cmd.Parameters.AddWithValue("@rut", fila.Cells(columnAFPRut.Index).Value)
-                    cmd.Parameters.AddWithValue("@dv", fila.Cells(columnAFPdv.Index).Value)
-                    ' desahucio and montoDesahucio are always written as 0 on insert and are never
-                    ' updated from this screen.
-                    cmd.Parameters.AddWithValue("@desahucio", 0)
-                    cmd.Parameters.AddWithValue("@montoDesahucio", 0)
-                    cmd.Parameters.AddWithValue("@login", login_id)
+                        cmd.CommandText = strSql
+                        cmd.Parameters.Clear()
+                        cmd.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
+                        cmd.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
+                        cmd.Parameters.AddWithValue("@idPrevision", fila.Cells(columnAFPidPrevision.Index).Value)
+                        cmd.Parameters.AddWithValue("@idRegimen", fila.Cells(columnAfpidRegimen.Index).Value)
+                        cmd.Parameters.AddWithValue("@codPrevired", fila.Cells(columnAfpCodPrevired.Index).Value)
+                        cmd.Parameters.AddWithValue("@descripcion", fila.Cells(columnAFPDescripcion.Index).Value)
+                        cmd.Parameters.AddWithValue("@cotizacion", CDec(fila.Cells(columnAFPCotizacion.Index).Value))
+                        cmd.Parameters.AddWithValue("@rut", fila.Cells(columnAFPRut.Index).Value)
+                        cmd.Parameters.AddWithValue("@dv", fila.Cells(columnAFPdv.Index).Value)
+                        ' desahucio and montoDesahucio are always written as 0 on insert and are never
+                        ' updated from this screen.
+                        cmd.Parameters.AddWithValue("@desahucio", 0)
+                        cmd.Parameters.AddWithValue("@montoDesahucio", 0)
+                        cmd.Parameters.AddWithValue("@login", login_id)
 
-                    cmd.CommandText = strSql
-                    cmd.ExecuteScalar()
+                        cmd.CommandText = strSql
+                        cmd.ExecuteScalar()
 
-                End If
-            Next
-
-
-            cmd.CommandText = strSql
-            cmd.ExecuteScalar()
+                    End If
+                Next
 
 
-            b = True
+                cmd.CommandText = strSql
+                cmd.ExecuteScalar()
+
+
+                b = True
             End Using
         Catch ex As Exception
             Alerta_Msgbox(ex.Message, "Alerta")

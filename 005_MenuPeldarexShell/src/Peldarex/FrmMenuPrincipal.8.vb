@@ -13,58 +13,58 @@ Partial Public Class FrmMenuPrincipal
         guardaIsapres = False
         Try
             Using cnn1 As New SqlClient.SqlConnection(StrCon)
-            cnn1.Open()
+                cnn1.Open()
 
-            Dim consulta As String
-            consulta = ""
+                Dim consulta As String
+                consulta = ""
 
-            Dim comando As SqlClient.SqlCommand
-            comando = cnn1.CreateCommand
-            comando.Connection = cnn1
-            Dim indicefilaIsapres As Long
-            indicefilaIsapres = 0
+                Dim comando As SqlClient.SqlCommand
+                comando = cnn1.CreateCommand
+                comando.Connection = cnn1
+                Dim indicefilaIsapres As Long
+                indicefilaIsapres = 0
 
-            ' The grid's blank new-entry row is skipped.
-            For Each regIsapres As DataGridViewRow In dgvIsapres.Rows
-                If Not (regIsapres.IsNewRow) Then
-                    ' An existing row is matched on periodo, mes and idIsapre. When it matches,
-                    ' only rut, dv, logmod and fecmod are overwritten, so codPrevired and
-                    ' descripcion are written only when the row is first inserted.
-                    consulta = "   IF NOT EXISTS (SELECT idIsapre FROM PELDAREX.DBO.remIsapres WHERE periodo=@periodo AND mes=@mes AND idIsapre=@idIsapre)"
-                    consulta = consulta & "  BEGIN "
-                    consulta = consulta & "  INSERT INTO PELDAREX.DBO.remIsapres"
-                    consulta = consulta & "  (periodo,mes,idIsapre,codprevired,descripcion,rut,dv,loging,fecing,logmod,fecmod)"
-                    consulta = consulta & "   VALUES"
-                    consulta = consulta & "  (@periodo,@mes,@idIsapre,@codPrevired,@descripcion,@rut,@dv,@login,GETDATE(),@login,GETDATE())"
-                    consulta = consulta & "  END"
-                    consulta = consulta & "  ELSE"
-                    consulta = consulta & "  BEGIN"
-                    consulta = consulta & "  UPDATE PELDAREX.DBO.remIsapres"
-                    consulta = consulta & "  SET rut = @rut"
-                    consulta = consulta & "  ,dv = @dv"
-                    consulta = consulta & "  ,logmod = @login"
-                    consulta = consulta & "  ,fecmod = GETDATE()"
-                    consulta = consulta & "  WHERE periodo=@periodo AND mes=@mes AND idIsapre=@idIsapre"
-                    consulta = consulta & "  END"
+                ' The grid's blank new-entry row is skipped.
+                For Each regIsapres As DataGridViewRow In dgvIsapres.Rows
+                    If Not (regIsapres.IsNewRow) Then
+                        ' An existing row is matched on periodo, mes and idIsapre. When it matches,
+                        ' only rut, dv, logmod and fecmod are overwritten, so codPrevired and
+                        ' descripcion are written only when the row is first inserted.
+                        consulta = "   IF NOT EXISTS (SELECT idIsapre FROM PELDAREX.DBO.remIsapres WHERE periodo=@periodo AND mes=@mes AND idIsapre=@idIsapre)"
+                        consulta = consulta & "  BEGIN "
+                        consulta = consulta & "  INSERT INTO PELDAREX.DBO.remIsapres"
+                        consulta = consulta & "  (periodo,mes,idIsapre,codprevired,descripcion,rut,dv,loging,fecing,logmod,fecmod)"
+                        consulta = consulta & "   VALUES"
+                        consulta = consulta & "  (@periodo,@mes,@idIsapre,@codPrevired,@descripcion,@rut,@dv,@login,GETDATE(),@login,GETDATE())"
+                        consulta = consulta & "  END"
+                        consulta = consulta & "  ELSE"
+                        consulta = consulta & "  BEGIN"
+                        consulta = consulta & "  UPDATE PELDAREX.DBO.remIsapres"
+                        consulta = consulta & "  SET rut = @rut"
+                        consulta = consulta & "  ,dv = @dv"
+                        consulta = consulta & "  ,logmod = @login"
+                        consulta = consulta & "  ,fecmod = GETDATE()"
+                        consulta = consulta & "  WHERE periodo=@periodo AND mes=@mes AND idIsapre=@idIsapre"
+                        consulta = consulta & "  END"
 
-                    comando.CommandText = consulta
-                    ' The same command object is reused for every row, so the previous row's
-                    ' parameters must be cleared before adding the new ones.
-                    comando.Parameters.Clear()
-                    comando.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
-                    ' The month is stored 1-based: SelectedIndex 0 is saved as 1 and SelectedIndex
-                    ' 11 as 12.
-                    comando.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
-                    comando.Parameters.AddWithValue("@idIsapre", regIsapres.Cells.Item(columnIsapreIdIsapre.Index).Value)
-                    comando.Parameters.AddWithValue("@codPrevired", regIsapres.Cells.Item(columnIsapreCodPrevired.Index).Value)
-                    comando.Parameters.AddWithValue("@descripcion", regIsapres.Cells.Item(columnIsapreDescripcion.Index).Value)
-                    comando.Parameters.AddWithValue("@rut", regIsapres.Cells.Item(columnIsapreRut.Index).Value)
-                    comando.Parameters.AddWithValue("@dv", regIsapres.Cells.Item(columnIsapreDv.Index).Value)
-                    comando.Parameters.AddWithValue("@login", login_id)
-                    comando.CommandText = consulta
-                    comando.ExecuteScalar()
-                End If
-            Next
+                        comando.CommandText = consulta
+                        ' The same command object is reused for every row, so the previous row's
+                        ' parameters must be cleared before adding the new ones.
+                        comando.Parameters.Clear()
+                        comando.Parameters.AddWithValue("@periodo", txtPeriodoFactor.Value)
+                        ' The month is stored 1-based: SelectedIndex 0 is saved as 1 and SelectedIndex
+                        ' 11 as 12.
+                        comando.Parameters.AddWithValue("@mes", cmbMesFactor.SelectedIndex + 1)
+                        comando.Parameters.AddWithValue("@idIsapre", regIsapres.Cells.Item(columnIsapreIdIsapre.Index).Value)
+                        comando.Parameters.AddWithValue("@codPrevired", regIsapres.Cells.Item(columnIsapreCodPrevired.Index).Value)
+                        comando.Parameters.AddWithValue("@descripcion", regIsapres.Cells.Item(columnIsapreDescripcion.Index).Value)
+                        comando.Parameters.AddWithValue("@rut", regIsapres.Cells.Item(columnIsapreRut.Index).Value)
+                        comando.Parameters.AddWithValue("@dv", regIsapres.Cells.Item(columnIsapreDv.Index).Value)
+                        comando.Parameters.AddWithValue("@login", login_id)
+                        comando.CommandText = consulta
+                        comando.ExecuteScalar()
+                    End If
+                Next
             End Using
 
             guardaIsapres = True

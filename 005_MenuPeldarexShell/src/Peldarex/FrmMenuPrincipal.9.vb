@@ -146,48 +146,48 @@ Partial Public Class FrmMenuPrincipal
     ''' </summary>
     Private Sub generaGrillaMisTicket()
         Using CnxGrilla As New System.Data.SqlClient.SqlConnection(StrConTicket)
-        Dim StrSQL As String
+            Dim StrSQL As String
 
-        Dim dr As System.Data.DataRow
+            Dim dr As System.Data.DataRow
 
-        CnxGrilla.Open()
+            CnxGrilla.Open()
 
-        StrSQL = "sp_postventa_cargaGrillaMenuPeldarex "
-        StrSQL = StrSQL & " @login_id"
-        ' Second positional argument of the procedure: 1 lists only open tickets, 0 lists all,
-        ' following the checkbox.
-        StrSQL += " , " & IIf(chkTicketAbiertos.Checked, 1, 0)
+            StrSQL = "sp_postventa_cargaGrillaMenuPeldarex "
+            StrSQL = StrSQL & " @login_id"
+            ' Second positional argument of the procedure: 1 lists only open tickets, 0 lists all,
+            ' following the checkbox.
+            StrSQL += " , " & IIf(chkTicketAbiertos.Checked, 1, 0)
 
-        Dim adp As New System.Data.SqlClient.SqlDataAdapter(StrSQL, CnxGrilla)
-        ' Appending "" turns a Nothing login into an empty string, so the parameter always has a
-        ' value.
-        adp.SelectCommand.Parameters.AddWithValue("@login_id", login_id & "")
-        Dim ds As New System.Data.DataSet
-        adp.Fill(ds)
+            Dim adp As New System.Data.SqlClient.SqlDataAdapter(StrSQL, CnxGrilla)
+            ' Appending "" turns a Nothing login into an empty string, so the parameter always has a
+            ' value.
+            adp.SelectCommand.Parameters.AddWithValue("@login_id", login_id & "")
+            Dim ds As New System.Data.DataSet
+            adp.Fill(ds)
 
-        Dim i As Integer
+            Dim i As Integer
 
-        dgvTicket.Rows.Clear()
+            dgvTicket.Rows.Clear()
 
-        If ds.Tables(0).Rows.Count > 0 Then
+            If ds.Tables(0).Rows.Count > 0 Then
 
 
-            For Each dr In ds.Tables(0).Rows
-                ' Rows.Add returns the index of the new row, which is used to fill its cells.
-                i = dgvTicket.Rows.Add()
+                For Each dr In ds.Tables(0).Rows
+                    ' Rows.Add returns the index of the new row, which is used to fill its cells.
+                    i = dgvTicket.Rows.Add()
 
-                Dim fila As New DataGridViewRow
-                fila = dgvTicket.Rows(i)
-                With fila
-                    .Cells(dgvTicketNumTicket.Index).Value = dr.Item("numcaso")
-                    .Cells(dgvTicketFechaIngreso.Index).Value = dr.Item("fecingreso")
-                    .Cells(dgvTicketCodTipoCaso.Index).Value = dr.Item("codtipocaso")
-                    .Cells(dgvTicketTipoCaso.Index).Value = dr.Item("tipocaso")
-                    .Cells(dgvTicketComentarioCaso.Index).Value = dr.Item("comentario")
-                    .Cells(dgvTicketEstado.Index).Value = dr.Item("estado")
-                End With
-            Next dr
-        End If
+                    Dim fila As New DataGridViewRow
+                    fila = dgvTicket.Rows(i)
+                    With fila
+                        .Cells(dgvTicketNumTicket.Index).Value = dr.Item("numcaso")
+                        .Cells(dgvTicketFechaIngreso.Index).Value = dr.Item("fecingreso")
+                        .Cells(dgvTicketCodTipoCaso.Index).Value = dr.Item("codtipocaso")
+                        .Cells(dgvTicketTipoCaso.Index).Value = dr.Item("tipocaso")
+                        .Cells(dgvTicketComentarioCaso.Index).Value = dr.Item("comentario")
+                        .Cells(dgvTicketEstado.Index).Value = dr.Item("estado")
+                    End With
+                Next dr
+            End If
         End Using
     End Sub
 
