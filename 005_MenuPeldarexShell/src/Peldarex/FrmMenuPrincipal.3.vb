@@ -56,7 +56,6 @@ Partial Public Class FrmMenuPrincipal
             tamanno = fs.Length
             Dim bytImagen(tamanno - 1) As Byte
             fs.Read(bytImagen, 0, tamanno)
-            fs.Close()
             Return bytImagen
         Finally
             fs.Dispose()

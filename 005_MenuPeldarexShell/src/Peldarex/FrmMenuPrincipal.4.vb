@@ -57,7 +57,6 @@ Partial Public Class FrmMenuPrincipal
             ' SelectedValue.ToString throws when nothing is selected, which sends execution to the
             ' fallback.
             Ini.GrabaIni("LOGIN", "EmpresaRecordada", cmbEmpresas.SelectedValue.ToString)
-            key.Close()
         Catch ex As Exception
             If Not IsNothing(cmbEmpresas.SelectedValue) Then
                 My.Settings.empresa = cmbEmpresas.SelectedValue
