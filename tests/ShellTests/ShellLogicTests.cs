@@ -1,6 +1,7 @@
 using System.Text;
 using MenuPeldarexShell.Models;
 using MenuPeldarexShell.Services;
+using MenuPeldarexShell.ViewModels;
 using Microsoft.Data.SqlClient;
 using NSubstitute;
 using TestSupport;
@@ -203,6 +204,25 @@ public class FactoresPersistenciaTests
         Assert.True(ok, mensaje);
         var tramo = Assert.Single(await new FactoresService(config, log).ListarAsync("MARZO", 2031, "TRAMOS"));
         Assert.Equal((3, 30.5m, 0.08m, 1.74m), (tramo.Codigo, tramo.Hasta, tramo.Factor, tramo.Rebaja));
+    }
+
+    [Fact]
+    public void MesCambiadoDuranteUnaCarga_LaGrillaQuedaSoloConElUltimo()
+    {
+        // Cada cambio de mes recarga sin esperar la carga anterior; la de MAYO termina después de la de JUNIO.
+        SynchronizationContext.SetSynchronizationContext(null);
+        var factores = Substitute.For<IFactoresService>();
+        var mayo = new TaskCompletionSource<List<FactorRow>>();
+        var junio = new TaskCompletionSource<List<FactorRow>>();
+        factores.ListarAsync("MAYO", Arg.Any<int>(), "FACTORES").Returns(mayo.Task);
+        factores.ListarAsync("JUNIO", Arg.Any<int>(), "FACTORES").Returns(junio.Task);
+        var vm = new TabFactoresViewModel(factores, Substitute.For<IPersistenciaService>(), Substitute.For<IBalloonService>(), Substitute.For<ILoggerService>());
+
+        vm.Mes = "JUNIO";
+        junio.SetResult(new List<FactorRow> { new() { Codigo = 6 } });
+        mayo.SetResult(new List<FactorRow> { new() { Codigo = 5 } });
+
+        Assert.Equal(6, Assert.Single(vm.Factores).Codigo);
     }
 }
 

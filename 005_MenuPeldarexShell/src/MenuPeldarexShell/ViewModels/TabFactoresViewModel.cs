@@ -37,6 +37,7 @@ public sealed partial class TabFactoresViewModel : ObservableObject
     [ObservableProperty] private int _periodo = DateTime.Now.Year;
     [ObservableProperty] private bool _trabajando;
     [ObservableProperty] private string _mensaje = "";
+    private int _versionCarga;
 
     public TabFactoresViewModel(
         IFactoresService factores,
@@ -69,7 +70,10 @@ public sealed partial class TabFactoresViewModel : ObservableObject
         {
             // The list is emptied before the await, so the grid stays empty while rows load.
             Factores.Clear();
+            var version = ++_versionCarga;
             var rows = await _factores.ListarAsync(Mes, Periodo, Configurar);
+            // Only the most recently started reload adds its rows.
+            if (version != _versionCarga) return;
             foreach (var r in rows)
             {
                 Factores.Add(new FactorItem
