@@ -226,6 +226,28 @@ public class FactoresPersistenciaTests
     }
 }
 
+public class UsuariosTests
+{
+    [Fact]
+    public async Task UsuarioElegidoDeLaLista_CargaSuRutYDv()
+    {
+        // Guardar escribe el RUT y DV del formulario sobre el usuario: al elegirlo deben quedar los suyos.
+        var config = Substitute.For<IConfigService>();
+        config.LeerConexionSql().Returns(new ConexionSqlInfo(ServidorSqlPrueba.Compartido.Servidor + ";Encrypt=false", "sa", "", "0"));
+        using var sql = new SqlConnection(ServidorSqlPrueba.Compartido.CadenaConexion("PELDAREX") + ";Encrypt=false");
+        await sql.OpenAsync();
+        await new SqlCommand("INSERT INTO Usuarios (login, nombre, rut, dv, activo, rutcliente) VALUES ('rosa@pampa.cl', 'ROSA', 12345678, '5', 1, 7731)", sql).ExecuteNonQueryAsync();
+        var usuarios = new UsuariosService(config, Substitute.For<ILoggerService>(), Substitute.For<IAuthService>());
+        var rosa = Assert.Single(await usuarios.ListarPorContratoAsync(0, 7731, false, "ana@pampa.cl"));
+        var vm = new TabUsuariosViewModel(Substitute.For<IPersistenciaService>(), Substitute.For<IBalloonService>(), Substitute.For<ILoggerService>(),
+            usuarios, Substitute.For<IParametrosUsuarioService>(), new SesionUsuario { Login = "ana@pampa.cl" }, Substitute.For<IServiceProvider>());
+
+        vm.SeleccionarUsuarioCommand.Execute(rosa);
+
+        Assert.Equal(("12345678", "5"), (vm.Rut, vm.Dv));
+    }
+}
+
 public class EmpresaPersistenciaTests
 {
     [Fact]

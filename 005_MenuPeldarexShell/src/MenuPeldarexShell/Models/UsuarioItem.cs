@@ -6,6 +6,8 @@ public sealed class UsuarioItem
     public string Login { get; set; } = "";
     public string Nombre { get; set; } = "";
     public string Cargo { get; set; } = "";
+    public string Rut { get; set; } = "";
+    public string Dv { get; set; } = "";
     public int IdUsuario { get; set; }
     public int IdContrato { get; set; }
     public int Admin { get; set; }

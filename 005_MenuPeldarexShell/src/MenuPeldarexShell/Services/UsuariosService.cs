@@ -45,7 +45,7 @@ public sealed class UsuariosService : IUsuariosService
         var sb = new StringBuilder();
         sb.Append("SELECT login, nombre, cargo, rutcliente, ");
         sb.Append("       CASE activo WHEN 0 THEN 'Inactivo' WHEN 1 THEN 'Activo' END AS activoTxt, ");
-        sb.Append("       idUsuario, idContrato, ISNULL(admin,0) AS admin, ISNULL(superADM,0) AS superADM ");
+        sb.Append("       idUsuario, idContrato, ISNULL(admin,0) AS admin, ISNULL(superADM,0) AS superADM, rut, dv ");
         sb.Append("FROM PELDAREX.DBO.Usuarios WHERE 1=1 ");
 
         if (!string.IsNullOrWhiteSpace(filtroTexto))
@@ -102,7 +102,9 @@ public sealed class UsuariosService : IUsuariosService
                     IdUsuario   = rdr.IsDBNull(5) ? 0 : Convert.ToInt32(rdr.GetValue(5)),
                     IdContrato  = rdr.IsDBNull(6) ? 0 : Convert.ToInt32(rdr.GetValue(6)),
                     Admin       = rdr.IsDBNull(7) ? 0 : Convert.ToInt32(rdr.GetValue(7)),
-                    SuperAdm    = rdr.IsDBNull(8) ? 0 : Convert.ToInt32(rdr.GetValue(8))
+                    SuperAdm    = rdr.IsDBNull(8) ? 0 : Convert.ToInt32(rdr.GetValue(8)),
+                    Rut         = rdr.IsDBNull(9) ? "" : Convert.ToString(rdr.GetValue(9)) ?? "",
+                    Dv          = rdr.IsDBNull(10) ? "" : rdr.GetString(10)
                 });
             }
         }
@@ -138,7 +140,7 @@ public sealed class UsuariosService : IUsuariosService
                 var sb = new System.Text.StringBuilder(
                     "SELECT login, ISNULL(nombre,''), ISNULL(cargo,''), " +
                     "       CASE activo WHEN 0 THEN 'Inactivo' ELSE 'Activo' END, " +
-                    "       ISNULL(idUsuario,0), ISNULL(idContrato,0), ISNULL(admin,0), ISNULL(superADM,0) " +
+                    "       ISNULL(idUsuario,0), ISNULL(idContrato,0), ISNULL(admin,0), ISNULL(superADM,0), rut, dv " +
                     "FROM PELDAREX.DBO.Usuarios WHERE rutcliente = @rutCx");
                 if (adminUsers.Count > 0)
                 {
@@ -171,7 +173,9 @@ public sealed class UsuariosService : IUsuariosService
                         IdContrato  = Convert.ToInt32(rdr.GetValue(5)),
                         Admin       = Convert.ToInt32(rdr.GetValue(6)),
                         SuperAdm    = Convert.ToInt32(rdr.GetValue(7)),
-                        RutCliente  = rutCliente
+                        RutCliente  = rutCliente,
+                        Rut         = rdr.IsDBNull(8) ? "" : Convert.ToString(rdr.GetValue(8)) ?? "",
+                        Dv          = rdr.IsDBNull(9) ? "" : rdr.GetString(9)
                     };
                 }
             }
@@ -202,6 +206,8 @@ public sealed class UsuariosService : IUsuariosService
                     if (string.IsNullOrWhiteSpace(cu.Cargo)) { /* keep SP */ }
                     else u.Cargo = cu.Cargo;
                     if (u.IdUsuario <= 0) u.IdUsuario = cu.IdUsuario;
+                    u.Rut = cu.Rut;
+                    u.Dv = cu.Dv;
                     u.Admin = cu.Admin == 1 || u.Admin == 1 ? 1 : 0;
                     u.SuperAdm = cu.SuperAdm;
                 }

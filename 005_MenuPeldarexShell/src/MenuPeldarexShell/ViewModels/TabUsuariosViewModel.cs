@@ -103,6 +103,8 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
         if (usuario == null) return;
         Login = usuario.Login;
         Nombre = usuario.Nombre;
+        Rut = usuario.Rut;
+        Dv = usuario.Dv;
         Cargo = usuario.Cargo;
         // Only the exact text "Activo" maps to active; any other text, including different casing,
         // loads as inactive.
@@ -265,6 +267,8 @@ public sealed partial class TabUsuariosViewModel : ObservableObject
 
         Login = vm.Seleccionado.Login;
         Nombre = vm.Seleccionado.Nombre;
+        Rut = vm.Seleccionado.Rut;
+        Dv = vm.Seleccionado.Dv;
         Cargo = vm.Seleccionado.Cargo;
         // Same mapping as SeleccionarUsuario: only "Activo" and flag values of 1 count.
         Activo = vm.Seleccionado.ActivoTexto == "Activo";
