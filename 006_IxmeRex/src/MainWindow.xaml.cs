@@ -859,7 +859,7 @@ namespace IxmeRex
             ClsMetodos.Desintalar(ClsMetodos.LeerClaveDiccionario("CON", ref dicAplicacionesGuid), false);
             if (ChkCon.IsChecked==true)
             {
-                miInstalador = new ClsInstalador($"{ miDirectorio }/Contabilidad/" + CmbConVer.SelectedItem.ToString() + "/Instalador Contabilidad.msi");
+                miInstalador = new ClsInstalador($"{ miDirectorio }/Contabilidad/" + CmbConVer.Text + "/Instalador Contabilidad.msi");
             }
             else
             {
