@@ -78,11 +78,11 @@ namespace IxmeRex
         private bool UrlValido(string url)
         {
             bool resultado = false;
-            HttpWebResponse response = null;
+            WebResponse response = null;
             try
             {
-                HttpWebRequest request = (HttpWebRequest)WebRequest.Create(url);
-                response = (HttpWebResponse)request.GetResponse(); //RETORNA MENSAJE DE ERROR DE URL O DE RED
+                WebRequest request = WebRequest.Create(url);
+                response = request.GetResponse(); //RETORNA MENSAJE DE ERROR DE URL O DE RED
                 resultado = true;
             }
             catch (Exception ex)
