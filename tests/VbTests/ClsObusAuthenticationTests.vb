@@ -26,6 +26,8 @@ Public Class ClsObusAuthenticationTests
         Assert.True(obus.Login(obus.ObtenerTokenAsync(login, "Clave-123").Result).Result)
         Assert.Equal(idUsuario, obus.UsuarioAutenticado.Usuario.IdUsuario)
         Assert.NotEqual("", obus.Token)
+        ' Un usuario que no es SUPER solo elige empresas suyas: esta no tiene ninguna.
+        Assert.Throws(Of Exception)(Sub() obus.SeleccionarEmpresa(999001, 555001, "76111111"))
 
         Assert.False(obus.Login(obus.ObtenerTokenAsync(login, "otra").Result).Result)
         Assert.Equal("", obus.Token)
